@@ -1,0 +1,55 @@
+Partial Class frmPhotoView
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents lblKey As System.Windows.Forms.Label
+    Friend WithEvents lblFileJPG As System.Windows.Forms.Label
+    Friend WithEvents objGrid As System.Windows.Forms.DataGridView
+    Friend WithEvents txtGoogleURL As System.Windows.Forms.TextBox
+    Friend WithEvents CmdZero As System.Windows.Forms.Button
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents lblBrightness As System.Windows.Forms.Label
+    Friend WithEvents objBrightness As System.Windows.Forms.TrackBar
+    Friend WithEvents CmbStar As System.Windows.Forms.ComboBox
+    Friend WithEvents CmdURL As System.Windows.Forms.Button
+    Friend WithEvents TxtURL As System.Windows.Forms.TextBox
+    Friend WithEvents TxtAlbum As System.Windows.Forms.TextBox
+    Friend WithEvents lblAlbum As System.Windows.Forms.Label
+    Friend WithEvents TxtComment As System.Windows.Forms.TextBox
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents TxtTenpo As System.Windows.Forms.TextBox
+    Friend WithEvents lblTenpo As System.Windows.Forms.Label
+    Friend WithEvents txtBunrui As System.Windows.Forms.TextBox
+    Friend WithEvents lblBunrui As System.Windows.Forms.Label
+    Friend WithEvents CmdTitle As System.Windows.Forms.Button
+    Friend WithEvents TxtTabeta As System.Windows.Forms.TextBox
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents TxtTEL As System.Windows.Forms.TextBox
+    Friend WithEvents CmbMachiTime As System.Windows.Forms.ComboBox
+    Friend WithEvents CmbKomiguai As System.Windows.Forms.ComboBox
+    Friend WithEvents TxtTopping As System.Windows.Forms.TextBox
+    Friend WithEvents CmbKarai As System.Windows.Forms.ComboBox
+    Friend WithEvents CmbMen As System.Windows.Forms.ComboBox
+    Friend WithEvents CmbAsari As System.Windows.Forms.ComboBox
+    Friend WithEvents CmbDashi As System.Windows.Forms.ComboBox
+    Friend WithEvents CmbAji As System.Windows.Forms.ComboBox
+    Friend WithEvents TxtPrice As System.Windows.Forms.TextBox
+    Friend WithEvents CmbOsusume As System.Windows.Forms.ComboBox
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents LblTitle08 As System.Windows.Forms.Label
+    Friend WithEvents LblTitle07 As System.Windows.Forms.Label
+    Friend WithEvents LblTitle06 As System.Windows.Forms.Label
+    Friend WithEvents LblTitle05 As System.Windows.Forms.Label
+    Friend WithEvents LblTitle04 As System.Windows.Forms.Label
+    Friend WithEvents LblTitle03 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents LblTitle02 As System.Windows.Forms.Label
+    Friend WithEvents LblTitle01 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents ChkGood As System.Windows.Forms.CheckBox
+    Friend WithEvents CmbRotation As System.Windows.Forms.ComboBox
+    Friend WithEvents CmbZoom As System.Windows.Forms.ComboBox
+    Friend WithEvents txtAddressNameDB As System.Windows.Forms.TextBox
+    Friend WithEvents panBase As System.Windows.Forms.Panel
+End Class
