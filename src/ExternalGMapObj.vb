@@ -13,8 +13,9 @@ Public Class ExternalGMapObj
         frmMap.lblClick.Visible = True
         Dim sAddressName As String = ""
         Dim str_ret_json_prif As String = ""
+        Dim strBookMark As String = ""
         '座標から住所を返す
-        pYahooIdoKeido2AddressName(frmMap.TxtIdoClick.Text, frmMap.TxtKeidoClick.Text, sAddressName, str_ret_json_prif)
+        pYahooIdoKeido2AddressName(frmMap.TxtIdoClick.Text, frmMap.TxtKeidoClick.Text, sAddressName, str_ret_json_prif, strBookMark, True)
         frmMap.txtAddressName.Text = sAddressName
     End Sub
 
@@ -25,8 +26,9 @@ Public Class ExternalGMapObj
         frmMap.lblClick.Visible = True
         Dim sAddressName As String = ""
         Dim str_ret_json_prif As String = ""
+        Dim strBookMark As String = ""
         '座標から住所を返す
-        If pYahooIdoKeido2AddressName(frmMap.TxtIdoClick.Text, frmMap.TxtKeidoClick.Text, sAddressName, str_ret_json_prif) = eRetCode.failed Then
+        If pYahooIdoKeido2AddressName(frmMap.TxtIdoClick.Text, frmMap.TxtKeidoClick.Text, sAddressName, str_ret_json_prif, strBookMark, True) = eRetCode.failed Then
             frmMap.txtAddressName.Text = ""
             frmMap.TxtPrif.Text = ""
             Exit Sub

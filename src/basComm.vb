@@ -6,8 +6,8 @@ Module basComm
     ''' These initializers run on first use of any member of this module, so a failure inside
     ''' basFile surfaces then.
     ''' </summary>
-    Public pPath2NasubyAppSettingDataRoute As String = basFile.pGetPath2NasubyAppSettingExeRoute()
-    Public pPath2NasubyComm As String = basFile.pGetPath2Nasuby & "\aldafenComm"
+    Public pPath2NasubyAppSettingDataRoute As String = basFile.pGetPath2GalratecAppSettingExeRoute()
+    Public pPath2NasubyComm As String = basFile.pGetPath2Galratec & "\aldafenComm"
     Public pRetMsgBox As MsgBoxResult = MsgBoxResult.No
     Public Enum eGetSave
         eGet = -1

@@ -386,13 +386,13 @@ Step1:
         Dim w_strLine As String = ""
         Dim w_intPos As Integer = 0
         Dim w_dblValue As Double = 0
-        Dim w_strPath As String = basFile.pGetPath2NasubyAppSettingExeRoute()
+        Dim w_strPath As String = basFile.pGetPath2GalratecAppSettingExeRoute()
         Dim w_strKey As String
         Dim w_strFile As String = ""
         ' bolPathExe chooses between the exe folder and the settings folder. The folder is created
         ' before any read or write.
         If bolPathExe = False Then
-            w_strPath = basFile.pGetPath2NasubyAppSettingExeRoute()
+            w_strPath = basFile.pGetPath2GalratecAppSettingExeRoute()
         Else
             w_strPath = basFile.pGetPath2Exe()
         End If

@@ -837,7 +837,7 @@ Module basFile
 
     '- ディレクトリ名の終端位置（＝ファイル名の開始位置）を検索
     Do
-      lF = InStr(lPos, strFull, "\", VbCompareMethod.Binary)
+      lF = InStr(lPos, strFull, "\", CompareMethod.Binary)
 
       If lF = 0 Then
         Exit Do
@@ -856,7 +856,7 @@ Module basFile
     ' appended to name the drive root.
     If lLastPos <> -1 Then
       strFolder = Mid(strFull, 1, lLastPos - 1)
-      If InStr(strFolder, "\", VbCompareMethod.Binary) = 0 Then
+      If InStr(strFolder, "\", CompareMethod.Binary) = 0 Then
         strFolder = strFolder & "\"
       End If
       Return strFolder
@@ -1951,7 +1951,7 @@ Module basFile
   ''' <returns></returns>
   ''' <remarks></remarks>
   Public Function pGetIniFileNameFull() As String
-    Dim strFolder As String = pPath2GalratecAppSettingDataRoute
+    Dim strFolder As String = pPath2NasubyAppSettingDataRoute
     ' The ini file is named after the executable without its extension, so "app.exe" gives
     ' "app.ini". Its folder is created first.
     Dim strIniName As String = pGetApp2RouteExecuteName() & ".ini"

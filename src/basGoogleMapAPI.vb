@@ -26,19 +26,19 @@ Module basGoogleMapAPI
 
         ' The connection is opened here only if none is open, and bolClose records that, so a
         ' connection owned by the caller is never closed by this function.
-        If Not pbolOLEDBConnect() Then
+        If Not pbolOLEDBConnect Then
             enmRetC = pConnectPhotoInfoMDB(pOLEDB)
             bolClose = True
         End If
 
         'MDBにWEB検索した最後のアドレスが登録されている場合は、WEB検索をせずに、戻り値を返します.
         If Not bolMAddress Then
-            If pbolOLEDBConnect() Then
+            If pbolOLEDBConnect Then
                 'MDB内を検索、住所->緯度経度 
                 enmRetC = pOLEDBGetAddressName2IdoKeido(strAddressName, rIdo, rKeido)
                 ' A cache hit (ValueOK) is returned as OK, so callers get the same code from the
                 ' cache as from a web lookup.
-                If enmRetC = eRetCode.ValueOK Then
+                If enmRetC = eRetCode.ok Then
                     If bolClose Then
                         pOLEDBDisConnectDB(pOLEDB)
                     End If
@@ -142,15 +142,15 @@ Module basGoogleMapAPI
 
         '存在チェック
         If bolDbCheck Then
-            If Not pbolOLEDBConnect() Then
+            If Not pbolOLEDBConnect Then
                 enmRetC = pConnectPhotoInfoMDB(pOLEDB)
                 bolClose = True
             End If
 
-            If pbolOLEDBConnect() Then
+            If pbolOLEDBConnect Then
                 'MDB内を検索、緯度経度->住所 
                 enmRetC = pOLEDBGetIdoKeido2AddressName(dblIdo, dblKeido, rName, rPrif, rBookMark)
-                If enmRetC = eRetCode.ValueOK Then
+                If enmRetC = eRetCode.ok Then
                     If bolClose Then
                         pOLEDBDisConnectDB(pOLEDB)
                     End If

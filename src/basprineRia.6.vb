@@ -742,9 +742,9 @@ Partial Module basprineRia
             ' Parsing with the invariant culture always reads '.' as the decimal point, whatever
             ' the Windows locale, so "12.5" becomes 12.5. A string that does not parse throws,
             ' nothing is updated, and the function returns failed.
-            dbCommand.Parameters.AddWithValue("@緯度数値", Double.Parse(strIdo, Globalization.CultureInfo.InvariantCulture))
+            dbCommand.Parameters.AddWithValue("@緯度数値", Double.Parse(strIdo, System.Globalization.CultureInfo.InvariantCulture))
             strSQL = strSQL + " ,経度数値 = ?"
-            dbCommand.Parameters.AddWithValue("@経度数値", Double.Parse(strKeido, Globalization.CultureInfo.InvariantCulture))
+            dbCommand.Parameters.AddWithValue("@経度数値", Double.Parse(strKeido, System.Globalization.CultureInfo.InvariantCulture))
             strSQL = strSQL + " ,緯度文字列 = ?"
             ' The strings as given are stored next to the parsed numbers.
             dbCommand.Parameters.AddWithValue("@緯度文字列", strIdo)

@@ -2,12 +2,9 @@ Option Strict Off
 Option Explicit On
 Imports VB = Microsoft.VisualBasic
 
-Module basprineRia
-
-    Private mKEY_GOOGLE_API As String
+Partial Module basprineRia
 
     Public pOLEDB As OleDb.OleDbConnection
-    Public pintFontSize As Integer
     Public Structure pInftJPGinf
         Dim bolUpDateIdoKeido As Boolean 'DBを更新するかどうか
         Dim bolUpdateAttribute As Boolean   '画面から画面項目属性を更新(地図に記録画像となど)

@@ -365,7 +365,7 @@ Public Class frmEditDustBox
         End If
     End Function
     ''' <summary>
-    ''' Settings live in an ini file in the folder from pGetPath2NasubyAppSettingExeRoute. The file
+    ''' Settings live in an ini file in the folder from pGetPath2GalratecAppSettingExeRoute. The file
     ''' name is pGetApp2RouteExecuteName, an underscore, the form name and .ini. Read errors are
     ''' ignored, which leaves the checkbox as it was.
     ''' </summary>
@@ -379,7 +379,7 @@ Public Class frmEditDustBox
         Dim strKey As String
         Dim bolChk As Boolean = False
         'レジストりは使わない
-        strPath = pGetPath2NasubyAppSettingExeRoute()
+        strPath = pGetPath2GalratecAppSettingExeRoute()
 
 
         strFileIni = pAdd_PathFile(strPath, pGetApp2RouteExecuteName & "_" & Me.Name & ".ini")

@@ -1,6 +1,6 @@
 Option Explicit On
 
-Imports prineRia
+Imports talviLor.basprineRia
 Imports talviLor.basComm
 
 Public Class frmPhotoDate

@@ -1,6 +1,5 @@
 Imports System.Data.OleDb
 Imports System.Runtime.InteropServices
-Imports System.Windows.Forms.Keys
 Imports talviLor.basJPGInfo
 Imports talviLor.basComm
 Imports talviLor.basprineRia

@@ -9,7 +9,7 @@ Partial Public Class frmPhotoView
     Private Sub GetSaveFormSetting(ByVal bolGet As eGetSave)
 
         'フォルダーの作成
-        Dim strDir = pGetPath2NasubyAppSettingExeRoute()
+        Dim strDir = pGetPath2GalratecAppSettingExeRoute()
 
         '入力データ
         Dim strFile As String 'ファイル名

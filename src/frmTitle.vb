@@ -129,7 +129,7 @@ Public Class frmTitle
 
         ' Labels and the main viewer are reloaded only after a successful write; on failure the
         ' typed titles stay in the text boxes.
-        If pOLEDBWriteMTITLE(objTitle) = eRetCode.eOK Then
+        If pOLEDBWriteMTITLE(objTitle) = eRetCode.ok Then
             GetMTitle()
             frmPhotoView.GetMTitle()
         End If
@@ -303,7 +303,7 @@ Public Class frmTitle
         Dim objTitle As pinfDetailTitle = Nothing
 
         pRetVal = pOLEDBGetMTITLE(objTitle, False)
-        If pRetVal = eRetCode.eOK Then
+        If pRetVal = eRetCode.ok Then
             strValue = objTitle.strTitle01
             ' An empty stored title leaves the label's current text in place.
             If strValue <> "" Then
@@ -349,7 +349,7 @@ Public Class frmTitle
         ' Passing True fetches the default titles, which fill only the text boxes; nothing is
         ' stored until Save is pressed.
         pRetVal = pOLEDBGetMTITLE(objTitle, True)
-        If pRetVal = eRetCode.eOK Then
+        If pRetVal = eRetCode.ok Then
             strValue = objTitle.strTitle01
             If strValue <> "" Then
                 TxtTitle01.Text = strValue
