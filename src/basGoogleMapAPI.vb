@@ -160,7 +160,7 @@ Module basGoogleMapAPI
         End If
 
         'Google maps　APIを利用　Start
-        strURL = "http://maps.google.com/maps/api/geocode/json?sensor=false&language=ja&latlng="
+        strURL = My.Settings.GoogleApiRoot & "/maps/api/geocode/json?sensor=false&language=ja&latlng="
         strURL &= dblIdo.ToString & ","
         strURL &= dblKeido.ToString
         Try

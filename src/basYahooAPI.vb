@@ -88,7 +88,7 @@ Module basYahooAPI
 
 		'やふーのAPIでの通信を開始する
 		'通信のURLを作成する（LATLONG)
-		strUrl = "https://map.yahooapis.jp/geocode/V1/geoCoder?appid=" & mAPP_ID
+		strUrl = My.Settings.YahooApiRoot & "/geocode/V1/geoCoder?appid=" & mAPP_ID
 		' The query is URL-encoded so Japanese text and reserved characters travel intact.
 		strUrl += "&query=" & System.Web.HttpUtility.UrlEncode(strAddressName)
 		Try
@@ -237,7 +237,7 @@ Pass0:
 		' candidate, and a later call overwrites what this one left.
 		ReDim pInfYahooSerchList(0)
 
-		strUrl = "https://map.yahooapis.jp/geocode/cont/V1/contentsGeoCoder?appid=" & mAPP_ID
+		strUrl = My.Settings.YahooApiRoot & "/geocode/cont/V1/contentsGeoCoder?appid=" & mAPP_ID
 
 		strUrl += "&query=" & System.Web.HttpUtility.UrlEncode(strAddressName)
 		strUrl += "&category=landmark,address"
@@ -428,7 +428,7 @@ Pass0:
 
         'やふーのAPIでの通信を開始する
         '通信のURLを作成する
-        strUrl = "https://map.yahooapis.jp/geoapi/V1/reverseGeoCoder?"
+        strUrl = My.Settings.YahooApiRoot & "/geoapi/V1/reverseGeoCoder?"
         strUrl += "&lat=" & dblIdo.ToString
         strUrl += "&lon=" & dblKeido.ToString
         strUrl += "&appid=" & mAPP_ID

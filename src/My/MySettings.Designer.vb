@@ -39,6 +39,24 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://map.yahooapis.jp")>  _
+        Public ReadOnly Property YahooApiRoot() As String
+            Get
+                Return CType(Me("YahooApiRoot"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://maps.google.com")>  _
+        Public ReadOnly Property GoogleApiRoot() As String
+            Get
+                Return CType(Me("GoogleApiRoot"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 
