@@ -6,7 +6,7 @@
 '   /geoapi/V1/reverseGeoCoder?lat=..&lon=..    the nearest place within MAX_KM (XML)
 '   /maps/api/geocode/json?latlng=lat,lng       the nearest place within MAX_KM (JSON)
 ' Nothing found answers Count 0 (XML) or ZERO_RESULTS (JSON). It prints "ready" once listening and
-' runs until it is killed.
+' runs until its standard input closes (so it ends with the process that started it) or it is killed.
 Option Explicit On
 Imports System.Globalization
 Imports System.IO
@@ -50,8 +50,17 @@ Module Program
         Dim listener As New HttpListener
         listener.Prefixes.Add("http://127.0.0.1:" & Integer.Parse(args(0)) & "/")
         listener.Start()
+        Dim thServe As New Threading.Thread(AddressOf Serve)
+        thServe.IsBackground = True
+        thServe.Start(listener)
         Console.WriteLine("ready")
         Console.Out.Flush()
+        Console.In.ReadToEnd()
+        Return 0
+    End Function
+
+    Private Sub Serve(ByVal objListener As Object)
+        Dim listener As HttpListener = DirectCast(objListener, HttpListener)
         Do
             Dim ctx As HttpListenerContext = listener.GetContext()
             Try
@@ -62,7 +71,7 @@ Module Program
             End Try
             ctx.Response.Close()
         Loop
-    End Function
+    End Sub
 
     Private Sub Answer(ByVal ctx As HttpListenerContext)
         Dim strRaw As String = ctx.Request.RawUrl
