@@ -2395,7 +2395,7 @@ Module basFile
     Dim strPath As String = ""
 
     Try
-      strPath = pGetFilePathName2PathName(Assembly.GetExecutingAssembly.Location)
+      strPath = pGetFilePathName2PathNameNet(Assembly.GetExecutingAssembly.Location)
     Catch ex As Exception
     End Try
     Return strPath
