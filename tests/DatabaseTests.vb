@@ -96,6 +96,61 @@ Public Class DatabaseTests
         Assert.Equal(before, Schema())
     End Sub
 
+    ''' <summary>The program's default form instances (My.Forms).</summary>
+    Private Shared ReadOnly Property Forms As Global.talviLor.My.MyProject.MyForms
+        Get
+            Return Global.talviLor.My.MyProject.Forms
+        End Get
+    End Property
+
+    ''' <summary>The 年月 tree as text: "year: month (count), ...".</summary>
+    Private Shared Function TreeText() As String
+        Return String.Join(" | ", Forms.frmClass.objTree.Nodes.Cast(Of TreeNode).Select(
+            Function(n) n.Text.Trim() & ": " & String.Join(", ", n.Nodes.Cast(Of TreeNode).Select(Function(c) c.Text))))
+    End Function
+
+    <Fact>
+    Public Sub YearMonthTreeListsByShootingDateAndImportDate()
+        FreshDatabase()
+        ' Rows as an import leaves them: 撮影日DB empty (the tree fills it from 撮影日), 作成日 the
+        ' moment of the import; one was imported long ago, one lies in the dust box.
+        Dim photos = {("A.JPG", #2020/05/02 10:20:30#, 0), ("B.JPG", #2020/05/31 23:59:59#, 0),
+                      ("C.JPG", #2020/06/01 00:00:00#, 0), ("D.JPG", #2019/12/31 08:00:00#, 0),
+                      ("E.JPG", #2020/05/15 12:00:00#, 1)}
+        For Each p In photos
+            Query("INSERT INTO T_JPGINFO (ファイルキー, ファイル名, パス名, 撮影日, 緯度数値, ファイル削除フラグ, ごみ箱フラグ) VALUES (?, ?, '/photos', ?, 0, 0, ?)",
+                  p.Item1 & "_1", p.Item1, p.Item2, p.Item3)
+        Next
+        Query("UPDATE T_JPGINFO SET 作成日 = #2019/01/01 09:00:00# WHERE ファイル名 = 'D.JPG'")
+
+        Forms.frmClass.Show()
+        Try
+            Forms.frmClass.lblClassName.Text = "年月一覧"
+            Forms.frmClass.ChkCharacter.Checked = True
+            Forms.frmPhotoView.ChkDustBox.Checked = False
+            Forms.frmClass.CmbDateWhere.Text = "全て"
+            Forms.frmClass.TxtClick.Text = "2020" & vbTab & "/05 (002)"
+            Assert.Equal("", ModalTexts(Sub() Forms.frmClass.pLoadList(True)))
+
+            Assert.Equal("2019: 12 (001) | 2020: 05 (002), 06 (001)", TreeText())
+            ' The month's list holds the photos from the 1st up to, not including, the 1st of the next month.
+            Dim lines = Forms.frmClass.LstFile.Items.Cast(Of Object).Select(Function(o) o.ToString()).ToList()
+            Assert.Equal(2, lines.Count)
+            Assert.StartsWith("02-10:20", lines(0))
+            Assert.Contains("A.JPG", lines(0))
+            Assert.StartsWith("31-23:59", lines(1))
+            Assert.Contains("B.JPG", lines(1))
+            Assert.Equal(#2020/05/31 23:59:59#, Query("SELECT 撮影日DB FROM T_JPGINFO WHERE ファイル名 = 'b.jpg'")(0)("撮影日DB"))
+
+            ' 今日: only photos imported within the last day.
+            Forms.frmClass.CmbDateWhere.Text = "今日"
+            Assert.Equal("", ModalTexts(Sub() Forms.frmClass.pLoadList(True)))
+            Assert.Equal("2020: 05 (002), 06 (001)", TreeText())
+        Finally
+            Forms.frmClass.Close()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub PhotoCountCountsTheRowsOutsideTheDustBox()
         FreshDatabase()

@@ -103,6 +103,11 @@ Namespace Global.System.Data.OleDb
                 Dim d As Date
                 If TryParseDate(DirectCast(v, String), d) Then Return d
             End If
+            ' An aggregate such as MIN(更新日) has no declared type; its stored date text is still a date.
+            If TypeOf v Is String AndAlso String.IsNullOrEmpty(strDeclType) Then
+                Dim d As Date
+                If Date.TryParseExact(DirectCast(v, String), DATE_FORMAT, CultureInfo.InvariantCulture, DateTimeStyles.None, d) Then Return d
+            End If
             Return v
         End Function
 
