@@ -152,6 +152,38 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
+    Public Sub RowsWrittenByTheProgramReadBackWithDatesAndCoordinates()
+        FreshDatabase()
+        Query("INSERT INTO T_JPGINFO (ファイルキー, ファイル名, パス名, ファイルサイズ, 撮影日, 撮影日DB, 緯度数値, 経度数値, 緯度数値ORG, 経度数値ORG, ファイル削除フラグ, ごみ箱フラグ) VALUES (?, 'P.JPG', '/photos', ?, ?, ?, 0, 0, 0, 0, 0, 0)",
+              "P.JPG_100", 100.0, #2021/03/04 05:06:07#, #2021/03/04 05:06:07#)
+        Dim dblIdo As Double = 35.681236
+        Dim dblKeido As Double = 139.767125
+        Dim strMsg As String = ModalTexts(
+            Sub()
+                Dim inf As New pInftJPGinf
+                inf.bolUpDateIdoKeido = True
+                inf.dblIdo = dblIdo
+                inf.dblKeido = dblKeido
+                Assert.Equal(eRetCode.ok, pOLEDBWriteTJPGINFO("p.jpg_100", inf))
+                Assert.Equal(eRetCode.ok, pOLEDBWriteMGEOINFO(dblIdo, dblKeido, "東京都千代田区丸の内1丁目", "東京都", ""))
+                Assert.Equal(eRetCode.ok, pOLEDBUpdateTJPGINFOPthoDateDb("P.JPG_100", #2021/03/05 23:59:58#))
+            End Sub)
+        Assert.Equal("", strMsg)
+
+        Dim r As New pInftJPGinf
+        Assert.Equal(eRetCode.ok, pOLEDBGetTJPGINFO("P.JPG_100", r))
+        Assert.Equal(#2021/03/05 23:59:58#, r.infJPG.datPhoto)
+        Assert.Equal(dblIdo, r.dblIdo)
+        Assert.Equal(dblKeido, r.dblKeido)
+        Assert.Equal("東京都千代田区丸の内1丁目", r.str住所名)
+        Assert.Equal(#2021/03/04 05:06:07#, Query("SELECT 撮影日 FROM T_JPGINFO")(0)("撮影日"))
+
+        Dim strName As String = "", strPrif As String = "", strBookMark As String = ""
+        Assert.Equal(eRetCode.ok, pOLEDBGetIdoKeido2AddressName(dblIdo, dblKeido, strName, strPrif, strBookMark))
+        Assert.Equal("東京都", strPrif)
+    End Sub
+
+    <Fact>
     Public Sub PhotoCountCountsTheRowsOutsideTheDustBox()
         FreshDatabase()
         For i As Integer = 1 To 3
