@@ -1,7 +1,9 @@
 -- The photo database PRINERIA.mdb as it is shipped beside talviLor.exe. The build makes the file from
 -- this text with sqlite3 (the Jet database stand-in, stubs/JetOnSqlite, opens it as SQLite).
 -- Dates are text 'yyyy/MM/dd HH:mm:ss' in DATETEXT columns; text compares without case as in Jet.
--- pChkTable (basprineRiaDB.vb) adds S_PHOTEFRAME, M_NAMELIST, M_TITLE and the later T_JPGINFO columns.
+-- pChkTable (basprineRiaDB.vb) adds S_PHOTEFRAME and the later T_JPGINFO columns at start.
+-- M_NAMELIST and M_TITLE are shipped as pChkTable would make them: the photo view reads them while
+-- the main window loads, before pChkTable runs.
 
 CREATE TABLE T_JPGINFO (
     ID INTEGER PRIMARY KEY AUTOINCREMENT,
@@ -51,6 +53,22 @@ CREATE TABLE M_ADDRESS (
 CREATE TABLE WK_M_GEOINFO (
     緯度数値 DOUBLE,
     経度数値 DOUBLE
+);
+
+CREATE TABLE M_NAMELIST (
+    分類 TEXT COLLATE NOCASE NOT NULL,
+    値 TEXT COLLATE NOCASE NOT NULL,
+    作成日 DATETEXT,
+    更新日 DATETEXT,
+    PRIMARY KEY (分類, 値)
+);
+
+CREATE TABLE M_TITLE (
+    ID INTEGER NOT NULL,
+    タイトル TEXT COLLATE NOCASE,
+    作成日 DATETEXT,
+    更新日 DATETEXT,
+    PRIMARY KEY (ID)
 );
 
 -- The 47 prefectures, NO 1 to 47 in the order of getAddressName2Prif (basprineRia.vb).

@@ -63,10 +63,10 @@ Public Class DatabaseTests
     End Function
 
     ''' <summary>The tables and their columns as the ADOX catalog lists them (as pChkTable reads them).</summary>
-    Private Shared Function Schema() As SortedDictionary(Of String, String)
+    Private Shared Function Schema(strFile As String) As SortedDictionary(Of String, String)
         Dim dic As New SortedDictionary(Of String, String)
         Dim cnn As New ADODB.Connection
-        cnn.Open("Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & pGetMDBFile() & ";")
+        cnn.Open("Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & strFile & ";")
         Dim cat As New ADOX.Catalog
         cat.ActiveConnection = cnn
         For Each t As ADOX.Table In cat.Tables
@@ -78,13 +78,14 @@ Public Class DatabaseTests
 
     <Fact>
     Public Sub ChkTableUpgradesTheShippedDatabaseOnce()
+        Dim shipped As SortedDictionary(Of String, String) = Schema(pAdd_PathFile(pGetExePath(), pFILE_MDB))
+        Assert.False(shipped.ContainsKey("S_PHOTEFRAME"))
+        Assert.DoesNotContain("色変換", shipped("T_JPGINFO").Split(","c))
         Assert.Equal("", ModalTexts(AddressOf FreshDatabase))
 
-        Dim before As SortedDictionary(Of String, String) = Schema()
+        Dim before As SortedDictionary(Of String, String) = Schema(pGetMDBFile())
         Assert.Equal({"M_ADDRESS", "M_GEOINFO", "M_NAMELIST", "M_PREFECTURE", "M_TITLE", "S_PHOTEFRAME", "T_JPGINFO", "WK_M_GEOINFO"}, before.Keys)
         Assert.Equal("出力名,ファイルキー,出力ファイル名,パス名,作成日,更新日,写真日付", before("S_PHOTEFRAME"))
-        Assert.Equal("分類,値,作成日,更新日", before("M_NAMELIST"))
-        Assert.Equal("ID,タイトル,作成日,更新日", before("M_TITLE"))
         Dim cols() As String = before("T_JPGINFO").Split(","c)
         For Each strCol As String In {"ファイルキー", "撮影日DB", "作成日", "TEL", "おススメ度", "食べたもの", "価格", "アルバム名", "明るさ", "URL", "いいねフラグ", "ファイル削除フラグ", "回転角度", "色変換"}
             Assert.Contains(strCol, cols)
@@ -93,7 +94,7 @@ Public Class DatabaseTests
 
         ' A second start finds everything in place and changes nothing.
         Assert.Equal("", ModalTexts(Sub() pChkTable()))
-        Assert.Equal(before, Schema())
+        Assert.Equal(before, Schema(pGetMDBFile()))
     End Sub
 
     ''' <summary>The program's default form instances (My.Forms).</summary>
