@@ -828,7 +828,7 @@ Module basFile
     Dim strFull As String
     strFull = filePathName
 
-    ' With no backslash in the input, it is returned as is.
+    ' With no backslash or slash in the input, it is returned as is.
     pGetFilePathName2PathName = strFull
 
     '- 検索開始位置の設定
@@ -837,7 +837,7 @@ Module basFile
 
     '- ディレクトリ名の終端位置（＝ファイル名の開始位置）を検索
     Do
-      lF = InStr(lPos, strFull, "\", CompareMethod.Binary)
+      lF = InStr(lPos, Replace(strFull, "/", "\"), "\", CompareMethod.Binary)
 
       If lF = 0 Then
         Exit Do
@@ -852,11 +852,11 @@ Module basFile
 
     Loop
 
-    ' Cuts at the last backslash. "C:\a\b.txt" gives "C:\a"; "C:\b.txt" gives "C:", which gets "\"
-    ' appended to name the drive root.
+    ' Cuts at the last backslash or slash. "C:\a\b.txt" gives "C:\a" and "/a/b.txt" gives "/a";
+    ' "C:\b.txt" gives "C:", which gets "\" appended to name the drive root.
     If lLastPos <> -1 Then
       strFolder = Mid(strFull, 1, lLastPos - 1)
-      If InStr(strFolder, "\", CompareMethod.Binary) = 0 Then
+      If InStr(Replace(strFolder, "/", "\"), "\", CompareMethod.Binary) = 0 Then
         strFolder = strFolder & "\"
       End If
       Return strFolder
@@ -2395,7 +2395,7 @@ Module basFile
     Dim strPath As String = ""
 
     Try
-      strPath = pGetFilePathName2PathNameNet(Assembly.GetExecutingAssembly.Location)
+      strPath = pGetFilePathName2PathName(Assembly.GetExecutingAssembly.Location)
     Catch ex As Exception
     End Try
     Return strPath
