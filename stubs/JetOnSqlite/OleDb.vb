@@ -19,7 +19,6 @@ Namespace Global.System.Data.OleDb
     End Class
 
     Public Class OleDbConnection
-        Implements IDisposable
 
         Private mConn As SqliteConnection
         Private ReadOnly mReaders As New List(Of OleDbDataReader)
@@ -40,10 +39,6 @@ Namespace Global.System.Data.OleDb
                 mConn.Dispose()
                 mConn = Nothing
             End If
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Close()
         End Sub
 
         Public Function CreateCommand() As OleDbCommand
@@ -80,8 +75,7 @@ Namespace Global.System.Data.OleDb
     End Class
 
     Public Class OleDbParameter
-        Public Property ParameterName As String
-        Public Property OleDbType As OleDbType
+        Friend Property OleDbType As OleDbType
         Public Property Value As Object
     End Class
 
@@ -91,7 +85,6 @@ Namespace Global.System.Data.OleDb
 
         Public Function AddWithValue(parameterName As String, value As Object) As OleDbParameter
             Dim p As New OleDbParameter
-            p.ParameterName = parameterName
             p.Value = value
             mList.Add(p)
             Return p
@@ -99,7 +92,6 @@ Namespace Global.System.Data.OleDb
 
         Public Function Add(parameterName As String, oleDbType As OleDbType) As OleDbParameter
             Dim p As New OleDbParameter
-            p.ParameterName = parameterName
             p.OleDbType = oleDbType
             mList.Add(p)
             Return p
@@ -108,12 +100,6 @@ Namespace Global.System.Data.OleDb
         Public Sub Clear()
             mList.Clear()
         End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return mList.Count
-            End Get
-        End Property
 
         Friend ReadOnly Property Items As List(Of OleDbParameter)
             Get
@@ -124,7 +110,6 @@ Namespace Global.System.Data.OleDb
 
     ''' <summary>Usable again after Dispose; its parameters stay across CommandText changes.</summary>
     Public Class OleDbCommand
-        Implements IDisposable
 
         Public Property Connection As OleDbConnection
         Public Property CommandText As String = ""
@@ -142,13 +127,12 @@ Namespace Global.System.Data.OleDb
             End Using
         End Function
 
-        Public Sub Dispose() Implements IDisposable.Dispose
+        Public Sub Dispose()
         End Sub
     End Class
 
     ''' <summary>Values come back as Jet gives them: Date for date columns, Integer for Long.</summary>
     Public Class OleDbDataReader
-        Implements IDisposable
 
         Private ReadOnly mConn As OleDbConnection
         Private mCmd As SqliteCommand
@@ -171,38 +155,17 @@ Namespace Global.System.Data.OleDb
             Return mReader.Read()
         End Function
 
-        Public ReadOnly Property FieldCount As Integer
-            Get
-                Return mReader.FieldCount
-            End Get
-        End Property
-
-        Public Function GetName(ordinal As Integer) As String
-            Return mReader.GetName(ordinal)
-        End Function
-
+        ''' <summary>The column by name, without regard to case, as Jet finds it.</summary>
         Default Public ReadOnly Property Item(name As String) As Object
             Get
-                Return Item(GetOrdinal(name))
+                For i As Integer = 0 To mReader.FieldCount - 1
+                    If String.Equals(mReader.GetName(i), name, StringComparison.OrdinalIgnoreCase) Then
+                        Return JetSql.ToJetValue(mReader.GetValue(i), mReader.GetDataTypeName(i))
+                    End If
+                Next
+                Throw New IndexOutOfRangeException(name)
             End Get
         End Property
-
-        Default Public ReadOnly Property Item(ordinal As Integer) As Object
-            Get
-                Return JetSql.ToJetValue(mReader.GetValue(ordinal), mReader.GetDataTypeName(ordinal))
-            End Get
-        End Property
-
-        Public Function GetValue(ordinal As Integer) As Object
-            Return Item(ordinal)
-        End Function
-
-        Public Function GetOrdinal(name As String) As Integer
-            For i As Integer = 0 To mReader.FieldCount - 1
-                If String.Equals(mReader.GetName(i), name, StringComparison.OrdinalIgnoreCase) Then Return i
-            Next
-            Throw New IndexOutOfRangeException(name)
-        End Function
 
         ''' <summary>May be called more than once.</summary>
         Public Sub Close()
@@ -213,10 +176,6 @@ Namespace Global.System.Data.OleDb
                 mCmd = Nothing
                 mConn.RemoveReader(Me)
             End If
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Close()
         End Sub
     End Class
 
