@@ -882,6 +882,9 @@ skip:
             End If
 
             InSertTJPGINFO = pJPGGetInfoALL(infJPG.infF.FullName, infJPG, False)
+            ' The picture itself is not stored. It is freed at once, so a large folder does not
+            ' fill memory.
+            If infJPG.objBmp IsNot Nothing Then infJPG.objBmp.Dispose()
             '---------------------------------------------
 
             strFilePathName = pGetFilePathName2PathName(infJPG.infF.FullName)
@@ -1094,6 +1097,7 @@ bye:
                         ' Files that cannot be read keep their old date and are selected again on
                         ' the next run.
                         If pJPGGetInfoALL(strFilePathName, infJPG, False) <> eRetCode.failed Then
+                            infJPG.objBmp.Dispose()
                             iCount += 1
                             ReDim Preserve infW(iCount)
                             infW(iCount).id = pIn2Number(objWk2("ID")).ToString

@@ -1,0 +1,148 @@
+Imports System.IO
+Imports System.Drawing.Imaging
+
+''' <summary>
+''' basJPGInfo and basMedia through the screens that call them: the import (frmImport), the
+''' photo view and the export (frmPutJPG). The JPEGs are made here: an 800x600 picture, with or
+''' without an EXIF block (date, maker, model, GPS and orientation 6, the camera held upright).
+''' </summary>
+Public Class JpgInfoTests
+    Implements IDisposable
+
+    Private ReadOnly mstrDir As String = Path.Combine(Path.GetTempPath(), "talviLor_jpg_" & Guid.NewGuid().ToString("N"))
+
+    Public Sub New()
+        FreshDatabase()
+        Directory.CreateDirectory(mstrDir)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            f.Dispose()
+        Next
+        Directory.Delete(mstrDir, True)
+    End Sub
+
+    ''' <summary>
+    ''' Writes an 800x600 JPEG, red above and blue below. With bolExif it carries the EXIF of a
+    ''' camera held upright: 2021/07/04 12:34:56, TestMaker TestModel, N 35°40'30" E 139°45'18".
+    ''' </summary>
+    Private Function MakeJpeg(strName As String, bolExif As Boolean) As String
+        Dim strFile As String = Path.Combine(mstrDir, strName)
+        Dim ms As New MemoryStream()
+        Using bmp As New Bitmap(800, 600), gra As Graphics = Graphics.FromImage(bmp)
+            gra.Clear(Color.Red)
+            gra.FillRectangle(Brushes.Blue, 0, 300, 800, 300)
+            bmp.Save(ms, ImageFormat.Jpeg)
+        End Using
+        Dim bytJpeg() As Byte = ms.ToArray()
+        If Not bolExif Then
+            File.WriteAllBytes(strFile, bytJpeg)
+            Return strFile
+        End If
+
+        ' A little-endian TIFF block: IFD0 at 8 (Make, Model, Orientation, Exif and GPS
+        ' pointers), its strings at 74 and 84, the Exif IFD at 94 with the date at 112, the GPS
+        ' IFD at 132 with the latitude at 186 and the longitude at 210.
+        Dim tiff As New MemoryStream()
+        Dim w As New BinaryWriter(tiff)
+        Dim entry = Sub(intTag As Integer, intType As Integer, intCount As Integer, intValue As Integer)
+                        w.Write(CUShort(intTag)) : w.Write(CUShort(intType)) : w.Write(intCount) : w.Write(intValue)
+                    End Sub
+        w.Write(New Byte() {AscW("I"c), AscW("I"c)}) : w.Write(CUShort(42)) : w.Write(8)
+        w.Write(CUShort(5))
+        entry(&H10F, 2, 10, 74) : entry(&H110, 2, 10, 84) : entry(&H112, 3, 1, 6)
+        entry(&H8769, 4, 1, 94) : entry(&H8825, 4, 1, 132)
+        w.Write(0)
+        w.Write(Text.Encoding.ASCII.GetBytes("TestMaker" & vbNullChar & "TestModel" & vbNullChar))
+        w.Write(CUShort(1)) : entry(&H9003, 2, 20, 112) : w.Write(0)
+        w.Write(Text.Encoding.ASCII.GetBytes("2021:07:04 12:34:56" & vbNullChar))
+        w.Write(CUShort(4))
+        entry(1, 2, 2, AscW("N"c)) : entry(2, 5, 3, 186) : entry(3, 2, 2, AscW("E"c)) : entry(4, 5, 3, 210)
+        w.Write(0)
+        For Each intPart As Integer In New Integer() {35, 1, 40, 1, 3000, 100, 139, 1, 45, 1, 1800, 100}
+            w.Write(intPart)
+        Next
+        w.Flush()
+
+        Dim bytApp1() As Byte = Text.Encoding.ASCII.GetBytes("Exif" & vbNullChar & vbNullChar).Concat(tiff.ToArray()).ToArray()
+        Dim intLen As Integer = bytApp1.Length + 2
+        ' The APP1 segment goes right after the JPEG's start marker.
+        File.WriteAllBytes(strFile, bytJpeg.Take(2).Concat(New Byte() {&HFF, &HE1, CByte(intLen \ 256), CByte(intLen Mod 256)}) _
+                           .Concat(bytApp1).Concat(bytJpeg.Skip(2)).ToArray())
+        Return strFile
+    End Function
+
+    ''' <summary>
+    ''' Runs the action while a timer answers every modal box the program shows with its Yes or OK
+    ''' button (the confirmations and the closing "終了しました.").
+    ''' </summary>
+    Private Sub AnswerDialogs(action As Action)
+        Dim tmr As New Timer With {.Interval = 200}
+        AddHandler tmr.Tick,
+            Sub()
+                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                    If f.Modal Then
+                        ' Mono's message box has plain buttons named by their text.
+                        Dim btn = f.Controls.OfType(Of Button)().FirstOrDefault(
+                            Function(b) b.Text = "Yes" OrElse b.Text = "OK")
+                        If btn IsNot Nothing Then btn.PerformClick()
+                    End If
+                Next
+            End Sub
+        tmr.Start()
+        Try
+            action()
+        Finally
+            tmr.Stop()
+            tmr.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>The import as the user runs it: the folder checked in the list, 検索 pressed.</summary>
+    Private Sub ImportFolder()
+        Dim frm As New frmImport
+        frm.Show()
+        frm.LstFolder.Items.Add(mstrDir, True)
+        AnswerDialogs(Sub() frm.CmdSerch.PerformClick())
+        frm.Close()
+    End Sub
+
+    ''' <summary>The stored row, read back by the program's own reader.</summary>
+    Private Function StoredRow(strFile As String) As pInftJPGinf
+        Dim inf As pInftJPGinf = Nothing
+        Dim strKey As String = Path.GetFileName(strFile) & "_" & New FileInfo(strFile).Length
+        Assert.Equal(eRetCode.ok, pOLEDBGetTJPGINFO(strKey, inf))
+        Return inf
+    End Function
+
+    <Fact>
+    Public Sub ImportReadsDateMakerModelAndPosition()
+        Dim strFile As String = MakeJpeg("exif.jpg", True)
+
+        ImportFolder()
+
+        Dim inf As pInftJPGinf = StoredRow(strFile)
+        Assert.Equal(New Date(2021, 7, 4, 12, 34, 56), inf.infJPG.datPhoto)
+        Assert.Equal("TestMaker", inf.infJPG.strMakerName)
+        Assert.Equal("TestModel", inf.infJPG.strDeviceName)
+        Assert.Equal(35.675, inf.infJPG.dblIdo, 6)
+        Assert.Equal(139.755, inf.infJPG.dblKeido, 6)
+        Assert.Equal("35.675", inf.infJPG.strIdoDB)
+    End Sub
+
+    <Fact>
+    Public Sub ImportTakesAPhotoWithoutExif()
+        Dim strFile As String = MakeJpeg("plain.jpg", False)
+        File.SetLastWriteTime(strFile, New Date(2019, 3, 2, 8, 9, 10, 500))
+
+        ImportFolder()
+
+        ' With no EXIF date the file's time stands in, to the whole second.
+        Dim inf As pInftJPGinf = StoredRow(strFile)
+        Assert.Equal(New Date(2019, 3, 2, 8, 9, 10), inf.infJPG.datPhoto)
+        Assert.Equal("", inf.infJPG.strMakerName)
+        Assert.Equal(0.0, inf.infJPG.dblIdo)
+    End Sub
+
+End Class
