@@ -155,11 +155,8 @@ Module basFile
   Private Const SHOP_FILEPATH As Int32 = &H2        ' pszObjectName はパス名
   Private Const SHOP_VOLUMEGUID As Int32 = &H4      ' pszObjectName はボリューム GUID
 
-  ''' <summary>
-  ''' The ANSI entry points are used, so names and values pass through the system code page.
-  ''' </summary>
-  Declare Function WritePrivateProfileString Lib "KERNEL32.DLL" Alias "WritePrivateProfileStringA" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
-  Declare Function GetPrivateProfileString Lib "KERNEL32.DLL" Alias "GetPrivateProfileStringA" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As IntPtr
+  ' GetPrivateProfileString and WritePrivateProfileString come from stubs/kernel32, as kernel32 is
+  ' not there off Windows.
 
   ''' <summary>
   ''' Field order and types follow the Win32 NETRESOURCE layout that WNetAddConnection2 reads, so
