@@ -500,7 +500,7 @@ Partial Module basprineRia
         Dim strSQL As String = ""
         Dim bolInsert As Boolean = True
         Dim bolNeedClose As Boolean = False
-        Dim strPrif As String = ""
+        Dim strPrif As String = rPrif
         Dim intI As Integer = 0
         Dim bolStraddressName As Boolean = False
         Dim bolStrPrif As Boolean = False

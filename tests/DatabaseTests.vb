@@ -7,7 +7,7 @@ Public Class DatabaseTests
     ''' Runs the action; a modal window it opens (a message box) is recorded and closed by a timer
     ''' on this thread, so the test does not hang. Returns the texts of those windows.
     ''' </summary>
-    Private Shared Function ModalTexts(action As Action) As String
+    Friend Shared Function ModalTexts(action As Action) As String
         Dim lst As New List(Of String)
         Using tmr As New System.Windows.Forms.Timer
             tmr.Interval = 200

@@ -2,8 +2,6 @@
 ''' Starts the geocoding stand-in (stubs/geocoder) on a free loopback port and points the
 ''' program's service roots (My.Settings) at it; Dispose stops it (closing its standard input)
 ''' and puts the roots back.
-''' While it runs, a timer closes every modal message box the program shows and counts them in
-''' MessageBoxes, so a failing lookup fails its test instead of blocking it.
 ''' </summary>
 Friend NotInheritable Class GeoStandIn
     Implements IDisposable
@@ -11,8 +9,6 @@ Friend NotInheritable Class GeoStandIn
     Private ReadOnly mProc As Process
     Private ReadOnly mYahoo As String = Global.talviLor.My.Settings.YahooApiRoot
     Private ReadOnly mGoogle As String = Global.talviLor.My.Settings.GoogleApiRoot
-    Private ReadOnly mCloser As New Timer With {.Interval = 200}
-    Public MessageBoxes As Integer = 0
 
     Public Sub New()
         Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
@@ -31,16 +27,9 @@ Friend NotInheritable Class GeoStandIn
         Assert.Equal("ready", mProc.StandardOutput.ReadLine())
         Global.talviLor.My.Settings("YahooApiRoot") = "http://127.0.0.1:" & intPort
         Global.talviLor.My.Settings("GoogleApiRoot") = "http://127.0.0.1:" & intPort
-        AddHandler mCloser.Tick, Sub()
-                                     For Each f As Form In Application.OpenForms
-                                         If f.Modal Then MessageBoxes += 1 : f.Close() : Exit For
-                                     Next
-                                 End Sub
-        mCloser.Start()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        mCloser.Stop()
         Global.talviLor.My.Settings("YahooApiRoot") = mYahoo
         Global.talviLor.My.Settings("GoogleApiRoot") = mGoogle
         mProc.StandardInput.Close()

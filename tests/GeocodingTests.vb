@@ -1,17 +1,68 @@
 Imports talviLor
+Imports talviLor.My
 
-''' <summary>The geocoding lookups against the stand-in of stubs/geocoder.</summary>
+''' <summary>
+''' The geocoding lookups against the stand-in of stubs/geocoder (GeoStandIn): the import's
+''' address lookup, the toolbar's place-name search and 住所のメンテ's lookup.
+''' </summary>
 Public Class GeocodingTests
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            f.Dispose()
+        Next
+    End Sub
 
     <Fact>
-    Public Sub ReverseLookupGivesTheNearestAddressAndItsPrefecture()
-        ' The lookup the import runs for every photo position (here without the database).
-        Dim strName As String = "", strPrif As String = "", strBookMark As String = ""
-        Using New GeoStandIn
-            Assert.Equal(eRetCode.ok, pYahooIdoKeido2AddressName(35.01, 135.77, strName, strPrif, strBookMark, False))
+    Public Sub ImportedPhotoIsFiledUnderItsPrefecture()
+        ' The made photo was taken at N 35°40'30" E 139°45'18", in Tokyo; the import asks the
+        ' stand-in for its address.
+        Using jpg As New JpgInfoTests
+            jpg.MakeJpeg("tokyo.jpg", True)
+            jpg.ImportFolder()
         End Using
-        Assert.Equal("京都府京都市上京区下立売通新町西入薮ノ内町", strName)
-        Assert.Equal("京都府", strPrif)
+        Dim frm As frmClass = MyProject.Forms.frmClass
+        frm.Show()
+        frm.lblClassName.Text = "年月一覧"
+        frm.CmdClassChange.PerformClick()
+        Assert.Equal("都道府県一覧", frm.lblClassName.Text)
+        Assert.Equal({"東京都" & vbTab}, frm.objTree.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+    End Sub
+
+    ''' <summary>The place-name search of the main window's toolbar; returns its message boxes.</summary>
+    Private Function ToolbarSearch(strName As String) As String
+        Dim frm As frmPhotoMDI = MyProject.Forms.frmPhotoMDI
+        ' On an empty database the window's load offers a shortcut and the import: both are closed.
+        DatabaseTests.ModalTexts(Sub() frm.Show())
+        frm.TxtAddressName.Text = strName
+        Using New GeoStandIn
+            Return DatabaseTests.ModalTexts(Sub() frm.CmdToolConvert.PerformClick())
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub ToolbarSearchMovesTheMapAndStoresThePlace()
+        FreshDatabase()
+        Assert.Equal("", ToolbarSearch("京都府庁"))
+        Assert.Equal("35.0214", MyProject.Forms.frmMap.txtIdo.Text)
+        Assert.Equal("135.7556", MyProject.Forms.frmMap.TxtKeido.Text)
+        ' M_GEOINFO now holds the place under the name the service gave.
+        Dim dblIdo As Double = 0, dblKeido As Double = 0
+        Assert.Equal(eRetCode.ok, pOLEDBGetAddressName2IdoKeido("京都府庁", dblIdo, dblKeido))
+        Assert.Equal(35.0214, dblIdo)
+        Assert.Equal(135.7556, dblKeido)
+    End Sub
+
+    <Fact>
+    Public Sub ToolbarSearchForAnUnknownNameClearsTheCoordinates()
+        FreshDatabase()
+        MyProject.Forms.frmMap.txtIdo.Text = "35.0214"
+        ' Both lookups find nothing: one box, the program's "not found" (Mono's message box shows
+        ' its text outside its controls); an exception would add its own box before it.
+        Assert.Equal("確認 OK", ToolbarSearch("どこにもない村"))
+        Assert.Equal("", MyProject.Forms.frmMap.txtIdo.Text)
+        Assert.Equal("", MyProject.Forms.frmPhotoMDI.txtIdo.Text)
     End Sub
 
     <Fact>
@@ -19,7 +70,8 @@ Public Class GeocodingTests
         ' 住所のメンテ (frmEditAddress) asks for one position without the database.
         Dim strName As String = "", strPrif As String = "", strBookMark As String = ""
         Using New GeoStandIn
-            Assert.Equal(eRetCode.ok, basGoogleMapAPI.pGoogleIdoKeido2AddressName(43.1, 141.3, strName, strPrif, strBookMark, False))
+            Assert.Equal("", DatabaseTests.ModalTexts(
+                Sub() basGoogleMapAPI.pGoogleIdoKeido2AddressName(43.1, 141.3, strName, strPrif, strBookMark, False)))
         End Using
         Assert.Equal("北海道札幌市中央区北3条西6丁目", strName)
         Assert.Equal("北海道", strPrif)

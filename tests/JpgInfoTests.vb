@@ -27,7 +27,7 @@ Public Class JpgInfoTests
     ''' Writes an 800x600 JPEG, red above and blue below. With bolExif it carries the EXIF of a
     ''' camera held upright: 2021/07/04 12:34:56, TestMaker TestModel, N 35°40'30" E 139°45'18".
     ''' </summary>
-    Private Function MakeJpeg(strName As String, bolExif As Boolean) As String
+    Friend Function MakeJpeg(strName As String, bolExif As Boolean) As String
         Dim strFile As String = Path.Combine(mstrDir, strName)
         Dim ms As New MemoryStream()
         Using bmp As New Bitmap(800, 600), gra As Graphics = Graphics.FromImage(bmp)
@@ -99,12 +99,17 @@ Public Class JpgInfoTests
         End Try
     End Sub
 
-    ''' <summary>The import as the user runs it: the folder checked in the list, 検索 pressed.</summary>
-    Private Sub ImportFolder()
+    ''' <summary>
+    ''' The import as the user runs it: the folder checked in the list, 検索 pressed; its address
+    ''' lookups go to the geocoding stand-in.
+    ''' </summary>
+    Friend Sub ImportFolder()
         Dim frm As New frmImport
         frm.Show()
         frm.LstFolder.Items.Add(mstrDir, True)
-        AnswerDialogs(Sub() frm.CmdSerch.PerformClick())
+        Using New GeoStandIn
+            AnswerDialogs(Sub() frm.CmdSerch.PerformClick())
+        End Using
         frm.Close()
     End Sub
 
