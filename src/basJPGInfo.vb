@@ -72,8 +72,10 @@ Module basJPGInfo
             Dim dirGps As GpsDirectory = lstDir.OfType(Of GpsDirectory)().FirstOrDefault()
             Dim geo As GeoLocation
             If dirGps IsNot Nothing AndAlso dirGps.TryGetGeoLocation(geo) Then
-                rInf.dblIdo = geo.Latitude
-                rInf.dblKeido = geo.Longitude
+                ' Rounded to six places by pSeido, as looked-up positions are, so that the number
+                ' survives the SQL text that M_GEOINFO is written and joined with.
+                rInf.dblIdo = pSeido(geo.Latitude)
+                rInf.dblKeido = pSeido(geo.Longitude)
                 rInf.strIdo = GeoLocation.DecimalToDegreesMinutesSecondsString(geo.Latitude)
                 rInf.strKeido = GeoLocation.DecimalToDegreesMinutesSecondsString(geo.Longitude)
                 ' The database text is the plain decimal, as pOLEDBUpdateTJPGINFOIdoKeido writes it.

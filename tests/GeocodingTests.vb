@@ -15,11 +15,12 @@ Public Class GeocodingTests
     End Sub
 
     <Fact>
-    Public Sub ImportedPhotoIsFiledUnderItsPrefecture()
-        ' The made photo was taken at N 35°40'30" E 139°45'18", in Tokyo; the import asks the
-        ' stand-in for its address.
+    Public Sub ImportedPhotosAreFiledUnderTheirPrefectures()
+        ' One photo taken in Tokyo (N 35°40'30" E 139°45'18"), one in Osaka (N 34°41'10.67"
+        ' E 135°31'12"); the import asks the stand-in for their addresses.
         Using jpg As New JpgInfoTests
             jpg.MakeJpeg("tokyo.jpg", True)
+            jpg.MakeJpeg("osaka.jpg", True, {34, 1, 41, 1, 1067, 100, 135, 1, 31, 1, 1200, 100})
             jpg.ImportFolder()
         End Using
         Dim frm As frmClass = MyProject.Forms.frmClass
@@ -27,7 +28,7 @@ Public Class GeocodingTests
         frm.lblClassName.Text = "年月一覧"
         frm.CmdClassChange.PerformClick()
         Assert.Equal("都道府県一覧", frm.lblClassName.Text)
-        Assert.Equal({"東京都" & vbTab}, frm.objTree.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+        Assert.Equal({"東京都" & vbTab, "大阪府" & vbTab}, frm.objTree.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
     End Sub
 
     ''' <summary>The place-name search of the main window's toolbar; returns its message boxes.</summary>

@@ -25,9 +25,10 @@ Public Class JpgInfoTests
 
     ''' <summary>
     ''' Writes an 800x600 JPEG, red above and blue below. With bolExif it carries the EXIF of a
-    ''' camera held upright: 2021/07/04 12:34:56, TestMaker TestModel, N 35°40'30" E 139°45'18".
+    ''' camera held upright: 2021/07/04 12:34:56, TestMaker TestModel, N 35°40'30" E 139°45'18"
+    ''' (or intGps: the six numerator/denominator pairs of latitude and longitude).
     ''' </summary>
-    Friend Function MakeJpeg(strName As String, bolExif As Boolean) As String
+    Friend Function MakeJpeg(strName As String, bolExif As Boolean, Optional intGps() As Integer = Nothing) As String
         Dim strFile As String = Path.Combine(mstrDir, strName)
         Dim ms As New MemoryStream()
         Using bmp As New Bitmap(800, 600), gra As Graphics = Graphics.FromImage(bmp)
@@ -60,7 +61,7 @@ Public Class JpgInfoTests
         w.Write(CUShort(4))
         entry(1, 2, 2, AscW("N"c)) : entry(2, 5, 3, 186) : entry(3, 2, 2, AscW("E"c)) : entry(4, 5, 3, 210)
         w.Write(0)
-        For Each intPart As Integer In New Integer() {35, 1, 40, 1, 3000, 100, 139, 1, 45, 1, 1800, 100}
+        For Each intPart As Integer In If(intGps, New Integer() {35, 1, 40, 1, 3000, 100, 139, 1, 45, 1, 1800, 100})
             w.Write(intPart)
         Next
         w.Flush()
