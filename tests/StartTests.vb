@@ -1,0 +1,34 @@
+Imports System.Collections.Generic
+
+Public Class StartTests
+    ''' <summary>
+    ''' The program's own start (My.Application, main form frmPhotoMDI with its child windows) on a
+    ''' fresh database with no photo opens the import dialog; closing the main window ends the run.
+    ''' </summary>
+    <Fact>
+    Public Sub StartOnAnEmptyDatabaseOpensTheImportDialog()
+        FreshDatabase()
+        Dim modals As New List(Of String)
+        Dim children As New List(Of String)
+        Dim ticks As Integer = 0
+        Using tmr As New Timer With {.Interval = 300}
+            AddHandler tmr.Tick, Sub()
+                                     For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                         If f.Modal Then modals.Add(f.Name) : f.Close() : Exit Sub
+                                     Next
+                                     ticks += 1
+                                     If modals.Contains("frmImport") OrElse ticks > 100 Then
+                                         children.AddRange(talviLor.My.MyProject.Forms.frmPhotoMDI.MdiChildren.Select(Function(c) c.Name))
+                                         tmr.Stop()
+                                         talviLor.My.MyProject.Forms.frmPhotoMDI.Close()
+                                     End If
+                                 End Sub
+            tmr.Start()
+            talviLor.My.MyApplication.Main(New String() {})
+        End Using
+        Assert.Contains("frmImport", modals)
+        Assert.Contains("frmClass", children)
+        Assert.Contains("frmPhotoView", children)
+        Assert.Contains("frmMap", children)
+    End Sub
+End Class
