@@ -2126,8 +2126,9 @@ Module basFile
 
     Try
       ' AllDialogs shows the shell's confirmation and progress. A cancel by the user throws and is
-      ' returned as failed.
-      My.Computer.FileSystem.DeleteFile(strfile, UIOption.AllDialogs, RecycleOption.SendToRecycleBin)
+      ' returned as failed. FileIO.FileSystem: on Mono My.Computer.FileSystem.DeleteFile with
+      ' these options deletes a directory of that name instead.
+      FileIO.FileSystem.DeleteFile(strfile, UIOption.AllDialogs, RecycleOption.SendToRecycleBin)
       pFileDeleteDustBox = eRetCode.ok
     Catch ex As Exception
       pFileDeleteDustBox = eRetCode.failed

@@ -1,0 +1,187 @@
+Imports System.Collections.Generic
+Imports System.IO
+
+''' <summary>
+''' The editing jobs, each through the program's own forms as the menus join them: the dust box,
+''' the bulk photo editor, the shooting date, titles, address maintenance and bookmarks.
+''' </summary>
+Public Class EditJobsTests
+
+    Private Shared ReadOnly Property Forms As Global.talviLor.My.MyProject.MyForms
+        Get
+            Return Global.talviLor.My.MyProject.Forms
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Runs the action. A timer on this thread hands each modal window it opens to onDialog (a
+    ''' dialog of the program, which must close it) or answers a message box with the button of
+    ''' the given result. Returns the message boxes' texts.
+    ''' </summary>
+    Private Shared Function Modal(action As Action, answer As DialogResult, Optional onDialog As Action(Of Form) = Nothing) As String
+        Dim lst As New List(Of String)
+        Dim seen As New HashSet(Of Form)
+        Using tmr As New Timer With {.Interval = 150}
+            AddHandler tmr.Tick,
+                Sub()
+                    Dim f As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal AndAlso Not seen.Contains(x))
+                    If f Is Nothing Then Exit Sub
+                    seen.Add(f)
+                    If onDialog IsNot Nothing AndAlso f.Name.StartsWith("frm") Then
+                        onDialog(f)
+                        Exit Sub
+                    End If
+                    ' Mono's message box draws its text itself and keeps it in a field.
+                    Dim fld = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                    lst.Add(If(fld Is Nothing, f.Text, CStr(fld.GetValue(f))))
+                    Dim btn As Button = f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text = answer.ToString())
+                    If btn Is Nothing Then f.Close() Else btn.PerformClick()
+                End Sub
+            tmr.Start()
+            action()
+            tmr.Stop()
+        End Using
+        Return String.Join(" / ", lst)
+    End Function
+
+    ''' <summary>Runs SQL on the program's database through its connection; SELECT gives its rows.</summary>
+    Private Shared Function Query(strSQL As String, ParamArray values() As Object) As List(Of Dictionary(Of String, Object))
+        Dim rows As New List(Of Dictionary(Of String, Object))
+        Assert.Equal(eRetCode.ok, pConnectPhotoInfoMDB(pOLEDB))
+        Try
+            Dim cmd = pOLEDB.CreateCommand()
+            cmd.CommandText = strSQL
+            For Each v As Object In values
+                cmd.Parameters.AddWithValue("?", v)
+            Next
+            If strSQL.StartsWith("SELECT") Then
+                Dim r = cmd.ExecuteReader()
+                While r.Read()
+                    rows.Add(Enumerable.Range(0, r.FieldCount).ToDictionary(Function(i) r.GetName(i), Function(i) r(i)))
+                End While
+                r.Close()
+            Else
+                cmd.ExecuteNonQuery()
+            End If
+        Finally
+            pOLEDBDisConnectDB(pOLEDB)
+        End Try
+        Return rows
+    End Function
+
+    ''' <summary>
+    ''' Makes small JPEG photos IMG_0001.jpg, ... in a new folder, one for each date (their file
+    ''' time, as photos without EXIF are dated), and imports the folder through the import
+    ''' dialog's search. Returns the folder.
+    ''' </summary>
+    Private Shared Function ImportPhotos(ParamArray dates() As Date) As String
+        Dim strDir As String = Path.Combine(Path.GetTempPath(), "talviLor-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(strDir)
+        For i As Integer = 0 To dates.Length - 1
+            Dim strFile As String = Path.Combine(strDir, "IMG_" & (i + 1).ToString("0000") & ".jpg")
+            Using bmp As New Bitmap(64, 48)
+                Using g As Graphics = Graphics.FromImage(bmp)
+                    g.Clear(Color.FromArgb(60 * i Mod 256, 120, 200))
+                End Using
+                bmp.Save(strFile, Imaging.ImageFormat.Jpeg)
+            End Using
+            File.SetLastWriteTime(strFile, dates(i))
+        Next
+        Forms.frmImport.Show()
+        Forms.frmImport.LstFolder.Items.Add(strDir, True)
+        Assert.Equal("指定フォルダの写真ファイルを検索します. / 終了しました.", Modal(Sub() Forms.frmImport.CmdSerch.PerformClick(), DialogResult.Yes))
+        Forms.frmImport.Close()
+        Return strDir
+    End Function
+
+    ''' <summary>The file key the program gives a photo: its name, "_" and its size.</summary>
+    Private Shared Function Key(strDir As String, intNo As Integer) As String
+        Dim fi As New FileInfo(Path.Combine(strDir, "IMG_" & intNo.ToString("0000") & ".jpg"))
+        Return fi.Name & "_" & fi.Length
+    End Function
+
+    ''' <summary>
+    ''' Opens the photo view and the list window and lists the first month of the 年月 tree, as a
+    ''' click on the tree does; the first photo is selected and shown.
+    ''' </summary>
+    Private Shared Sub ListFirstMonth()
+        Forms.frmPhotoView.Show()
+        Forms.frmClass.Show()
+        Forms.frmClass.lblClassName.Text = "年月一覧"
+        Forms.frmClass.ChkCharacter.Checked = True
+        Forms.frmClass.CmbDateWhere.Text = "全て"
+        Forms.frmClass.pLoadList(True)
+        Forms.frmClass.objTree.SelectedNode = Forms.frmClass.objTree.Nodes(0).Nodes(0)
+    End Sub
+
+    ''' <summary>Selects one photo of the list, as a click on it does.</summary>
+    Private Shared Sub SelectPhoto(intIndex As Integer)
+        Forms.frmClass.LstFile.ClearSelected()
+        Forms.frmClass.LstFile.SelectedIndex = intIndex
+    End Sub
+
+    ''' <summary>Double-clicks a cell of a grid.</summary>
+    Private Shared Sub DoubleClickCell(grid As DataGridView, intCol As Integer, intRow As Integer)
+        GetType(DataGridView).GetMethod("OnCellDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(grid, {New DataGridViewCellEventArgs(intCol, intRow)})
+    End Sub
+
+    Private Shared Function Flags(strKey As String) As String
+        Dim r = Query("SELECT ごみ箱フラグ, ファイル削除フラグ FROM T_JPGINFO WHERE ファイルキー = ?", strKey)(0)
+        Return r("ごみ箱フラグ").ToString & r("ファイル削除フラグ").ToString
+    End Function
+
+    ''' <summary>
+    ''' The bin: the list window's bin button and the photo view's take photos out of the list;
+    ''' ごみ箱の整理 lists them, brings one back and deletes the other's file.
+    ''' </summary>
+    <Fact>
+    Public Sub DustBoxBinsPhotosAndBringsThemBackOrDeletesThem()
+        FreshDatabase()
+        Dim strDir As String = ImportPhotos(#2021/04/01 10:00#, #2021/04/02 10:00#, #2021/04/03 10:00#)
+        Try
+            Dim strKey2 As String = Key(strDir, 2)
+            ListFirstMonth()
+            Assert.Equal(3, Forms.frmClass.LstFile.Items.Count)
+            Assert.Equal(Key(strDir, 1), Forms.frmPhotoView.lblKey.Text)
+            Forms.frmClass.cmdDustBox.PerformClick()
+            Assert.Equal(pMSG_DUSTBOX_OUT, Forms.frmPhotoView.CmdDustBox.Text)
+            SelectPhoto(1)
+            Assert.Equal(pMSG_DUSTBOX_IN, Forms.frmPhotoView.CmdDustBox.Text)
+            Forms.frmPhotoView.CmdDustBox.PerformClick()
+            Assert.Equal("10", Flags(Key(strDir, 1)))
+            Assert.Equal("10", Flags(strKey2))
+            Forms.frmClass.CmdRefreshFileList.PerformClick()
+            Assert.Equal(1, Forms.frmClass.LstFile.Items.Count)
+
+            Forms.frmPhotoMDI.objMenuToolsEditPhotoDustBox.PerformClick()
+            Dim frm As frmEditDustBox = Forms.frmEditDustBox
+            Assert.True(frm.Visible)
+            Assert.Equal("ごみ箱の整理", frm.Text)
+            Assert.Equal("", Modal(Sub() frm.CmdDustBoxFind.PerformClick(), DialogResult.OK))
+            Assert.Equal(2, frm.objGrid.RowCount)
+            Assert.Equal(Key(strDir, 1), frm.objGrid(3, 0).Value)
+            ' Double-clicking the first row's ごみ箱 mark takes it off; 戻す brings that photo back.
+            DoubleClickCell(frm.objGrid, 2, 0)
+            Assert.Equal("変更", frm.objGrid(1, 0).Value)
+            frm.CmdSave.PerformClick()
+            Assert.Equal("00", Flags(Key(strDir, 1)))
+            ' The full delete removes the file of the photo still marked, keeps its row flagged, and
+            ' the reload finds the bin empty.
+            Assert.Equal("ごみ箱フラグのファイルを完全削除します." & vbCrLf & "写真が消えますが宜しいですか。 / 本当に削除します.宜しいですか. / ごみ箱は空でした.",
+                         Modal(Sub() frm.CmdDelete.PerformClick(), DialogResult.Yes))
+            Assert.False(File.Exists(Path.Combine(strDir, "IMG_0002.jpg")))
+            Assert.Equal("01", Flags(strKey2))
+            frm.CmdClose.PerformClick()
+            Assert.False(pbolLoadFormEditDustBox)
+
+            Forms.frmClass.CmdRefreshFileList.PerformClick()
+            Assert.Equal(2, Forms.frmClass.LstFile.Items.Count)
+        Finally
+            Forms.frmClass.Close()
+            Forms.frmPhotoView.Close()
+            Directory.Delete(strDir, True)
+        End Try
+    End Sub
+
+End Class
