@@ -866,6 +866,8 @@ Public Class frmEditPhotoInfo
             ' place, so the next save tries that row again.
             If pIn2String(objGrid(eCOL.COL_変更, i).Value, False, "") = mMSG_変更 Then
                 Dim strキー As String = pIn2String(objGrid(eCOL.COL_ファイルキー, i).Value, False, "")
+                ' The row is read first: the write always sets 色変換, which the grid does not hold.
+                pRetVal = pOLEDBGetTJPGINFO(strキー, infTJPGINFO)
                 infTJPGINFO.bolUpDate撮影日Only = False
                 infTJPGINFO.bolUpDateIdoKeido = False
                 ' Only the attribute fields are updated. The date, position, detail and brightness

@@ -106,6 +106,7 @@ Public Class EditJobsTests
     ''' </summary>
     Private Shared Sub ListFirstMonth()
         Forms.frmPhotoView.Show()
+        Forms.frmMap.Show()
         Forms.frmClass.Show()
         Forms.frmClass.lblClassName.Text = "年月一覧"
         Forms.frmClass.ChkCharacter.Checked = True
@@ -177,6 +178,48 @@ Public Class EditJobsTests
 
             Forms.frmClass.CmdRefreshFileList.PerformClick()
             Assert.Equal(2, Forms.frmClass.LstFile.Items.Count)
+        Finally
+            Forms.frmClass.Close()
+            Forms.frmPhotoView.Close()
+            Directory.Delete(strDir, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The bulk editor takes in the listed photos; typed cells and a double-click on いいね mark their
+    ''' rows 変更, and 保存 writes those rows only.
+    ''' </summary>
+    <Fact>
+    Public Sub BulkEditorWritesTheChangedRows()
+        FreshDatabase()
+        Dim strDir As String = ImportPhotos(#2021/05/01 10:00#, #2021/05/02 10:00#, #2021/05/03 10:00#)
+        Try
+            ListFirstMonth()
+            ' The first photo, as a click on it shows it, turned sepia in the photo view.
+            SelectPhoto(0)
+            Forms.frmPhotoView.CmbColor.SelectedIndex = 2
+            Assert.Equal("セピア", Query("SELECT 色変換 FROM T_JPGINFO WHERE ファイルキー = ?", Key(strDir, 1))(0)("色変換"))
+            Forms.frmPhotoMDI.objMenuToolsEditPhotoInfo.PerformClick()
+            Dim frm As frmEditPhotoInfo = Forms.frmEditPhotoInfo
+            Assert.True(pbolLoadFormPhotoInfo)
+            frm.CmdSerch.PerformClick()
+            Assert.Equal(3, frm.objGrid.RowCount)
+            Assert.Equal(Key(strDir, 3), frm.objGrid(3, 2).Value)
+            frm.objGrid(8, 0).Value = "旅行"
+            frm.objGrid(8, 1).Value = "旅行"
+            DoubleClickCell(frm.objGrid, 6, 2)
+            Assert.Equal({"変更", "変更", "変更"}, frm.objGrid.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(1).Value))
+            frm.CmdSave.PerformClick()
+
+            Assert.Equal({"", "", ""}, frm.objGrid.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(1).Value))
+            Dim rows = Query("SELECT アルバム名, いいねフラグ, 色変換 FROM T_JPGINFO ORDER BY ファイル名")
+            Assert.Equal({"旅行", "旅行", ""}, rows.Select(Function(r) pIn2String(r("アルバム名"))))
+            Assert.Equal({"0", "0", "1"}, rows.Select(Function(r) r("いいねフラグ").ToString))
+            Assert.Equal("セピア", rows(0)("色変換"))
+            ' The album list the cells' panel offers now holds the new name.
+            Assert.Contains("旅行", frm.LstAlbum.Items.Cast(Of Object).Select(Function(o) o.ToString))
+            frm.CmdClose.PerformClick()
+            Assert.False(pbolLoadFormPhotoInfo)
         Finally
             Forms.frmClass.Close()
             Forms.frmPhotoView.Close()
