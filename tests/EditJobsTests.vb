@@ -28,7 +28,8 @@ Public Class EditJobsTests
                     If f Is Nothing Then Exit Sub
                     seen.Add(f)
                     If onDialog IsNot Nothing AndAlso f.Name.StartsWith("frm") Then
-                        onDialog(f)
+                        ' Run from the dialog's own loop, so this timer ticks again for its boxes.
+                        f.BeginInvoke(Sub() onDialog(f))
                         Exit Sub
                     End If
                     ' Mono's message box draws its text itself and keeps it in a field.
@@ -115,6 +116,12 @@ Public Class EditJobsTests
         Forms.frmClass.objTree.SelectedNode = Forms.frmClass.objTree.Nodes(0).Nodes(0)
     End Sub
 
+    Private Shared Sub CloseList()
+        Forms.frmClass.Close()
+        Forms.frmMap.Close()
+        Forms.frmPhotoView.Close()
+    End Sub
+
     ''' <summary>Selects one photo of the list, as a click on it does.</summary>
     Private Shared Sub SelectPhoto(intIndex As Integer)
         Forms.frmClass.LstFile.ClearSelected()
@@ -125,6 +132,11 @@ Public Class EditJobsTests
     Private Shared Sub DoubleClickCell(grid As DataGridView, intCol As Integer, intRow As Integer)
         GetType(DataGridView).GetMethod("OnCellDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
             Invoke(grid, {New DataGridViewCellEventArgs(intCol, intRow)})
+    End Sub
+
+    ''' <summary>Double-clicks a control.</summary>
+    Private Shared Sub DoubleClick(c As Control)
+        GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
     End Sub
 
     Private Shared Function Flags(strKey As String) As String
@@ -179,8 +191,7 @@ Public Class EditJobsTests
             Forms.frmClass.CmdRefreshFileList.PerformClick()
             Assert.Equal(2, Forms.frmClass.LstFile.Items.Count)
         Finally
-            Forms.frmClass.Close()
-            Forms.frmPhotoView.Close()
+            CloseList()
             Directory.Delete(strDir, True)
         End Try
     End Sub
@@ -221,8 +232,42 @@ Public Class EditJobsTests
             frm.CmdClose.PerformClick()
             Assert.False(pbolLoadFormPhotoInfo)
         Finally
-            Forms.frmClass.Close()
-            Forms.frmPhotoView.Close()
+            CloseList()
+            Directory.Delete(strDir, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A double-click on the photo view's shooting date opens 写真日付の変更 with the saved date; it
+    ''' refuses a day the month does not have and saves a good date to every selected photo.
+    ''' </summary>
+    <Fact>
+    Public Sub ShootingDateIsSavedToTheSelectedPhotos()
+        FreshDatabase()
+        Dim strDir As String = ImportPhotos(#2021/06/01 10:00#, #2021/06/02 11:30:15#, #2021/06/03 10:00#)
+        Try
+            ListFirstMonth()
+            SelectPhoto(1)
+            Forms.frmClass.LstFile.SetSelected(2, True)
+            Dim lstShown As New List(Of String)
+            Dim strMsg As String = Modal(Sub() DoubleClick(Forms.frmPhotoView.lblDatePhoto), DialogResult.Yes,
+                Sub(f)
+                    Dim frm As frmPhotoDate = CType(f, frmPhotoDate)
+                    lstShown.Add(String.Join(" ", {frm.TxtDateYY, frm.TxtDateMM, frm.TxtDateDD, frm.TxtTimeHH, frm.TxtTimeMM, frm.TxtTimeSS}.Select(Function(t) t.Text)))
+                    frm.TxtDateYY.Text = "2020" : frm.TxtDateMM.Text = "02" : frm.TxtDateDD.Text = "30"
+                    frm.CmdSave.PerformClick()
+                    Assert.True(frm.Visible)
+                    frm.TxtDateDD.Text = "29"
+                    frm.CmdSave.PerformClick()
+                End Sub)
+            Assert.Equal({"2021 06 02 11 30 15"}, lstShown)
+            Assert.Equal("年月日" & vbCrLf & "日付として正しくありません. / 複数の写真に撮影日を保存します.", strMsg)
+            Assert.Equal("2020/02/29 11:30:15", Forms.frmPhotoView.lblDatePhoto.Text)
+            Dim rows = Query("SELECT 撮影日DB FROM T_JPGINFO ORDER BY ファイル名")
+            Assert.Equal({#2021/06/01 10:00#, #2020/02/29 11:30:15#, #2020/02/29 11:30:15#}, rows.Select(Function(r) CDate(r("撮影日DB"))))
+            Assert.True(Forms.frmPhotoMDI.Enabled)
+        Finally
+            CloseList()
             Directory.Delete(strDir, True)
         End Try
     End Sub
