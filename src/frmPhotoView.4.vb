@@ -156,6 +156,8 @@ Partial Public Class frmPhotoView
     ' ************************************************************************************************
     Public Sub FormIni2ComboBox()
         mbolSetComboBox = True
+        ' frmTitle calls this again to reload the value lists, so the fixed lists are cleared first.
+        CmbStar.Items.Clear()
         CmbStar.Items.Add("")
         CmbStar.Items.Add("☆")
         CmbStar.Items.Add("☆☆")
@@ -190,6 +192,7 @@ FormIni2ComboBox_EXIT:
         SetComboBoxIni(CmbMen)
         SetComboBoxIni(CmbKarai)
 
+        CmbZoom.Items.Clear()
         CmbZoom.Items.Add("1.5")
         CmbZoom.Items.Add("2.0")
         CmbZoom.Items.Add("2.5")
@@ -197,6 +200,7 @@ FormIni2ComboBox_EXIT:
         CmbZoom.Items.Add("3.5")
         CmbZoom.Items.Add("4.0")
         CmbZoom.Text = "2.0"
+        CmbColor.Items.Clear()
         CmbColor.Items.Add("")
         CmbColor.Items.Add("白黒")
         CmbColor.Items.Add("セピア")
@@ -210,6 +214,7 @@ FormIni2ComboBox_EXIT:
 
         ' mRotation_0, mRotation_RIGHT90 and mRotation_LEFT90 must be assigned before this call;
         ' ToString on Nothing throws.
+        CmbRotation.Items.Clear()
         CmbRotation.Items.Add(mRotation_0.ToString)
         CmbRotation.Items.Add(mRotation_RIGHT90.ToString)
         CmbRotation.Items.Add(mRotation_LEFT90.ToString)

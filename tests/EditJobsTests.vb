@@ -134,6 +134,11 @@ Public Class EditJobsTests
             Invoke(grid, {New DataGridViewCellEventArgs(intCol, intRow)})
     End Sub
 
+    ''' <summary>Clicks a control that is not a button (a label).</summary>
+    Private Shared Sub Click(c As Control)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+    End Sub
+
     ''' <summary>Double-clicks a control.</summary>
     Private Shared Sub DoubleClick(c As Control)
         GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
@@ -269,6 +274,48 @@ Public Class EditJobsTests
         Finally
             CloseList()
             Directory.Delete(strDir, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The menu タイトル opens frmTitle: a new title is saved and shown on both forms;
+    ''' おすすめ度's value list takes an added value and loses a deleted one, and closing hands the
+    ''' list to the photo view's combo box.
+    ''' </summary>
+    <Fact>
+    Public Sub TitlesAndValueListsAreSavedAndHandedToThePhotoView()
+        FreshDatabase()
+        Forms.frmPhotoView.Show()
+        Try
+            Forms.frmPhotoMDI.objMenuToolsTitle.PerformClick()
+            Dim frm As frmTitle = Forms.frmTitle
+            Assert.True(frm.Visible)
+            Assert.True(pbolLoadFormTitle)
+            frm.TxtTitle01.Text = "評価"
+            frm.CmdSave.PerformClick()
+            Assert.Equal("評価", frm.LblTitle01.Text)
+            Assert.Equal("評価", Forms.frmPhotoView.LblTitle01.Text)
+            Assert.Equal("評価", Query("SELECT タイトル FROM M_TITLE WHERE ID = 1")(0)("タイトル"))
+
+            Click(frm.LblTitleSet01)
+            Assert.Equal("評価", frm.lblTitleCurrent.Text)
+            For Each strValue As String In {"また行く", "もう行かない"}
+                frm.TxtAtai.Text = strValue
+                frm.CmdAdd.PerformClick()
+            Next
+            frm.LstAtai.SelectedItem = "もう行かない"
+            frm.CmdDel.PerformClick()
+            Dim lstValues = Query("SELECT 値 FROM M_NAMELIST WHERE 分類 = 'おすすめ度'").Select(Function(r) r("値").ToString).ToList()
+            Assert.Contains("また行く", lstValues)
+            Assert.DoesNotContain("もう行かない", lstValues)
+            frm.CmdClose.PerformClick()
+            Assert.False(pbolLoadFormTitle)
+            Assert.Contains("また行く", Forms.frmPhotoView.CmbOsusume.Items.Cast(Of Object).Select(Function(o) o.ToString))
+            ' The photo view's fixed lists are filled again, not doubled.
+            Assert.Equal({"", "☆", "☆☆", "☆☆☆"}, Forms.frmPhotoView.CmbStar.Items.Cast(Of Object).Select(Function(o) o.ToString))
+            Assert.DoesNotContain("もう行かない", Forms.frmPhotoView.CmbOsusume.Items.Cast(Of Object).Select(Function(o) o.ToString))
+        Finally
+            Forms.frmPhotoView.Close()
         End Try
     End Sub
 
