@@ -523,7 +523,7 @@ Public Class frmMap
                 frmBookMark.TxtBookMark.ForeColor = Color.Black
             Else
                 frmBookMark.lblMode.Text = "変更"
-                frmBookMark.TxtBookMark.ReadOnly = True
+                frmBookMark.TxtBookMark.Enabled = False
                 frmBookMark.TxtBookMark.BackColor = txtIdo.BackColor
                 frmBookMark.TxtBookMark.ForeColor = txtIdo.ForeColor
                 frmBookMark.TxtIdoPrev.Text = txtIdo.Text

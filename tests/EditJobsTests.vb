@@ -319,4 +319,51 @@ Public Class EditJobsTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' 住所登録 on the map opens frmBookMark: a new name is saved for the clicked position and listed
+    ''' on the map; a name already listed is refused; with the map showing a bookmark, the dialog
+    ''' opens in 変更 mode with the name fixed and moves that bookmark to the new position.
+    ''' </summary>
+    <Fact>
+    Public Sub BookmarkIsSavedRefusedTwiceAndMoved()
+        FreshDatabase()
+        Dim frmM As frmMap = Forms.frmMap
+        ' Mono's WebBrowser (the map) fails to paint its background here; without a handler Mono
+        ' ends the application on such an error, where .NET would show it.
+        Dim onError As Threading.ThreadExceptionEventHandler = Sub(o, ev) Return
+        AddHandler Application.ThreadException, onError
+        frmM.Show()
+        Try
+            Dim lstMode As New List(Of String)
+            Dim Register = Function(strIdo As String, strName As String, strBookMark As String) As String
+                               frmM.TxtIdoClick.Text = strIdo
+                               frmM.TxtKeidoClick.Text = "139.7671"
+                               frmM.txtAddressName.Text = "東京都千代田区丸の内1丁目"
+                               frmM.TxtPrif.Text = "東京都"
+                               frmM.TxtBookMark.Text = strBookMark
+                               Return Modal(Sub() frmM.CmdUpDateBookMark.PerformClick(), DialogResult.OK,
+                                   Sub(f)
+                                       Dim frm As frmBookMark = CType(f, frmBookMark)
+                                       lstMode.Add(frm.lblMode.Text & " " & frm.TxtIdoPrev.Visible)
+                                       If frm.TxtBookMark.Enabled Then frm.TxtBookMark.Text = strName
+                                       frm.CmdSave.PerformClick()
+                                       If frm.Visible Then frm.Close()
+                                   End Sub)
+                           End Function
+            Assert.Equal("", Register("35.6812", "会社", ""))
+            Assert.Equal("すでに登録済みです.", Register("35.6899", "会社", ""))
+            Assert.Equal("", Register("35.6813", "", "会社"))
+            Assert.Equal({"新規 False", "新規 False", "変更 True"}, lstMode)
+
+            Dim rows = Query("SELECT 緯度数値, 住所名, 都道府県名 FROM M_GEOINFO WHERE お気に入り = '会社'")
+            Assert.Equal(1, rows.Count)
+            Assert.Equal(35.6813, CDbl(rows(0)("緯度数値")))
+            Assert.Equal("東京都", rows(0)("都道府県名"))
+            Assert.Equal({"会社", "35.6813", "139.7671"}, frmM.LstBookMark.Items.Cast(Of Object).Last().ToString.Split(ControlChars.Tab).Select(Function(x) x.Trim))
+        Finally
+            frmM.Close()
+            RemoveHandler Application.ThreadException, onError
+        End Try
+    End Sub
+
 End Class
