@@ -735,6 +735,7 @@ Public Class frmEditDustBox
                     objGrid.Item(eCOL.COL_緯度数値, intColumnIndex).Value() = pIn2Number(rsSrc("緯度数値")).ToString
                     objGrid.Item(eCOL.COL_経度数値, intColumnIndex).Value() = pIn2Number(rsSrc("経度数値")).ToString
 
+                    objGrid.Item(eCOL.COL_いいね, intColumnIndex).Value() = If(pIn2Number(rsSrc("いいねフラグ")) = 0, mMSG_空白, mMSG_いいね)
                     objGrid.Item(eCOL.COL_ほし, intColumnIndex).Value() = pIn2String(rsSrc("ほし"))
                     objGrid.Item(eCOL.COL_アルバム名, intColumnIndex).Value() = pIn2String(rsSrc("アルバム名"))
                     objGrid.Item(eCOL.COL_分類名, intColumnIndex).Value() = pIn2String(rsSrc("分類名"))
@@ -881,6 +882,8 @@ Public Class frmEditDustBox
         For intR = 0 To objGrid.RowCount - 1
             If pIn2String(objGrid.Item(eCOL.COL_変更, intR).Value) = mMSG_変更 Then
                 strFileJPG = pIn2String(objGrid.Item(eCOL.COL_ファイルキー, intR).Value)
+                ' The row is read first: the write always sets 色変換, which the grid does not hold.
+                pRetVal = pOLEDBGetTJPGINFO(strFileJPG, udtJPG)
                 If pIn2String(objGrid.Item(eCOL.COL_ごみ箱, intR).Value) = mMSG_空白 Then
                     pRetVal = pOLEDBUpdateTJPGINFO2OutPutDustBoxFlag(strFileJPG, False, False)
                 End If

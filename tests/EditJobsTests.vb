@@ -159,6 +159,9 @@ Public Class EditJobsTests
         Dim strDir As String = ImportPhotos(#2021/04/01 10:00#, #2021/04/02 10:00#, #2021/04/03 10:00#)
         Try
             Dim strKey2 As String = Key(strDir, 2)
+            ' The first photo is liked and turned sepia; it keeps both through the bin.
+            Assert.Equal(eRetCode.ok, pOLEDBUpdateTJPGINFOGood(Key(strDir, 1), 1))
+            Assert.Equal(eRetCode.ok, pOLEDBUpdateTJPGINFOColor(Key(strDir, 1), "セピア"))
             ListFirstMonth()
             Assert.Equal(3, Forms.frmClass.LstFile.Items.Count)
             Assert.Equal(Key(strDir, 1), Forms.frmPhotoView.lblKey.Text)
@@ -179,11 +182,14 @@ Public Class EditJobsTests
             Assert.Equal("", Modal(Sub() frm.CmdDustBoxFind.PerformClick(), DialogResult.OK))
             Assert.Equal(2, frm.objGrid.RowCount)
             Assert.Equal(Key(strDir, 1), frm.objGrid(3, 0).Value)
+            Assert.Equal({"○", ""}, frm.objGrid.Rows.Cast(Of DataGridViewRow).Select(Function(r) pIn2String(r.Cells(6).Value)))
             ' Double-clicking the first row's ごみ箱 mark takes it off; 戻す brings that photo back.
             DoubleClickCell(frm.objGrid, 2, 0)
             Assert.Equal("変更", frm.objGrid(1, 0).Value)
             frm.CmdSave.PerformClick()
             Assert.Equal("00", Flags(Key(strDir, 1)))
+            Dim row = Query("SELECT いいねフラグ, 色変換 FROM T_JPGINFO WHERE ファイルキー = ?", Key(strDir, 1))(0)
+            Assert.Equal("1 セピア", row("いいねフラグ").ToString & " " & row("色変換").ToString)
             ' The full delete removes the file of the photo still marked, keeps its row flagged, and
             ' the reload finds the bin empty.
             Assert.Equal("ごみ箱フラグのファイルを完全削除します." & vbCrLf & "写真が消えますが宜しいですか。 / 本当に削除します.宜しいですか. / ごみ箱は空でした.",
@@ -195,6 +201,17 @@ Public Class EditJobsTests
 
             Forms.frmClass.CmdRefreshFileList.PerformClick()
             Assert.Equal(2, Forms.frmClass.LstFile.Items.Count)
+
+            ' With ごみ箱 shown in the list, a binned photo is listed and its button brings it back.
+            SelectPhoto(1)
+            Forms.frmClass.cmdDustBox.PerformClick()
+            Forms.frmPhotoView.ChkDustBox.Checked = True
+            Assert.Equal(2, Forms.frmClass.LstFile.Items.Count)
+            SelectPhoto(1)
+            Assert.Equal(pMSG_DUSTBOX_OUT, Forms.frmPhotoView.CmdDustBox.Text)
+            Forms.frmPhotoView.CmdDustBox.PerformClick()
+            Assert.Equal("00", Flags(Key(strDir, 3)))
+            Forms.frmPhotoView.ChkDustBox.Checked = False
         Finally
             CloseList()
             Directory.Delete(strDir, True)
