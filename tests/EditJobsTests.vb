@@ -238,6 +238,9 @@ Public Class EditJobsTests
             frm.CmdSerch.PerformClick()
             Assert.Equal(3, frm.objGrid.RowCount)
             Assert.Equal(Key(strDir, 3), frm.objGrid(3, 2).Value)
+            ' The hidden path column feeds the photo view; the thumbnail is made from it.
+            Assert.Equal(Path.Combine(strDir, "IMG_0001.jpg"), frm.objGrid(13, 0).Value)
+            Assert.IsType(Of Bitmap)(frm.objGrid(4, 0).Value)
             frm.objGrid(8, 0).Value = "旅行"
             frm.objGrid(8, 1).Value = "旅行"
             DoubleClickCell(frm.objGrid, 6, 2)
