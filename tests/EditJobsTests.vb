@@ -342,10 +342,11 @@ Public Class EditJobsTests
     ''' <summary>
     ''' 住所登録 on the map opens frmBookMark: a new name is saved for the clicked position and listed
     ''' on the map; a name already listed is refused; with the map showing a bookmark, the dialog
-    ''' opens in 変更 mode with the name fixed and moves that bookmark to the new position.
+    ''' opens in 変更 mode with the name fixed and moves that bookmark to the new position; the list's
+    ''' 削除 takes it off again.
     ''' </summary>
     <Fact>
-    Public Sub BookmarkIsSavedRefusedTwiceAndMoved()
+    Public Sub BookmarkIsSavedRefusedMovedAndDeleted()
         FreshDatabase()
         Dim frmM As frmMap = Forms.frmMap
         ' Mono's WebBrowser (the map) fails to paint its background here; without a handler Mono
@@ -380,6 +381,11 @@ Public Class EditJobsTests
             Assert.Equal(35.6813, CDbl(rows(0)("緯度数値")))
             Assert.Equal("東京都", rows(0)("都道府県名"))
             Assert.Equal({"会社", "35.6813", "139.7671"}, frmM.LstBookMark.Items.Cast(Of Object).Last().ToString.Split(ControlChars.Tab).Select(Function(x) x.Trim))
+            ' The map's list menu 削除 takes the name off the position.
+            frmM.LstBookMark.SelectedIndex = frmM.LstBookMark.Items.Count - 1
+            Assert.Equal("登録住所を削除します.", Modal(Sub() frmM.objMenuPopUpDelBookMark.PerformClick(), DialogResult.Yes))
+            Assert.Equal("", Query("SELECT お気に入り FROM M_GEOINFO")(0)("お気に入り"))
+            Assert.Equal({"<閉じる>"}, frmM.LstBookMark.Items.Cast(Of Object).Select(Function(o) o.ToString))
         Finally
             frmM.Close()
             RemoveHandler Application.ThreadException, onError
