@@ -107,7 +107,6 @@ Public Class EditJobsTests
     ''' </summary>
     Private Shared Sub ListFirstMonth()
         Forms.frmPhotoView.Show()
-        Forms.frmMap.Show()
         Forms.frmClass.Show()
         Forms.frmClass.lblClassName.Text = "年月一覧"
         Forms.frmClass.ChkCharacter.Checked = True
@@ -118,7 +117,6 @@ Public Class EditJobsTests
 
     Private Shared Sub CloseList()
         Forms.frmClass.Close()
-        Forms.frmMap.Close()
         Forms.frmPhotoView.Close()
     End Sub
 
