@@ -45,7 +45,7 @@ Public Class EditJobsTests
         Return String.Join(" / ", lst)
     End Function
 
-    ''' <summary>Runs SQL on the program's database through its connection; SELECT gives its rows.</summary>
+    ''' <summary>The rows of a SELECT on the program's database, through its connection.</summary>
     Private Shared Function Query(strSQL As String, ParamArray values() As Object) As List(Of Dictionary(Of String, Object))
         Dim rows As New List(Of Dictionary(Of String, Object))
         Assert.Equal(eRetCode.ok, pConnectPhotoInfoMDB(pOLEDB))
@@ -55,15 +55,11 @@ Public Class EditJobsTests
             For Each v As Object In values
                 cmd.Parameters.AddWithValue("?", v)
             Next
-            If strSQL.StartsWith("SELECT") Then
-                Dim r = cmd.ExecuteReader()
-                While r.Read()
-                    rows.Add(Enumerable.Range(0, r.FieldCount).ToDictionary(Function(i) r.GetName(i), Function(i) r(i)))
-                End While
-                r.Close()
-            Else
-                cmd.ExecuteNonQuery()
-            End If
+            Dim r = cmd.ExecuteReader()
+            While r.Read()
+                rows.Add(Enumerable.Range(0, r.FieldCount).ToDictionary(Function(i) r.GetName(i), Function(i) r(i)))
+            End While
+            r.Close()
         Finally
             pOLEDBDisConnectDB(pOLEDB)
         End Try
@@ -142,6 +138,7 @@ Public Class EditJobsTests
         GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
     End Sub
 
+    ''' <summary>A photo's ごみ箱フラグ and ファイル削除フラグ, e.g. "10" for a binned photo.</summary>
     Private Shared Function Flags(strKey As String) As String
         Dim r = Query("SELECT ごみ箱フラグ, ファイル削除フラグ FROM T_JPGINFO WHERE ファイルキー = ?", strKey)(0)
         Return r("ごみ箱フラグ").ToString & r("ファイル削除フラグ").ToString
@@ -226,7 +223,8 @@ Public Class EditJobsTests
         Dim strDir As String = ImportPhotos(#2021/05/01 10:00#, #2021/05/02 10:00#, #2021/05/03 10:00#)
         Try
             ListFirstMonth()
-            ' The first photo, as a click on it shows it, turned sepia in the photo view.
+            ' The first photo turned sepia in the photo view. It is clicked again first: the view's
+            ' first drawing after a list load fails on Mono and leaves its colour box inactive.
             SelectPhoto(0)
             Forms.frmPhotoView.CmbColor.SelectedIndex = 2
             Assert.Equal("セピア", Query("SELECT 色変換 FROM T_JPGINFO WHERE ファイルキー = ?", Key(strDir, 1))(0)("色変換"))
