@@ -3,16 +3,20 @@ Imports System.IO
 Public Class WindowsPiecesTests
 
     ''' <summary>
-    ''' Answers the next modal message box with the given button, from a timer on the UI thread
-    ''' (under Xvfb with no window manager, Form.ActiveForm stays Nothing).
+    ''' Answers the next modal message boxes in turn with the given buttons, from a timer on the UI
+    ''' thread (under Xvfb with no window manager, Form.ActiveForm stays Nothing).
     ''' </summary>
-    Private Shared Sub AnswerNextMessageBox(answer As DialogResult)
+    Private Shared Sub AnswerMessageBoxes(ParamArray answers() As DialogResult)
+        Dim i As Integer = 0
+        Dim last As Form = Nothing
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms
-                                   If f.Modal Then
-                                       t.Stop()
-                                       f.DialogResult = answer
+                                   If f.Modal AndAlso f IsNot last Then
+                                       last = f
+                                       f.DialogResult = answers(i)
+                                       i += 1
+                                       If i = answers.Length Then t.Stop()
                                        Return
                                    End If
                                Next
@@ -73,10 +77,22 @@ Public Class WindowsPiecesTests
         File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), "写真の整理.lnk"))
         Assert.Equal(eRetCode.failed, pChk_ShortcutMyApp("写真の整理"))
         Using m As New frmPhotoMDI
-            AnswerNextMessageBox(DialogResult.Yes)
+            AnswerMessageBoxes(DialogResult.Yes)
             m.objMenuFileDeskTop.PerformClick()
         End Using
         Assert.Equal(eRetCode.ok, pChk_ShortcutMyApp("写真の整理"))
+    End Sub
+
+    <Fact>
+    Public Sub HtmlAlbumLeavesItsShortcutOnTheDesktop()
+        FreshDatabase()
+        File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), "写真一覧html.lnk"))
+        Using h As New frmHtml
+            h.Show()
+            AnswerMessageBoxes(DialogResult.Yes, DialogResult.No)
+            h.CmdPutHtml.PerformClick()
+        End Using
+        Assert.Equal(eRetCode.ok, pChk_ShortcutMyApp("写真一覧html"))
     End Sub
 
 End Class
