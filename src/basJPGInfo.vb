@@ -90,14 +90,9 @@ Module basJPGInfo
                 rInf.URLgoogle = ""
             End If
 
-            ' The file is read through a stream and copied, so the file is not kept open.
-            Using objFS As New FileStream(strFile, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
-                Using objSrc As Image = Image.FromStream(objFS)
-                    rInf.intWidth = objSrc.Width
-                    rInf.intHeight = objSrc.Height
-                    objBmp = New Bitmap(objSrc)
-                End Using
-            End Using
+            objBmp = ReadImage(strFile)
+            rInf.intWidth = objBmp.Width
+            rInf.intHeight = objBmp.Height
             If rInf.bolTate Then objBmp.RotateFlip(RotateFlipType.Rotate90FlipNone)
             rInf.objBmp = objBmp
             pJPGGetInfoALL = eRetCode.ok
@@ -168,7 +163,7 @@ Module basJPGInfo
         Dim img As Image = Nothing
         Dim imgNew As Image
         Try
-            img = New Bitmap(strSrc)
+            img = ReadImage(strSrc)
             If intBrightness <> 0 Then
                 imgNew = pJPGBrightness(CType(img, Bitmap), intBrightness)
                 img.Dispose()
@@ -207,7 +202,7 @@ Module basJPGInfo
                 End Using
             End If
 
-            img.Save(strDst, ImageFormat.Jpeg)
+            WriteJpeg(img, strDst)
             pJPGCopyInfo = eRetCode.ok
         Catch ex As Exception
         Finally
@@ -225,14 +220,14 @@ Module basJPGInfo
                                     ByVal mode As Drawing2D.InterpolationMode) As eRetCode
         pJPGCurtailment = eRetCode.failed
         Try
-            Using imgSrc As New Bitmap(strSrc)
+            Using imgSrc As Bitmap = ReadImage(strSrc)
                 Dim dblRate As Double = Math.Min(1.0, intPx / Math.Max(imgSrc.Width, imgSrc.Height))
                 Dim intW As Integer = Math.Max(1, CInt(imgSrc.Width * dblRate))
                 Dim intH As Integer = Math.Max(1, CInt(imgSrc.Height * dblRate))
                 Using imgDst As New Bitmap(intW, intH), gra As Graphics = Graphics.FromImage(imgDst)
                     gra.InterpolationMode = mode
                     gra.DrawImage(imgSrc, 0, 0, intW, intH)
-                    imgDst.Save(strDst, ImageFormat.Jpeg)
+                    WriteJpeg(imgDst, strDst)
                 End Using
             End Using
             pJPGCurtailment = eRetCode.ok
@@ -249,23 +244,37 @@ Module basJPGInfo
         pJPGSetMoji = eRetCode.failed
         Dim img As Image = Nothing
         Try
-            ' The file is copied into memory first, so it can be written over.
-            Using objFS As New FileStream(strFile, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
-                Using objSrc As Image = Image.FromStream(objFS)
-                    img = New Bitmap(objSrc)
-                End Using
-            End Using
+            img = ReadImage(strFile)
             Using gra As Graphics = Graphics.FromImage(img),
                   drawFont As New Font("ＭＳ Ｐゴシック", intSize),
                   drawBrush As New SolidBrush(colText)
                 gra.DrawString(strText, drawFont, drawBrush, 10, 10)
             End Using
-            img.Save(strFile, ImageFormat.Jpeg)
+            WriteJpeg(img, strFile)
             pJPGSetMoji = eRetCode.ok
         Catch ex As Exception
         Finally
             If img IsNot Nothing Then img.Dispose()
         End Try
     End Function
+
+    ''' <summary>
+    ''' The picture of a file as a new bitmap; the file is not kept open, so it can be written
+    ''' over or moved. Files go through a FileStream because System.Drawing opens a path natively,
+    ''' where MONO_IOMAP does not turn the program's \ separators into /.
+    ''' </summary>
+    Private Function ReadImage(ByVal strFile As String) As Bitmap
+        Using objFS As New FileStream(strFile, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+            Using objSrc As Image = Image.FromStream(objFS)
+                Return New Bitmap(objSrc)
+            End Using
+        End Using
+    End Function
+
+    Private Sub WriteJpeg(ByVal img As Image, ByVal strFile As String)
+        Using objFS As New FileStream(strFile, FileMode.Create, FileAccess.Write)
+            img.Save(objFS, ImageFormat.Jpeg)
+        End Using
+    End Sub
 
 End Module

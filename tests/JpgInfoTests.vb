@@ -145,4 +145,56 @@ Public Class JpgInfoTests
         Assert.Equal(0.0, inf.infJPG.dblIdo)
     End Sub
 
+    <Fact>
+    Public Sub ExportCutsTheUprightCopyTo400()
+        Dim strFile As String = MakeJpeg("exif.jpg", True)
+        ImportFolder()
+        Dim strOut As String = Directory.CreateDirectory(Path.Combine(mstrDir, "out")).FullName
+
+        ' The export is opened from the photo view, which it draws each photo in.
+        talviLor.My.MyProject.Forms.frmPhotoView.Show()
+        Dim frm As New frmPutJPG
+        frm.Show()
+        frm.TxtPath.Text = strOut
+        frm.ChkPutMap.Checked = False
+        frm.ChkCurtailment.Checked = True
+        frm.rad400.Checked = True
+        ' The list holds date, key and the path as the program joins it from the row (with \).
+        Dim inf As pInftJPGinf = StoredRow(strFile)
+        frm.LstFile.Items.Add("2021/07/04 12:34" & vbTab & inf.strKey & vbTab & inf.infJPG.infF.FullName)
+        ' Last of all the program opens the output folder with the desktop's file manager;
+        ' where there is none, Process.Start throws after the copies are written.
+        AnswerDialogs(Sub()
+                          Try
+                              frm.CmdPut.PerformClick()
+                          Catch ex As System.ComponentModel.Win32Exception
+                          End Try
+                      End Sub)
+
+        ' The 800x600 photo taken upright is turned, and its long side cut to 400.
+        Using bmp As New Bitmap(Directory.GetFiles(strOut, "*.jpg").Single())
+            Assert.Equal(New Size(300, 400), bmp.Size)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MonochromeShowsGreyPixels()
+        Dim strFile As String = MakeJpeg("plain.jpg", False)
+        ImportFolder()
+        ' The program's own instance, the one frmPhotoView means inside it.
+        Dim frmView As frmPhotoView = talviLor.My.MyProject.Forms.frmPhotoView
+        frmView.Show()
+        frmView.lblFileJPG.Text = strFile
+        frmView.pDrawPhotoView(False, True)
+
+        frmView.CmbColor.Text = "白黒"
+
+        ' The red half, below the caption: red turns to its grey, 0.299 of full.
+        Dim bmp As Bitmap = CType(frmView.objPicChange.Image, Bitmap)
+        Dim col As Color = bmp.GetPixel(bmp.Width \ 2, bmp.Height \ 3)
+        Assert.InRange(CInt(col.R), 60, 95)
+        Assert.Equal(col.R, col.G)
+        Assert.Equal(col.R, col.B)
+    End Sub
+
 End Class
