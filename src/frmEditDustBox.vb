@@ -819,7 +819,9 @@ Public Class frmEditDustBox
 
         SetBmp = eRetCode.ok
         Try
-            Dim bmp = New Bitmap(strFile)
+            ' GDI+ opens the file itself, so the program's \ separators are turned into / here (Mono's
+            ' MONO_IOMAP does not reach it); Windows takes / as well.
+            Dim bmp = New Bitmap(strFile.Replace("\", "/"))
 
             intWw = bmp.Width
             intHi = bmp.Height

@@ -184,7 +184,8 @@ Public Class JpgInfoTests
         ' The program's own instance, the one frmPhotoView means inside it.
         Dim frmView As frmPhotoView = talviLor.My.MyProject.Forms.frmPhotoView
         frmView.Show()
-        frmView.lblFileJPG.Text = strFile
+        ' The path as the list gives it, joined from the row (with \).
+        frmView.lblFileJPG.Text = StoredRow(strFile).infJPG.infF.FullName
         frmView.pDrawPhotoView(False, True)
 
         frmView.CmbColor.Text = "白黒"
