@@ -882,9 +882,12 @@ skip:
             End If
 
             InSertTJPGINFO = pJPGGetInfoALL(infJPG.infF.FullName, infJPG, False)
+            ' The picture itself is not stored. It is freed at once, so a large folder does not
+            ' fill memory.
+            If infJPG.objBmp IsNot Nothing Then infJPG.objBmp.Dispose()
             '---------------------------------------------
 
-            strFilePathName = pGetFilePathName2PathName(infJPG.infF.FullName)
+            strFilePathName = pGetFilePathName2PathNameNet(infJPG.infF.FullName)
             ' The duplicate key is the name, an underscore and the size. For example, a
             ' 2,345,678-byte IMG_0001.JPG gives "IMG_0001.JPG_2345678". Different photos that
             ' share a name and size share the key, so only the first of them is stored.
@@ -1094,6 +1097,7 @@ bye:
                         ' Files that cannot be read keep their old date and are selected again on
                         ' the next run.
                         If pJPGGetInfoALL(strFilePathName, infJPG, False) <> eRetCode.failed Then
+                            infJPG.objBmp.Dispose()
                             iCount += 1
                             ReDim Preserve infW(iCount)
                             infW(iCount).id = pIn2Number(objWk2("ID")).ToString
