@@ -887,7 +887,7 @@ skip:
             If infJPG.objBmp IsNot Nothing Then infJPG.objBmp.Dispose()
             '---------------------------------------------
 
-            strFilePathName = pGetFilePathName2PathNameNet(infJPG.infF.FullName)
+            strFilePathName = pGetFilePathName2PathName(infJPG.infF.FullName)
             ' The duplicate key is the name, an underscore and the size. For example, a
             ' 2,345,678-byte IMG_0001.JPG gives "IMG_0001.JPG_2345678". Different photos that
             ' share a name and size share the key, so only the first of them is stored.
