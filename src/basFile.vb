@@ -1171,11 +1171,11 @@ Module basFile
       If Extends(i) <> "*." Then
         Try
           If bolSubFolder Then
-            ' With a pattern such as "*.jpg", GetFiles also returns extensions that begin with
-            ' those three letters, like "jpgx". Items that overlap list a file more than once.
-            f = System.IO.Directory.GetFiles(strPath, Extends(i), System.IO.SearchOption.AllDirectories)
+            ' The pattern is matched in any letter case (Mono's GetFiles pattern is case-sensitive,
+            ' cameras write .JPG). Items that overlap list a file more than once.
+            f = Array.FindAll(System.IO.Directory.GetFiles(strPath, "*", System.IO.SearchOption.AllDirectories), Function(s) LCase(s) Like LCase(Extends(i)))
           Else
-            f = System.IO.Directory.GetFiles(strPath, Extends(i), System.IO.SearchOption.TopDirectoryOnly)
+            f = Array.FindAll(System.IO.Directory.GetFiles(strPath, "*", System.IO.SearchOption.TopDirectoryOnly), Function(s) LCase(s) Like LCase(Extends(i)))
           End If
           If f.Length <> 0 Then
             ' iii is the next free index. The array is resized to exactly the files found so far,
