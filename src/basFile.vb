@@ -451,7 +451,9 @@ Module basFile
       pAdd_PathFile = strPath & strFile
       Exit Function
     Else
-      pAdd_PathFile = strPath & "\" & strFile
+      ' The separator is the system's: under Mono the picture files are opened by libgdiplus,
+      ' which does not map "\" as the managed file calls do.
+      pAdd_PathFile = strPath & Path.DirectorySeparatorChar & strFile
       Exit Function
     End If
 
