@@ -966,8 +966,9 @@ Module basFile
     Try
       System.Diagnostics.Process.Start(strPath)
     Catch ex As Exception
-      ' If the path cannot be opened, the C: drive root is opened instead.
-      Process.Start("C:\")
+      ' If the path cannot be opened, the C: drive root is opened instead (Windows only: Mono
+      ' has no C: and would throw out of the caller).
+      If Path.DirectorySeparatorChar = "\"c Then Process.Start("C:\")
     End Try
   End Sub
 
