@@ -1,0 +1,169 @@
+Imports System.Collections.Generic
+Imports System.IO
+Imports talviLor.My
+
+''' <summary>The HTML album and the captioned JPEG export, on photos imported by the program.</summary>
+Public Class AlbumExportTests
+
+    ''' <summary>
+    ''' Runs the action; from a timer, answers each message box it opens by answer(its text) and
+    ''' hands each other modal dialog once to onDialog. Returns the message texts, joined by " / ".
+    ''' </summary>
+    Private Shared Function Driving(action As Action, answer As Func(Of String, DialogResult),
+                                    Optional onDialog As Action(Of Form) = Nothing) As String
+        Dim lst As New List(Of String)
+        Dim handed As New List(Of Form)
+        Using tmr As New Timer With {.Interval = 200}
+            AddHandler tmr.Tick, Sub()
+                                     For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                         If Not f.Modal OrElse handed.Contains(f) Then Continue For
+                                         Dim fld = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                         If fld IsNot Nothing Then
+                                             lst.Add(CStr(fld.GetValue(f)))
+                                             f.DialogResult = answer(CStr(fld.GetValue(f)))
+                                         ElseIf onDialog IsNot Nothing Then
+                                             ' Begun later, so this tick ends and the next ones answer
+                                             ' the message boxes the dialog opens.
+                                             handed.Add(f)
+                                             f.BeginInvoke(Sub() onDialog(f))
+                                         End If
+                                         Exit Sub
+                                     Next
+                                 End Sub
+            tmr.Start()
+            action()
+            tmr.Stop()
+        End Using
+        Return String.Join(" / ", lst)
+    End Function
+
+    ''' <summary>
+    ''' On a fresh database, makes two photos in a new folder (shot, by their file time, on
+    ''' 2020/05/02 10:20 and 2020/05/20 08:00), imports them with the import dialog's search and
+    ''' opens the main window on them.
+    ''' </summary>
+    Private Shared Function ImportTwoPhotosAndStart() As frmPhotoMDI
+        FreshDatabase()
+        Dim strDir As String = Path.Combine(Path.GetTempPath(), "photos" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(strDir)
+        For Each p In {("IMG_0001.JPG", #2020/05/02 10:20:30#), ("IMG_0002.JPG", #2020/05/20 08:00:00#)}
+            Dim strFile As String = Path.Combine(strDir, p.Item1)
+            Using b As New Bitmap(800, 600)
+                Using g As Graphics = Graphics.FromImage(b)
+                    g.Clear(Color.SkyBlue)
+                End Using
+                b.Save(strFile, Imaging.ImageFormat.Jpeg)
+            End Using
+            File.SetLastWriteTime(strFile, p.Item2)
+        Next
+        Dim fi As frmImport = MyProject.Forms.frmImport
+        fi.Show()
+        fi.LstFolder.Items.Add(strDir, True)
+        Dim strMsg As String = Driving(Sub() fi.CmdSerch.PerformClick(), Function(s) DialogResult.Yes)
+        fi.Close()
+        Dim intCount As Integer
+        pOLEDBGetTJPINFO2PhotoCount(intCount)
+        Assert.True(2 = intCount, strMsg)
+
+        ' The start's desktop-shortcut question is answered No.
+        Dim m As frmPhotoMDI = MyProject.Forms.frmPhotoMDI
+        Driving(Sub()
+                    m.Show()
+                    Application.DoEvents()
+                End Sub, Function(s) DialogResult.No)
+        Return m
+    End Function
+
+    ''' <summary>
+    ''' ツール → Html: the 年月一覧 album of the two photos is written beside the settings, with a
+    ''' desktop shortcut to its index.
+    ''' </summary>
+    <Fact>
+    Public Sub HtmlAlbumOfTheYearMonthList()
+        Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
+        Dim strMsg As String
+        Try
+            strMsg = Driving(Sub() m.objMenuToolsHtml.PerformClick(),
+                             Function(s) If(s.Contains("開きますか"), DialogResult.No, DialogResult.Yes),
+                             Sub(f)
+                                 Dim h As frmHtml = CType(f, frmHtml)
+                                 h.CmbBunrui.Text = "年月一覧"
+                                 h.CmdPutHtml.PerformClick()
+                                 h.CmdClose.PerformClick()
+                             End Sub)
+            Assert.True(m.Enabled)
+        Finally
+            m.Close()
+        End Try
+        Assert.Equal("Htmlを出力します. / htmlを開きますか?", strMsg)
+
+        Dim strOut As String = Path.Combine(pGetPath2AppDataRoamingGalratecAppExeRoute(), "html")
+        Dim sjis As Text.Encoding = Text.Encoding.GetEncoding("Shift-JIS")
+        Dim strIndex As String = File.ReadAllText(Path.Combine(strOut, "index_年月一覧.html"), sjis)
+        Assert.Contains("<frame src=""pageleftTop_年月一覧.html"" name=""frameLefTop""", strIndex)
+        ' The year list links to the year's page, the year's page to its month.
+        Assert.Contains("<a href=""2020.html"" target=""frameLefDown"">&nbsp;2020&nbsp;</a>",
+                        File.ReadAllText(Path.Combine(strOut, "pageleftTop_年月一覧.html"), sjis))
+        Dim strYear As String = File.ReadAllText(Path.Combine(strOut, "2020.html"), sjis)
+        Assert.Contains("<a href=""2020-05.html"" target=""frameLefDownMonth"">&nbsp;05月&nbsp;</a>", strYear)
+        Assert.Single(strYear.Split({"<a href="}, StringSplitOptions.None).Skip(1))
+        Assert.True(File.Exists(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), "写真一覧html.lnk")))
+    End Sub
+
+    ''' <summary>
+    ''' 文字の出力設定 (red, 大), then 写真出力 of the month's two photos, shrunk to 400: each is
+    ''' written as 撮影日時 + ファイル名 with its date in red at the top left and the shooting time.
+    ''' </summary>
+    <Fact>
+    Public Sub ExportWritesCaptionedShrunkCopies()
+        Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
+        Dim strOut As String = Path.Combine(Path.GetTempPath(), "out" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(strOut)
+        Dim strMsg As String
+        Try
+            Driving(Sub() m.CmdOutPut.PerformClick(), Function(s) DialogResult.OK,
+                    Sub(f)
+                        Dim o As frmOutPut = CType(f, frmOutPut)
+                        o.lblFontFolor.ForeColor = Color.Red
+                        o.CmbFontSize.Text = frmOutPut.FONT_SIZE_03
+                        o.CmdClose.PerformClick()
+                    End Sub)
+            Dim c As frmClass = MyProject.Forms.frmClass
+            c.TxtClick.Text = "2020" & vbTab & "/05 (002)"
+            Assert.Equal("", Driving(Sub() c.pLoadList(False), Function(s) DialogResult.OK))
+            m.CmdPutJPG.PerformClick()
+            Dim p As frmPutJPG = MyProject.Forms.frmPutJPG
+            p.CmdGetFilesAll.PerformClick()
+            Assert.Equal(2, p.LstFile.Items.Count)
+            p.TxtPath.Text = strOut
+            p.ChkOutPut.Checked = True
+            p.ChkCurtailment.Checked = True
+            p.rad400.Checked = True
+            strMsg = Driving(Sub() p.CmdPut.PerformClick(), Function(s) If(s.Contains("よろしいですか"), DialogResult.Yes, DialogResult.OK))
+            p.CmdClose.PerformClick()
+        Finally
+            m.Close()
+        End Try
+        Assert.Equal("ファイルを出力します." & vbCrLf & "よろしいですか / 終了しました." & vbCrLf & "出力先フォルダを開きます.", strMsg)
+
+        Assert.Equal({"20200502_1020_IMG_0001.jpg", "20200520_0800_IMG_0002.jpg"},
+                     Directory.GetFiles(strOut).Select(Function(x) Path.GetFileName(x)).OrderBy(Function(x) x))
+        Dim strFile As String = Path.Combine(strOut, "20200502_1020_IMG_0001.jpg")
+        Assert.Equal(#2020/05/02 10:20:30#, File.GetLastWriteTime(strFile))
+        Using b As New Bitmap(strFile)
+            Assert.Equal(New Size(400, 300), b.Size)
+            Dim IsRed = Function(x As Integer, y As Integer) b.GetPixel(x, y).R > 180 AndAlso b.GetPixel(x, y).G < 90
+            Dim intTop As Integer = 0
+            Dim intRest As Integer = 0
+            For x As Integer = 0 To 399
+                For y As Integer = 0 To 299
+                    If IsRed(x, y) Then
+                        If y < 40 AndAlso x < 250 Then intTop += 1 Else intRest += 1
+                    End If
+                Next
+            Next
+            Assert.True(intTop > 100, "red caption pixels: " & intTop)
+            Assert.Equal(0, intRest)
+        End Using
+    End Sub
+End Class
