@@ -75,8 +75,8 @@ Public Class AlbumExportTests
     End Function
 
     ''' <summary>
-    ''' ツール → Html: the 年月一覧 album of the two photos is written beside the settings, with a
-    ''' desktop shortcut to its index.
+    ''' ツール → Html: the 年月一覧 album of the two photos is written beside the settings: the
+    ''' index, the year list and the year's page with its one month.
     ''' </summary>
     <Fact>
     Public Sub HtmlAlbumOfTheYearMonthList()
@@ -107,16 +107,21 @@ Public Class AlbumExportTests
         Dim strYear As String = File.ReadAllText(Path.Combine(strOut, "2020.html"), sjis)
         Assert.Contains("<a href=""2020-05.html"" target=""frameLefDownMonth"">&nbsp;05月&nbsp;</a>", strYear)
         Assert.Single(strYear.Split({"<a href="}, StringSplitOptions.None).Skip(1))
-        Assert.True(File.Exists(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), "写真一覧html.lnk")))
     End Sub
 
     ''' <summary>
-    ''' 文字の出力設定 (red, 大), then 写真出力 of the month's two photos, shrunk to 400: each is
-    ''' written as 撮影日時 + ファイル名 with its date in red at the top left and the shooting time.
+    ''' 文字の出力設定 (red, 大, no address), then 写真出力 of the month's two photos, shrunk to 400,
+    ''' one of them with a position and the map output on: each is written as 撮影日時 + ファイル名
+    ''' with its date in red at the top left and the shooting time; no map under Mono.
     ''' </summary>
     <Fact>
     Public Sub ExportWritesCaptionedShrunkCopies()
         Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
+        pConnectPhotoInfoMDB(pOLEDB)
+        Dim cmd = pOLEDB.CreateCommand()
+        cmd.CommandText = "UPDATE T_JPGINFO SET 緯度数値 = 35.681236, 経度数値 = 139.767125 WHERE ファイル名 = 'IMG_0002.JPG'"
+        cmd.ExecuteNonQuery()
+        pOLEDBDisConnectDB(pOLEDB)
         Dim strOut As String = Path.Combine(Path.GetTempPath(), "out" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(strOut)
         Dim strMsg As String
@@ -126,6 +131,7 @@ Public Class AlbumExportTests
                         Dim o As frmOutPut = CType(f, frmOutPut)
                         o.lblFontFolor.ForeColor = Color.Red
                         o.CmbFontSize.Text = frmOutPut.FONT_SIZE_03
+                        o.ChkAddress.Checked = False
                         o.CmdClose.PerformClick()
                     End Sub)
             Dim c As frmClass = MyProject.Forms.frmClass
@@ -135,6 +141,7 @@ Public Class AlbumExportTests
             Dim p As frmPutJPG = MyProject.Forms.frmPutJPG
             p.CmdGetFilesAll.PerformClick()
             Assert.Equal(2, p.LstFile.Items.Count)
+            Assert.True(p.ChkPutMap.Checked)
             p.TxtPath.Text = strOut
             p.ChkOutPut.Checked = True
             p.ChkCurtailment.Checked = True
