@@ -968,7 +968,7 @@ Module basFile
     Catch ex As Exception
       ' If the path cannot be opened, the C: drive root is opened instead (Windows only: Mono
       ' has no C: and would throw out of the caller).
-      If Path.DirectorySeparatorChar = "\"c Then Process.Start("C:\")
+      If Environment.OSVersion.Platform = PlatformID.Win32NT Then Process.Start("C:\")
     End Try
   End Sub
 
