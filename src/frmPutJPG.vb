@@ -733,7 +733,7 @@ END_PROC:
             If objRdr.HasRows = True Then
                 Do While objRdr.Read
                     If basComm.pIn2String(objRdr("パス名"), False, "") <> "" Then
-                        If strPath = basComm.pIn2String(objRdr("パス名"), False, "") Then
+                        If strPath = LCase(basComm.pIn2String(objRdr("パス名"), False, "")) Then
                             eRet = eRetCode.failed
                             Exit Do
                         End If
