@@ -37,14 +37,32 @@ Public Class AlbumExportTests
         Return String.Join(" / ", lst)
     End Function
 
+    Private Shared mstrPhotos As String
+
+    ''' <summary>
+    ''' Selects the 年月 tree's 2020/05 in the main window, opens 写真出力 and adds the month's
+    ''' photos to its list.
+    ''' </summary>
+    Private Shared Function OpenExportOfTheMonth(m As frmPhotoMDI) As frmPutJPG
+        Dim c As frmClass = MyProject.Forms.frmClass
+        c.TxtClick.Text = "2020" & vbTab & "/05 (002)"
+        Assert.Equal("", Driving(Sub() c.pLoadList(False), Function(s) DialogResult.OK))
+        m.CmdPutJPG.PerformClick()
+        Dim p As frmPutJPG = MyProject.Forms.frmPutJPG
+        p.CmdGetFilesAll.PerformClick()
+        Assert.Equal(2, p.LstFile.Items.Count)
+        Return p
+    End Function
+
     ''' <summary>
     ''' On a fresh database, makes two photos in a new folder (shot, by their file time, on
     ''' 2020/05/02 10:20 and 2020/05/20 08:00), imports them with the import dialog's search and
-    ''' opens the main window on them.
+    ''' opens the main window on them. mstrPhotos is the folder.
     ''' </summary>
     Private Shared Function ImportTwoPhotosAndStart() As frmPhotoMDI
         FreshDatabase()
-        Dim strDir As String = Path.Combine(Path.GetTempPath(), "photos" & Guid.NewGuid().ToString("N"))
+        Dim strDir As String = Path.Combine(Path.GetTempPath(), "Photos" & Guid.NewGuid().ToString("N"))
+        mstrPhotos = strDir
         Directory.CreateDirectory(strDir)
         For Each p In {("IMG_0001.JPG", #2020/05/02 10:20:30#), ("IMG_0002.JPG", #2020/05/20 08:00:00#)}
             Dim strFile As String = Path.Combine(strDir, p.Item1)
@@ -134,13 +152,7 @@ Public Class AlbumExportTests
                         o.ChkAddress.Checked = False
                         o.CmdClose.PerformClick()
                     End Sub)
-            Dim c As frmClass = MyProject.Forms.frmClass
-            c.TxtClick.Text = "2020" & vbTab & "/05 (002)"
-            Assert.Equal("", Driving(Sub() c.pLoadList(False), Function(s) DialogResult.OK))
-            m.CmdPutJPG.PerformClick()
-            Dim p As frmPutJPG = MyProject.Forms.frmPutJPG
-            p.CmdGetFilesAll.PerformClick()
-            Assert.Equal(2, p.LstFile.Items.Count)
+            Dim p As frmPutJPG = OpenExportOfTheMonth(m)
             Assert.True(p.ChkPutMap.Checked)
             p.TxtPath.Text = strOut
             p.ChkOutPut.Checked = True
@@ -172,5 +184,25 @@ Public Class AlbumExportTests
             Assert.True(intTop > 100, "red caption pixels: " & intTop)
             Assert.Equal(0, intRest)
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' The photos' own folder (its name has capitals) is refused as the output folder, and nothing
+    ''' is written into it.
+    ''' </summary>
+    <Fact>
+    Public Sub ExportIntoThePhotosFolderIsRefused()
+        Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
+        Dim strMsg As String
+        Try
+            Dim p As frmPutJPG = OpenExportOfTheMonth(m)
+            p.TxtPath.Text = mstrPhotos
+            strMsg = Driving(Sub() p.CmdPut.PerformClick(), Function(s) If(s.Contains("よろしいですか"), DialogResult.No, DialogResult.OK))
+            p.CmdClose.PerformClick()
+        Finally
+            m.Close()
+        End Try
+        Assert.Equal("出力先フォルダは、入力画像ファイルのフォルダと同じです." & vbCrLf & "出力先フォルダを変更してください.", strMsg)
+        Assert.Equal(2, Directory.GetFiles(mstrPhotos).Length)
     End Sub
 End Class
