@@ -155,6 +155,7 @@ Public Class AlbumExportTests
             Dim p As frmPutJPG = OpenExportOfTheMonth(m)
             Assert.True(p.ChkPutMap.Checked)
             p.TxtPath.Text = strOut
+            p.ChkGood.Checked = False
             p.ChkOutPut.Checked = True
             p.ChkCurtailment.Checked = True
             p.rad400.Checked = True
@@ -204,5 +205,32 @@ Public Class AlbumExportTests
         End Try
         Assert.Equal("出力先フォルダは、入力画像ファイルのフォルダと同じです." & vbCrLf & "出力先フォルダを変更してください.", strMsg)
         Assert.Equal(2, Directory.GetFiles(mstrPhotos).Length)
+    End Sub
+
+    ''' <summary>
+    ''' With 「いいね」のみ, only the liked photo of the two is written, and the question says so.
+    ''' </summary>
+    <Fact>
+    Public Sub ExportOfTheLikedOnly()
+        Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
+        pConnectPhotoInfoMDB(pOLEDB)
+        Dim cmd = pOLEDB.CreateCommand()
+        cmd.CommandText = "UPDATE T_JPGINFO SET いいねフラグ = 1 WHERE ファイル名 = 'IMG_0002.JPG'"
+        cmd.ExecuteNonQuery()
+        pOLEDBDisConnectDB(pOLEDB)
+        Dim strOut As String = Path.Combine(Path.GetTempPath(), "out" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(strOut)
+        Dim strMsg As String
+        Try
+            Dim p As frmPutJPG = OpenExportOfTheMonth(m)
+            p.TxtPath.Text = strOut
+            p.ChkGood.Checked = True
+            strMsg = Driving(Sub() p.CmdPut.PerformClick(), Function(s) If(s.Contains("よろしいですか"), DialogResult.Yes, DialogResult.OK))
+            p.CmdClose.PerformClick()
+        Finally
+            m.Close()
+        End Try
+        Assert.StartsWith("ファイルを出力します." & vbCrLf & "「いいね」のみ出力となっています.", strMsg)
+        Assert.Equal({"20200520_0800_IMG_0002.jpg"}, Directory.GetFiles(strOut).Select(Function(x) Path.GetFileName(x)))
     End Sub
 End Class
