@@ -6,8 +6,9 @@ Imports talviLor.My
 Public Class AlbumExportTests
 
     ''' <summary>
-    ''' Runs the action; from a timer, answers each message box it opens by answer(its text) and
-    ''' hands each other modal dialog once to onDialog. Returns the message texts, joined by " / ".
+    ''' Runs the action; from a timer, answers each message box it opens by answer(its text, which
+    ''' Mono's message box keeps in msgbox_text) and hands each other modal dialog once to
+    ''' onDialog. Returns the message texts, joined by " / ".
     ''' </summary>
     Private Shared Function Driving(action As Action, answer As Func(Of String, DialogResult),
                                     Optional onDialog As Action(Of Form) = Nothing) As String
