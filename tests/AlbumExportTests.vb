@@ -1,0 +1,237 @@
+Imports System.Collections.Generic
+Imports System.IO
+Imports talviLor.My
+
+''' <summary>The HTML album and the captioned JPEG export, on photos imported by the program.</summary>
+Public Class AlbumExportTests
+
+    ''' <summary>
+    ''' Runs the action; from a timer, answers each message box it opens by answer(its text, which
+    ''' Mono's message box keeps in msgbox_text) and hands each other modal dialog once to
+    ''' onDialog. Returns the message texts, joined by " / ".
+    ''' </summary>
+    Private Shared Function Driving(action As Action, answer As Func(Of String, DialogResult),
+                                    Optional onDialog As Action(Of Form) = Nothing) As String
+        Dim lst As New List(Of String)
+        Dim handed As New List(Of Form)
+        Using tmr As New Timer With {.Interval = 200}
+            AddHandler tmr.Tick, Sub()
+                                     For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                         If Not f.Modal OrElse handed.Contains(f) Then Continue For
+                                         Dim fld = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                         If fld IsNot Nothing Then
+                                             lst.Add(CStr(fld.GetValue(f)))
+                                             f.DialogResult = answer(CStr(fld.GetValue(f)))
+                                         ElseIf onDialog IsNot Nothing Then
+                                             ' Begun later, so this tick ends and the next ones answer
+                                             ' the message boxes the dialog opens.
+                                             handed.Add(f)
+                                             f.BeginInvoke(Sub() onDialog(f))
+                                         End If
+                                         Exit Sub
+                                     Next
+                                 End Sub
+            tmr.Start()
+            action()
+            tmr.Stop()
+        End Using
+        Return String.Join(" / ", lst)
+    End Function
+
+    Private Shared mstrPhotos As String
+
+    ''' <summary>
+    ''' Selects the 年月 tree's 2020/05 in the main window, opens 写真出力 and adds the month's
+    ''' photos to its list.
+    ''' </summary>
+    Private Shared Function OpenExportOfTheMonth(m As frmPhotoMDI) As frmPutJPG
+        Dim c As frmClass = MyProject.Forms.frmClass
+        c.TxtClick.Text = "2020" & vbTab & "/05 (002)"
+        Assert.Equal("", Driving(Sub() c.pLoadList(False), Function(s) DialogResult.OK))
+        m.CmdPutJPG.PerformClick()
+        Dim p As frmPutJPG = MyProject.Forms.frmPutJPG
+        p.CmdGetFilesAll.PerformClick()
+        Assert.Equal(2, p.LstFile.Items.Count)
+        Return p
+    End Function
+
+    ''' <summary>
+    ''' On a fresh database, makes two photos in a new folder (shot, by their file time, on
+    ''' 2020/05/02 10:20 and 2020/05/20 08:00), imports them with the import dialog's search and
+    ''' opens the main window on them. mstrPhotos is the folder.
+    ''' </summary>
+    Private Shared Function ImportTwoPhotosAndStart() As frmPhotoMDI
+        FreshDatabase()
+        Dim strDir As String = Path.Combine(Path.GetTempPath(), "Photos" & Guid.NewGuid().ToString("N"))
+        mstrPhotos = strDir
+        Directory.CreateDirectory(strDir)
+        For Each p In {("IMG_0001.JPG", #2020/05/02 10:20:30#), ("IMG_0002.JPG", #2020/05/20 08:00:00#)}
+            Dim strFile As String = Path.Combine(strDir, p.Item1)
+            Using b As New Bitmap(800, 600)
+                Using g As Graphics = Graphics.FromImage(b)
+                    g.Clear(Color.SkyBlue)
+                End Using
+                b.Save(strFile, Imaging.ImageFormat.Jpeg)
+            End Using
+            File.SetLastWriteTime(strFile, p.Item2)
+        Next
+        Dim fi As frmImport = MyProject.Forms.frmImport
+        fi.Show()
+        fi.LstFolder.Items.Add(strDir, True)
+        Dim strMsg As String = Driving(Sub() fi.CmdSerch.PerformClick(), Function(s) DialogResult.Yes)
+        fi.Close()
+        Dim intCount As Integer
+        pOLEDBGetTJPINFO2PhotoCount(intCount)
+        Assert.True(2 = intCount, strMsg)
+
+        ' The start's desktop-shortcut question is answered No.
+        Dim m As frmPhotoMDI = MyProject.Forms.frmPhotoMDI
+        Driving(Sub()
+                    m.Show()
+                    Application.DoEvents()
+                End Sub, Function(s) DialogResult.No)
+        Return m
+    End Function
+
+    ''' <summary>
+    ''' ツール → Html: the 年月一覧 album of the two photos is written beside the settings: the
+    ''' index, the year list and the year's page with its one month.
+    ''' </summary>
+    <Fact>
+    Public Sub HtmlAlbumOfTheYearMonthList()
+        Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
+        Dim strMsg As String
+        Try
+            strMsg = Driving(Sub() m.objMenuToolsHtml.PerformClick(),
+                             Function(s) If(s.Contains("開きますか"), DialogResult.No, DialogResult.Yes),
+                             Sub(f)
+                                 Dim h As frmHtml = CType(f, frmHtml)
+                                 h.CmbBunrui.Text = "年月一覧"
+                                 h.CmdPutHtml.PerformClick()
+                                 h.CmdClose.PerformClick()
+                             End Sub)
+            Assert.True(m.Enabled)
+        Finally
+            m.Close()
+        End Try
+        Assert.Equal("Htmlを出力します. / htmlを開きますか?", strMsg)
+
+        Dim strOut As String = Path.Combine(pGetPath2AppDataRoamingGalratecAppExeRoute(), "html")
+        Dim sjis As Text.Encoding = Text.Encoding.GetEncoding("Shift-JIS")
+        Dim strIndex As String = File.ReadAllText(Path.Combine(strOut, "index_年月一覧.html"), sjis)
+        Assert.Contains("<frame src=""pageleftTop_年月一覧.html"" name=""frameLefTop""", strIndex)
+        ' The year list links to the year's page, the year's page to its month.
+        Assert.Contains("<a href=""2020.html"" target=""frameLefDown"">&nbsp;2020&nbsp;</a>",
+                        File.ReadAllText(Path.Combine(strOut, "pageleftTop_年月一覧.html"), sjis))
+        Dim strYear As String = File.ReadAllText(Path.Combine(strOut, "2020.html"), sjis)
+        Assert.Contains("<a href=""2020-05.html"" target=""frameLefDownMonth"">&nbsp;05月&nbsp;</a>", strYear)
+        Assert.Single(strYear.Split({"<a href="}, StringSplitOptions.None).Skip(1))
+    End Sub
+
+    ''' <summary>
+    ''' 文字の出力設定 (red, 大, no address), then 写真出力 of the month's two photos, shrunk to 400,
+    ''' one of them with a position and the map output on: each is written as 撮影日時 + ファイル名
+    ''' with its date in red at the top left and the shooting time; no map under Mono.
+    ''' </summary>
+    <Fact>
+    Public Sub ExportWritesCaptionedShrunkCopies()
+        Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
+        pConnectPhotoInfoMDB(pOLEDB)
+        Dim cmd = pOLEDB.CreateCommand()
+        cmd.CommandText = "UPDATE T_JPGINFO SET 緯度数値 = 35.681236, 経度数値 = 139.767125 WHERE ファイル名 = 'IMG_0002.JPG'"
+        cmd.ExecuteNonQuery()
+        pOLEDBDisConnectDB(pOLEDB)
+        Dim strOut As String = Path.Combine(Path.GetTempPath(), "out" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(strOut)
+        Dim strMsg As String
+        Try
+            Driving(Sub() m.CmdOutPut.PerformClick(), Function(s) DialogResult.OK,
+                    Sub(f)
+                        Dim o As frmOutPut = CType(f, frmOutPut)
+                        o.lblFontFolor.ForeColor = Color.Red
+                        o.CmbFontSize.Text = frmOutPut.FONT_SIZE_03
+                        o.ChkAddress.Checked = False
+                        o.CmdClose.PerformClick()
+                    End Sub)
+            Dim p As frmPutJPG = OpenExportOfTheMonth(m)
+            Assert.True(p.ChkPutMap.Checked)
+            p.TxtPath.Text = strOut
+            p.ChkGood.Checked = False
+            p.ChkOutPut.Checked = True
+            p.ChkCurtailment.Checked = True
+            p.rad400.Checked = True
+            strMsg = Driving(Sub() p.CmdPut.PerformClick(), Function(s) If(s.Contains("よろしいですか"), DialogResult.Yes, DialogResult.OK))
+            p.CmdClose.PerformClick()
+        Finally
+            m.Close()
+        End Try
+        Assert.Equal("ファイルを出力します." & vbCrLf & "よろしいですか / 終了しました." & vbCrLf & "出力先フォルダを開きます.", strMsg)
+
+        Assert.Equal({"20200502_1020_IMG_0001.jpg", "20200520_0800_IMG_0002.jpg"},
+                     Directory.GetFiles(strOut).Select(Function(x) Path.GetFileName(x)).OrderBy(Function(x) x))
+        Dim strFile As String = Path.Combine(strOut, "20200502_1020_IMG_0001.jpg")
+        Assert.Equal(#2020/05/02 10:20:30#, File.GetLastWriteTime(strFile))
+        Using b As New Bitmap(strFile)
+            Assert.Equal(New Size(400, 300), b.Size)
+            Dim IsRed = Function(x As Integer, y As Integer) b.GetPixel(x, y).R > 180 AndAlso b.GetPixel(x, y).G < 90
+            Dim intTop As Integer = 0
+            Dim intRest As Integer = 0
+            For x As Integer = 0 To 399
+                For y As Integer = 0 To 299
+                    If IsRed(x, y) Then
+                        If y < 40 AndAlso x < 250 Then intTop += 1 Else intRest += 1
+                    End If
+                Next
+            Next
+            Assert.True(intTop > 100, "red caption pixels: " & intTop)
+            Assert.Equal(0, intRest)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The photos' own folder (its name has capitals) is refused as the output folder, and nothing
+    ''' is written into it.
+    ''' </summary>
+    <Fact>
+    Public Sub ExportIntoThePhotosFolderIsRefused()
+        Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
+        Dim strMsg As String
+        Try
+            Dim p As frmPutJPG = OpenExportOfTheMonth(m)
+            p.TxtPath.Text = mstrPhotos
+            strMsg = Driving(Sub() p.CmdPut.PerformClick(), Function(s) If(s.Contains("よろしいですか"), DialogResult.No, DialogResult.OK))
+            p.CmdClose.PerformClick()
+        Finally
+            m.Close()
+        End Try
+        Assert.Equal("出力先フォルダは、入力画像ファイルのフォルダと同じです." & vbCrLf & "出力先フォルダを変更してください.", strMsg)
+        Assert.Equal(2, Directory.GetFiles(mstrPhotos).Length)
+    End Sub
+
+    ''' <summary>
+    ''' With 「いいね」のみ, only the liked photo of the two is written, and the question says so.
+    ''' </summary>
+    <Fact>
+    Public Sub ExportOfTheLikedOnly()
+        Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
+        pConnectPhotoInfoMDB(pOLEDB)
+        Dim cmd = pOLEDB.CreateCommand()
+        cmd.CommandText = "UPDATE T_JPGINFO SET いいねフラグ = 1 WHERE ファイル名 = 'IMG_0002.JPG'"
+        cmd.ExecuteNonQuery()
+        pOLEDBDisConnectDB(pOLEDB)
+        Dim strOut As String = Path.Combine(Path.GetTempPath(), "out" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(strOut)
+        Dim strMsg As String
+        Try
+            Dim p As frmPutJPG = OpenExportOfTheMonth(m)
+            p.TxtPath.Text = strOut
+            p.ChkGood.Checked = True
+            strMsg = Driving(Sub() p.CmdPut.PerformClick(), Function(s) If(s.Contains("よろしいですか"), DialogResult.Yes, DialogResult.OK))
+            p.CmdClose.PerformClick()
+        Finally
+            m.Close()
+        End Try
+        Assert.StartsWith("ファイルを出力します." & vbCrLf & "「いいね」のみ出力となっています.", strMsg)
+        Assert.Equal({"20200520_0800_IMG_0002.jpg"}, Directory.GetFiles(strOut).Select(Function(x) Path.GetFileName(x)))
+    End Sub
+End Class
