@@ -2738,9 +2738,7 @@ Public Class frmClass
 
         'Imageオブジェクトの作成
         Try
-            ' GDI+ opens the file itself, so the program's \ separators are turned into / here (Mono's
-            ' MONO_IOMAP does not reach it); Windows takes / as well.
-            Dim bmpPic As Bitmap = New Bitmap(strFile.Replace("\", "/"))
+            Dim bmpPic As Bitmap = New Bitmap(strFile)
             intBmpWidth = bmpPic.Width
             intBmpHight = bmpPic.Height
 

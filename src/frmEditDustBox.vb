@@ -819,9 +819,7 @@ Public Class frmEditDustBox
 
         SetBmp = eRetCode.ok
         Try
-            ' GDI+ opens the file itself, so the program's \ separators are turned into / here (Mono's
-            ' MONO_IOMAP does not reach it); Windows takes / as well.
-            Dim bmp = New Bitmap(strFile.Replace("\", "/"))
+            Dim bmp = New Bitmap(strFile)
 
             intWw = bmp.Width
             intHi = bmp.Height

@@ -799,9 +799,7 @@ Public Class frmEditPhotoInfo
         Dim infJPG = New pinfJPG
 
         Try
-            ' GDI+ opens the file itself, so the program's \ separators are turned into / here (Mono's
-            ' MONO_IOMAP does not reach it); Windows takes / as well.
-            Dim objBmp = New Bitmap(strFile.Replace("\", "/"))
+            Dim objBmp = New Bitmap(strFile)
             intWidth = objBmp.Width
             intHeigth = objBmp.Height
             Call pGetExifInfo(objBmp, infJPG)

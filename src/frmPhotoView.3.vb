@@ -812,9 +812,7 @@ Public Sub pDrawPhotoViewChnage(ByVal objPicPut As PictureBox, Optional ByVal bo
 
     ' Each call reads a fresh bitmap from the file. Rotation, brightness and caption are
     ' therefore applied to a clean copy, never to an image that was already changed.
-    ' GDI+ opens the file itself, so the program's \ separators are turned into / here (Mono's
-    ' MONO_IOMAP does not reach it); Windows takes / as well.
-    Dim bmpDraw As New Bitmap(lblFileJPG.Text.Replace("\", "/"))
+    Dim bmpDraw As New Bitmap(lblFileJPG.Text)
     Dim img As System.Drawing.Image = Nothing
 
     ' The size comes from the already-fitted main objPic, not from objPicPut. A 450x600 view

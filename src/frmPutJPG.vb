@@ -1083,9 +1083,7 @@ END_PROC:
                                 ' The capture is saved as JPEG, and then the address text is drawn
                                 ' onto it at size 10 in black.
                                 objBmp = basWinAPI.pCaptureWebBrowser(.objWeb)
-                                ' GDI+ writes the file itself, so \ is turned into / (MONO_IOMAP
-                                ' does not reach it).
-                                objBmp.Save(strFileJPG2.Replace("\", "/"), System.Drawing.Imaging.ImageFormat.Jpeg)
+                                objBmp.Save(strFileJPG2, System.Drawing.Imaging.ImageFormat.Jpeg)
                                 pRetVal = pJPGSetMoji(strFileJPG2, .txtAddressName.Text, 10, Color.Black, True)
 
                                 '処理日付を更新する
