@@ -1084,6 +1084,120 @@ Public Class frmHtml
                                      ByRef rPage As List(Of minfPageRightDown) _
                                      ) As eRetCode
 
+        CreateHtml06ToRightMonth = eRetCode.failed
+        Dim pError As String = ""
+        Dim strSQL As String = ""
+
+        Dim cmdSelect As New OleDb.OleDbCommand
+        Dim drSelect As OleDb.OleDbDataReader = Nothing
+        Dim bolOpen As Boolean = False
+
+        Dim strFileJpg As String = ""         '写真のファイル(file:///)
+        Dim ii As Integer = 0
+        Dim objWriter As System.IO.StreamWriter = Nothing
+
+        If rPage Is Nothing Then Exit Function
+        If pbolOLEDBConnect = False Then
+            pRetVal = pConnectPhotoInfoMDB(pOLEDB)
+            If pRetVal = eRetCode.failed Then
+                Exit Function
+            End If
+            bolOpen = True
+        End If
+
+        Try
+            For ii = 0 To rPage.Count - 1
+                ' The same FROM and WHERE as CreateHtml05ToMonth's query for strSelect, narrowed to
+                ' the page's month.
+                Select Case strSelect
+                    Case "都道府県一覧"
+                        strSQL = " FROM M_PREFECTURE AS mp "
+                        strSQL = strSQL & "   INNER JOIN (M_GEOINFO AS m "
+                        strSQL = strSQL & "      INNER JOIN T_JPGINFO AS t "
+                        strSQL = strSQL & "          ON (m.経度数値 = t.経度数値) "
+                        strSQL = strSQL & "          AND (m.緯度数値 = t.緯度数値)) "
+                        strSQL = strSQL & "       ON mp.都道府県名 = m.都道府県名"
+                        strSQL = strSQL & " Where m.都道府県名 Is Not Null"
+                        strSQL = strSQL & " AND t.ファイル削除フラグ = 0"
+                        strSQL = strSQL & " And t.ごみ箱フラグ <> 1 "
+                        strSQL = strSQL & " And  m.都道府県名 = ?"
+                    Case "アルバム一覧"
+                        strSQL = " FROM T_JPGINFO AS t "
+                        strSQL = strSQL & " Where t.ファイル削除フラグ = 0"
+                        strSQL = strSQL & " And   t.ごみ箱フラグ <> 1 "
+                        strSQL = strSQL & " And   t.アルバム名 <> '' "
+                        strSQL = strSQL & " And  t.アルバム名 = ?"
+                    Case "分類一覧"
+                        strSQL = " FROM T_JPGINFO AS t "
+                        strSQL = strSQL & " Where t.ファイル削除フラグ = 0"
+                        strSQL = strSQL & " And   t.ごみ箱フラグ <> 1 "
+                        strSQL = strSQL & " And   t.分類名 <> '' "
+                        strSQL = strSQL & " And  t.分類名 = ?"
+                End Select
+                strSQL = "SELECT t.パス名, t.ファイル名, t.撮影日, t.コメント" & strSQL
+                strSQL = strSQL & " And  Format$([撮影日DB],'YYYY') = ?"
+                strSQL = strSQL & " And  Format$([撮影日DB],'MM') = ?"
+                strSQL = strSQL & " ORDER BY t.撮影日DB"
+                ' OleDb binds the ? marks by position: KEY1, YEAR, MONTH.
+                cmdSelect.Parameters.Clear()
+                cmdSelect.Parameters.AddWithValue("@KEY1", rPage(ii).strKey1)
+                cmdSelect.Parameters.AddWithValue("@YEAR", rPage(ii).strKeyYear)
+                cmdSelect.Parameters.AddWithValue("@MONTH", rPage(ii).strKeyMonth)
+                cmdSelect.Connection = pOLEDB
+                cmdSelect.CommandText = strSQL
+                drSelect = cmdSelect.ExecuteReader()
+
+                ' The name CreateHtml05ToMonth's month links open in mNAME_LEFT_DOWN_MONTH.
+                objWriter = New System.IO.StreamWriter(pAdd_PathFileNet(strPathPut, rPage(ii).strFileHtml), False, System.Text.Encoding.GetEncoding("Shift-JIS"))
+                objWriter.WriteLine("<!DOCTYPE HTML PUBLIC "" -// W3C // DTD HTML 4.01 Transitional//EN"">")
+                objWriter.WriteLine("<html lang=" & mCHR34 & "ja" & mCHR34 & ">")
+                objWriter.WriteLine("<!-- saved from url=(0014)about:internet -->")
+                objWriter.WriteLine("<meta content=" & mCHR34 & "text/html; charset=Shift_JIS" & mCHR34 & " http-equiv=" & mCHR34 & "content-type" & mCHR34 & ">")
+                objWriter.WriteLine("<head>")
+                objWriter.WriteLine("")
+                objWriter.WriteLine("<meta http-equiv=" & mCHR34 & "Content-Type" & mCHR34 & " content=" & mCHR34 & "text/html; charset=Shift_JIS" & mCHR34 & ">")
+                objWriter.WriteLine("<meta name=" & mCHR34 & "GENERATOR" & mCHR34 & "><title>画像一覧</title>")
+                objWriter.WriteLine("")
+                objWriter.WriteLine("<style type=" & mCHR34 & "text/css" & mCHR34 & ">")
+                objWriter.WriteLine("<!--")
+                objWriter.WriteLine("H1.TITLE {")
+                objWriter.WriteLine("font-size : 8 pt;")
+                objWriter.WriteLine("font-family : " & mCHR34 & "MS UI Gothic" & mCHR34 & ";")
+                objWriter.WriteLine("color : #009933;")
+                objWriter.WriteLine("}")
+                objWriter.WriteLine("-->")
+                objWriter.WriteLine("</style>")
+                objWriter.WriteLine("</head>")
+                objWriter.WriteLine("<body alink=" & mCHR34 & "#ff0000" & mCHR34 & " bgcolor=" & mCHR34 & "#faf7ff" & mCHR34 & " link=" & mCHR34 & "#0000ff" & mCHR34 & " vlink=" & mCHR34 & "#800080" & mCHR34 & ">")
+                objWriter.WriteLine("<br>")
+                objWriter.WriteLine(rPage(ii).strKey1 & "&nbsp;" & rPage(ii).strKeyYear & "/" & rPage(ii).strKeyMonth)
+                objWriter.WriteLine("<br>")
+                Do While drSelect.Read()
+                    ' The photos sit outside strPathPut, so they are referenced by a file:/// URL.
+                    strFileJpg = New Uri(pAdd_PathFile(pIn2String(drSelect("パス名"), False, ""), pIn2String(drSelect("ファイル名"), False, ""))).AbsoluteUri
+                    ' A click shows the photo in the right-hand frame, frameRightDown.
+                    objWriter.WriteLine("<a href=" & mCHR34 & strFileJpg & mCHR34 & " target=" & mCHR34 & "frameRightDown" & mCHR34 & ">" & _
+                                        "<img src=" & mCHR34 & strFileJpg & mCHR34 & " width=" & mCHR34 & "80" & mCHR34 & "></a><br>")
+                    objWriter.WriteLine(pIn2String(drSelect("撮影日"), False, "yyyy/MM/dd HH:mm") & "<br>")
+                    objWriter.WriteLine(pIn2String(drSelect("コメント"), False, "") & "<br>")
+                    objWriter.WriteLine("<font size=" & mCHR34 & "-2" & mCHR34 & "<a>&nbsp</a></font><br>")
+                Loop
+                drSelect.Close()
+                objWriter.WriteLine("")
+                objWriter.WriteLine("<br>")
+                objWriter.WriteLine("</body>")
+                objWriter.WriteLine("</html>")
+                objWriter.Close()
+            Next
+            CreateHtml06ToRightMonth = eRetCode.ok
+        Catch ex As Exception
+            pError = "CreateHtml06ToRightMonthでエラーがありました."
+            pError += vbCrLf & " " & ex.Message
+            pError += vbCrLf & "のエラーがありました."
+            MessageBox.Show(Me, pError, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+        End Try
+        ' Only a connection opened here is closed.
+        If bolOpen Then Call pOLEDBDisConnectDB(pOLEDB)
     End Function
 
 End Class

@@ -94,27 +94,33 @@ Public Class AlbumExportTests
     End Function
 
     ''' <summary>
+    ''' ツール → Html with the grouping strSelect, the album not opened; closes the main window.
+    ''' Returns the message texts.
+    ''' </summary>
+    Private Shared Function MakeHtmlAlbum(m As frmPhotoMDI, strSelect As String) As String
+        Try
+            MakeHtmlAlbum = Driving(Sub() m.objMenuToolsHtml.PerformClick(),
+                                    Function(s) If(s.Contains("開きますか"), DialogResult.No, DialogResult.Yes),
+                                    Sub(f)
+                                        Dim h As frmHtml = CType(f, frmHtml)
+                                        h.CmbBunrui.Text = strSelect
+                                        h.CmdPutHtml.PerformClick()
+                                        h.CmdClose.PerformClick()
+                                    End Sub)
+            Assert.True(m.Enabled)
+        Finally
+            m.Close()
+        End Try
+    End Function
+
+    ''' <summary>
     ''' ツール → Html: the 年月一覧 album of the two photos is written beside the settings: the
     ''' index, the year list and the year's page with its one month.
     ''' </summary>
     <Fact>
     Public Sub HtmlAlbumOfTheYearMonthList()
         Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
-        Dim strMsg As String
-        Try
-            strMsg = Driving(Sub() m.objMenuToolsHtml.PerformClick(),
-                             Function(s) If(s.Contains("開きますか"), DialogResult.No, DialogResult.Yes),
-                             Sub(f)
-                                 Dim h As frmHtml = CType(f, frmHtml)
-                                 h.CmbBunrui.Text = "年月一覧"
-                                 h.CmdPutHtml.PerformClick()
-                                 h.CmdClose.PerformClick()
-                             End Sub)
-            Assert.True(m.Enabled)
-        Finally
-            m.Close()
-        End Try
-        Assert.Equal("Htmlを出力します. / htmlを開きますか?", strMsg)
+        Assert.Equal("Htmlを出力します. / htmlを開きますか?", MakeHtmlAlbum(m, "年月一覧"))
 
         Dim strOut As String = Path.Combine(pGetPath2AppDataRoamingGalratecAppExeRoute(), "html")
         Dim sjis As Text.Encoding = Text.Encoding.GetEncoding("Shift-JIS")
@@ -126,6 +132,43 @@ Public Class AlbumExportTests
         Dim strYear As String = File.ReadAllText(Path.Combine(strOut, "2020.html"), sjis)
         Assert.Contains("<a href=""2020-05.html"" target=""frameLefDownMonth"">&nbsp;05月&nbsp;</a>", strYear)
         Assert.Single(strYear.Split({"<a href="}, StringSplitOptions.None).Skip(1))
+    End Sub
+
+    ''' <summary>
+    ''' 分類一覧 album, both photos in the 分類 旅行 with a comment and IMG_0002 moved to 2020/06:
+    ''' each month link of the year's page points at a written page that shows that month's photo
+    ''' alone, with its shooting date and comment.
+    ''' </summary>
+    <Fact>
+    Public Sub HtmlAlbumOfTheClassListWritesItsMonthPages()
+        Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
+        pConnectPhotoInfoMDB(pOLEDB)
+        Dim cmd = pOLEDB.CreateCommand()
+        cmd.CommandText = "UPDATE T_JPGINFO SET 分類名 = ?, コメント = ?"
+        cmd.Parameters.AddWithValue("@分類名", "旅行")
+        cmd.Parameters.AddWithValue("@コメント", "海辺にて")
+        cmd.ExecuteNonQuery()
+        cmd.Parameters.Clear()
+        cmd.CommandText = "UPDATE T_JPGINFO SET 撮影日 = ?, 撮影日DB = ? WHERE ファイル名 = ?"
+        cmd.Parameters.AddWithValue("@撮影日", #2020/06/20 08:00:00#)
+        cmd.Parameters.AddWithValue("@撮影日DB", #2020/06/20 08:00:00#)
+        cmd.Parameters.AddWithValue("@ファイル名", "IMG_0002.JPG")
+        cmd.ExecuteNonQuery()
+        pOLEDBDisConnectDB(pOLEDB)
+        Assert.Equal("Htmlを出力します. / htmlを開きますか?", MakeHtmlAlbum(m, "分類一覧"))
+
+        Dim strOut As String = Path.Combine(pGetPath2AppDataRoamingGalratecAppExeRoute(), "html")
+        Dim sjis As Text.Encoding = Text.Encoding.GetEncoding("Shift-JIS")
+        Dim strYear As String = File.ReadAllText(Path.Combine(strOut, "旅行-2020.html"), sjis)
+        For Each p In {("05", "IMG_0001.JPG", "2020/05/02 10:20", "IMG_0002.JPG"), ("06", "IMG_0002.JPG", "2020/06/20 08:00", "IMG_0001.JPG")}
+            Assert.Contains("<a href=""旅行-2020-" & p.Item1 & ".html"" target=""frameLefDownMonth"">", strYear)
+            Dim strMonth As String = File.ReadAllText(Path.Combine(strOut, "旅行-2020-" & p.Item1 & ".html"), sjis)
+            Assert.Contains("<img src=""" & New Uri(Path.Combine(mstrPhotos, p.Item2)).AbsoluteUri & """", strMonth)
+            Assert.Single(strMonth.Split({"<img "}, StringSplitOptions.None).Skip(1))
+            Assert.DoesNotContain(p.Item4, strMonth)
+            Assert.Contains(p.Item3, strMonth)
+            Assert.Contains("海辺にて", strMonth)
+        Next
     End Sub
 
     ''' <summary>
