@@ -451,7 +451,9 @@ Module basFile
       pAdd_PathFile = strPath & strFile
       Exit Function
     Else
-      pAdd_PathFile = strPath & "\" & strFile
+      ' The separator is the system's: under Mono the picture files are opened by libgdiplus,
+      ' which does not map "\" as the managed file calls do.
+      pAdd_PathFile = strPath & Path.DirectorySeparatorChar & strFile
       Exit Function
     End If
 
@@ -964,8 +966,9 @@ Module basFile
     Try
       System.Diagnostics.Process.Start(strPath)
     Catch ex As Exception
-      ' If the path cannot be opened, the C: drive root is opened instead.
-      Process.Start("C:\")
+      ' If the path cannot be opened, the C: drive root is opened instead (Windows only: Mono
+      ' has no C: and would throw out of the caller).
+      If Environment.OSVersion.Platform = PlatformID.Win32NT Then Process.Start("C:\")
     End Try
   End Sub
 
@@ -1171,11 +1174,11 @@ Module basFile
       If Extends(i) <> "*." Then
         Try
           If bolSubFolder Then
-            ' With a pattern such as "*.jpg", GetFiles also returns extensions that begin with
-            ' those three letters, like "jpgx". Items that overlap list a file more than once.
-            f = System.IO.Directory.GetFiles(strPath, Extends(i), System.IO.SearchOption.AllDirectories)
+            ' The pattern is matched in any letter case (Mono's GetFiles pattern is case-sensitive,
+            ' cameras write .JPG). Items that overlap list a file more than once.
+            f = Array.FindAll(System.IO.Directory.GetFiles(strPath, "*", System.IO.SearchOption.AllDirectories), Function(s) LCase(s) Like LCase(Extends(i)))
           Else
-            f = System.IO.Directory.GetFiles(strPath, Extends(i), System.IO.SearchOption.TopDirectoryOnly)
+            f = Array.FindAll(System.IO.Directory.GetFiles(strPath, "*", System.IO.SearchOption.TopDirectoryOnly), Function(s) LCase(s) Like LCase(Extends(i)))
           End If
           If f.Length <> 0 Then
             ' iii is the next free index. The array is resized to exactly the files found so far,
