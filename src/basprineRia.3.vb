@@ -59,7 +59,7 @@ Partial Module basprineRia
                     ' call returns failed.
                     rInfJPG.infJPG.datPhoto = CDate(pDR.Item("撮影日DB")) 'Date=6
                     rInfJPG.infJPG.objBmp = Nothing '写真
-                    rInfJPG.infJPG.infF.FullName = pAdd_PathFileNet(pIn2String(pDR.Item("パス名")), pIn2String(pDR.Item("ファイル名")))
+                    rInfJPG.infJPG.infF.FullName = pAdd_PathFile(pIn2String(pDR.Item("パス名")), pIn2String(pDR.Item("ファイル名")))
                     rInfJPG.infJPG.infF.Name = pIn2String(pDR.Item("ファイル名"))
                     rInfJPG.infJPG.infF.Size = CDbl(pIn2String(pDR.Item("ファイルサイズ")))
                     rInfJPG.dblIdo = rInfJPG.infJPG.dblIdo

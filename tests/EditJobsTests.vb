@@ -55,9 +55,11 @@ Public Class EditJobsTests
             For Each v As Object In values
                 cmd.Parameters.AddWithValue("?", v)
             Next
+            ' The columns are read by the names listed between SELECT and FROM.
+            Dim strCols() As String = strSQL.Substring(7, strSQL.IndexOf(" FROM ") - 7).Split(","c).Select(Function(c) c.Trim()).ToArray()
             Dim r = cmd.ExecuteReader()
             While r.Read()
-                rows.Add(Enumerable.Range(0, r.FieldCount).ToDictionary(Function(i) r.GetName(i), Function(i) r(i)))
+                rows.Add(strCols.ToDictionary(Function(c) c, Function(c) r(c)))
             End While
             r.Close()
         Finally
