@@ -225,9 +225,7 @@ Public Class EditJobsTests
         Dim strDir As String = ImportPhotos(#2021/05/01 10:00#, #2021/05/02 10:00#, #2021/05/03 10:00#)
         Try
             ListFirstMonth()
-            ' The first photo turned sepia in the photo view. It is clicked again first: the view's
-            ' first drawing after a list load fails on Mono and leaves its colour box inactive.
-            SelectPhoto(0)
+            ' The first photo, shown in the photo view, is turned sepia there.
             Forms.frmPhotoView.CmbColor.SelectedIndex = 2
             Assert.Equal("セピア", Query("SELECT 色変換 FROM T_JPGINFO WHERE ファイルキー = ?", Key(strDir, 1))(0)("色変換"))
             Forms.frmPhotoMDI.objMenuToolsEditPhotoInfo.PerformClick()
