@@ -1,0 +1,470 @@
+Imports System.Collections.Generic
+Imports System.IO
+
+''' <summary>
+''' The editing jobs, each through the program's own forms as the menus join them: the dust box,
+''' the bulk photo editor, the shooting date, titles, address maintenance and bookmarks.
+''' </summary>
+Public Class EditJobsTests
+
+    Private Shared ReadOnly Property Forms As Global.talviLor.My.MyProject.MyForms
+        Get
+            Return Global.talviLor.My.MyProject.Forms
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Runs the action. A timer on this thread hands each modal window it opens to onDialog (a
+    ''' dialog of the program, which must close it) or answers a message box with the button of
+    ''' the given result. Returns the message boxes' texts.
+    ''' </summary>
+    Private Shared Function Modal(action As Action, answer As DialogResult, Optional onDialog As Action(Of Form) = Nothing) As String
+        Dim lst As New List(Of String)
+        Dim seen As New HashSet(Of Form)
+        Using tmr As New Timer With {.Interval = 150}
+            AddHandler tmr.Tick,
+                Sub()
+                    Dim f As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal AndAlso Not seen.Contains(x))
+                    If f Is Nothing Then Exit Sub
+                    seen.Add(f)
+                    If onDialog IsNot Nothing AndAlso f.Name.StartsWith("frm") Then
+                        ' Run from the dialog's own loop, so this timer ticks again for its boxes.
+                        f.BeginInvoke(Sub() onDialog(f))
+                        Exit Sub
+                    End If
+                    ' Mono's message box draws its text itself and keeps it in a field.
+                    Dim fld = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                    lst.Add(If(fld Is Nothing, f.Text, CStr(fld.GetValue(f))))
+                    Dim btn As Button = f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text = answer.ToString())
+                    If btn Is Nothing Then f.Close() Else btn.PerformClick()
+                End Sub
+            tmr.Start()
+            action()
+            tmr.Stop()
+        End Using
+        Return String.Join(" / ", lst)
+    End Function
+
+    ''' <summary>The rows of a SELECT on the program's database, through its connection.</summary>
+    Private Shared Function Query(strSQL As String, ParamArray values() As Object) As List(Of Dictionary(Of String, Object))
+        Dim rows As New List(Of Dictionary(Of String, Object))
+        Assert.Equal(eRetCode.ok, pConnectPhotoInfoMDB(pOLEDB))
+        Try
+            Dim cmd = pOLEDB.CreateCommand()
+            cmd.CommandText = strSQL
+            For Each v As Object In values
+                cmd.Parameters.AddWithValue("?", v)
+            Next
+            ' The columns are read by the names listed between SELECT and FROM.
+            Dim strCols() As String = strSQL.Substring(7, strSQL.IndexOf(" FROM ") - 7).Split(","c).Select(Function(c) c.Trim()).ToArray()
+            Dim r = cmd.ExecuteReader()
+            While r.Read()
+                rows.Add(strCols.ToDictionary(Function(c) c, Function(c) r(c)))
+            End While
+            r.Close()
+        Finally
+            pOLEDBDisConnectDB(pOLEDB)
+        End Try
+        Return rows
+    End Function
+
+    ''' <summary>
+    ''' Makes small JPEG photos IMG_0001.jpg, ... in a new folder, one for each date (their file
+    ''' time, as photos without EXIF are dated), and imports the folder through the import
+    ''' dialog's search. Returns the folder.
+    ''' </summary>
+    Private Shared Function ImportPhotos(ParamArray dates() As Date) As String
+        Dim strDir As String = Path.Combine(Path.GetTempPath(), "talviLor-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(strDir)
+        For i As Integer = 0 To dates.Length - 1
+            Dim strFile As String = Path.Combine(strDir, "IMG_" & (i + 1).ToString("0000") & ".jpg")
+            Using bmp As New Bitmap(64, 48)
+                Using g As Graphics = Graphics.FromImage(bmp)
+                    g.Clear(Color.FromArgb(60 * i Mod 256, 120, 200))
+                End Using
+                bmp.Save(strFile, Imaging.ImageFormat.Jpeg)
+            End Using
+            File.SetLastWriteTime(strFile, dates(i))
+        Next
+        Forms.frmImport.Show()
+        Forms.frmImport.LstFolder.Items.Add(strDir, True)
+        Assert.Equal("指定フォルダの写真ファイルを検索します. / 終了しました.", Modal(Sub() Forms.frmImport.CmdSerch.PerformClick(), DialogResult.Yes))
+        Forms.frmImport.Close()
+        Return strDir
+    End Function
+
+    ''' <summary>The file key the program gives a photo: its name, "_" and its size.</summary>
+    Private Shared Function Key(strDir As String, intNo As Integer) As String
+        Dim fi As New FileInfo(Path.Combine(strDir, "IMG_" & intNo.ToString("0000") & ".jpg"))
+        Return fi.Name & "_" & fi.Length
+    End Function
+
+    ''' <summary>
+    ''' Opens the photo view and the list window and lists the first month of the 年月 tree, as a
+    ''' click on the tree does; the first photo is selected and shown.
+    ''' </summary>
+    Private Shared Sub ListFirstMonth()
+        Forms.frmPhotoView.Show()
+        Forms.frmClass.Show()
+        Forms.frmClass.lblClassName.Text = "年月一覧"
+        Forms.frmClass.ChkCharacter.Checked = True
+        Forms.frmClass.CmbDateWhere.Text = "全て"
+        Forms.frmClass.pLoadList(True)
+        Forms.frmClass.objTree.SelectedNode = Forms.frmClass.objTree.Nodes(0).Nodes(0)
+    End Sub
+
+    Private Shared Sub CloseList()
+        Forms.frmClass.Close()
+        Forms.frmPhotoView.Close()
+    End Sub
+
+    ''' <summary>Selects one photo of the list, as a click on it does.</summary>
+    Private Shared Sub SelectPhoto(intIndex As Integer)
+        Forms.frmClass.LstFile.ClearSelected()
+        Forms.frmClass.LstFile.SelectedIndex = intIndex
+    End Sub
+
+    ''' <summary>Double-clicks a cell of a grid.</summary>
+    Private Shared Sub DoubleClickCell(grid As DataGridView, intCol As Integer, intRow As Integer)
+        GetType(DataGridView).GetMethod("OnCellDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(grid, {New DataGridViewCellEventArgs(intCol, intRow)})
+    End Sub
+
+    ''' <summary>Clicks a control that is not a button (a label).</summary>
+    Private Shared Sub Click(c As Control)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Double-clicks a control.</summary>
+    Private Shared Sub DoubleClick(c As Control)
+        GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>A photo's ごみ箱フラグ and ファイル削除フラグ, e.g. "10" for a binned photo.</summary>
+    Private Shared Function Flags(strKey As String) As String
+        Dim r = Query("SELECT ごみ箱フラグ, ファイル削除フラグ FROM T_JPGINFO WHERE ファイルキー = ?", strKey)(0)
+        Return r("ごみ箱フラグ").ToString & r("ファイル削除フラグ").ToString
+    End Function
+
+    ''' <summary>
+    ''' The bin: the list window's bin button and the photo view's take photos out of the list;
+    ''' ごみ箱の整理 lists them, brings one back and deletes the other's file.
+    ''' </summary>
+    <Fact>
+    Public Sub DustBoxBinsPhotosAndBringsThemBackOrDeletesThem()
+        FreshDatabase()
+        Dim strDir As String = ImportPhotos(#2021/04/01 10:00#, #2021/04/02 10:00#, #2021/04/03 10:00#)
+        Try
+            Dim strKey2 As String = Key(strDir, 2)
+            ' The first photo is liked and turned sepia; it keeps both through the bin.
+            Assert.Equal(eRetCode.ok, pOLEDBUpdateTJPGINFOGood(Key(strDir, 1), 1))
+            Assert.Equal(eRetCode.ok, pOLEDBUpdateTJPGINFOColor(Key(strDir, 1), "セピア"))
+            ListFirstMonth()
+            Assert.Equal(3, Forms.frmClass.LstFile.Items.Count)
+            Assert.Equal(Key(strDir, 1), Forms.frmPhotoView.lblKey.Text)
+            Forms.frmClass.cmdDustBox.PerformClick()
+            Assert.Equal(pMSG_DUSTBOX_OUT, Forms.frmPhotoView.CmdDustBox.Text)
+            SelectPhoto(1)
+            Assert.Equal(pMSG_DUSTBOX_IN, Forms.frmPhotoView.CmdDustBox.Text)
+            Forms.frmPhotoView.CmdDustBox.PerformClick()
+            Assert.Equal("10", Flags(Key(strDir, 1)))
+            Assert.Equal("10", Flags(strKey2))
+            Forms.frmClass.CmdRefreshFileList.PerformClick()
+            Assert.Equal(1, Forms.frmClass.LstFile.Items.Count)
+
+            Forms.frmPhotoMDI.objMenuToolsEditPhotoDustBox.PerformClick()
+            Dim frm As frmEditDustBox = Forms.frmEditDustBox
+            Assert.True(frm.Visible)
+            Assert.Equal("ごみ箱の整理", frm.Text)
+            Assert.Equal("", Modal(Sub() frm.CmdDustBoxFind.PerformClick(), DialogResult.OK))
+            Assert.Equal(2, frm.objGrid.RowCount)
+            Assert.Equal(Key(strDir, 1), frm.objGrid(3, 0).Value)
+            Assert.Equal({"○", ""}, frm.objGrid.Rows.Cast(Of DataGridViewRow).Select(Function(r) pIn2String(r.Cells(6).Value)))
+            ' Double-clicking the first row's ごみ箱 mark takes it off; 戻す brings that photo back.
+            DoubleClickCell(frm.objGrid, 2, 0)
+            Assert.Equal("変更", frm.objGrid(1, 0).Value)
+            frm.CmdSave.PerformClick()
+            Assert.Equal("00", Flags(Key(strDir, 1)))
+            Dim row = Query("SELECT いいねフラグ, 色変換 FROM T_JPGINFO WHERE ファイルキー = ?", Key(strDir, 1))(0)
+            Assert.Equal("1 セピア", row("いいねフラグ").ToString & " " & row("色変換").ToString)
+            ' The full delete removes the file of the photo still marked, keeps its row flagged, and
+            ' the reload finds the bin empty.
+            Assert.Equal("ごみ箱フラグのファイルを完全削除します." & vbCrLf & "写真が消えますが宜しいですか。 / 本当に削除します.宜しいですか. / ごみ箱は空でした.",
+                         Modal(Sub() frm.CmdDelete.PerformClick(), DialogResult.Yes))
+            Assert.False(File.Exists(Path.Combine(strDir, "IMG_0002.jpg")))
+            Assert.Equal("01", Flags(strKey2))
+            frm.CmdClose.PerformClick()
+            Assert.False(pbolLoadFormEditDustBox)
+
+            Forms.frmClass.CmdRefreshFileList.PerformClick()
+            Assert.Equal(2, Forms.frmClass.LstFile.Items.Count)
+
+            ' With ごみ箱 shown in the list, a binned photo is listed and its button brings it back.
+            SelectPhoto(1)
+            Forms.frmClass.cmdDustBox.PerformClick()
+            Forms.frmPhotoView.ChkDustBox.Checked = True
+            Assert.Equal(2, Forms.frmClass.LstFile.Items.Count)
+            SelectPhoto(1)
+            Assert.Equal(pMSG_DUSTBOX_OUT, Forms.frmPhotoView.CmdDustBox.Text)
+            Forms.frmPhotoView.CmdDustBox.PerformClick()
+            Assert.Equal("00", Flags(Key(strDir, 3)))
+            Forms.frmPhotoView.ChkDustBox.Checked = False
+        Finally
+            CloseList()
+            Directory.Delete(strDir, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The bulk editor takes in the listed photos; typed cells and a double-click on いいね mark their
+    ''' rows 変更, and 保存 writes those rows only.
+    ''' </summary>
+    <Fact>
+    Public Sub BulkEditorWritesTheChangedRows()
+        FreshDatabase()
+        Dim strDir As String = ImportPhotos(#2021/05/01 10:00#, #2021/05/02 10:00#, #2021/05/03 10:00#)
+        Try
+            ListFirstMonth()
+            ' The first photo, shown in the photo view, is turned sepia there.
+            Forms.frmPhotoView.CmbColor.SelectedIndex = 2
+            Assert.Equal("セピア", Query("SELECT 色変換 FROM T_JPGINFO WHERE ファイルキー = ?", Key(strDir, 1))(0)("色変換"))
+            Forms.frmPhotoMDI.objMenuToolsEditPhotoInfo.PerformClick()
+            Dim frm As frmEditPhotoInfo = Forms.frmEditPhotoInfo
+            Assert.True(pbolLoadFormPhotoInfo)
+            frm.CmdSerch.PerformClick()
+            Assert.Equal(3, frm.objGrid.RowCount)
+            Assert.Equal(Key(strDir, 3), frm.objGrid(3, 2).Value)
+            ' The hidden path column feeds the photo view; the thumbnail is made from it.
+            Assert.Equal(Path.Combine(strDir, "IMG_0001.jpg"), frm.objGrid(13, 0).Value)
+            Assert.IsType(Of Bitmap)(frm.objGrid(4, 0).Value)
+            frm.objGrid(8, 0).Value = "旅行"
+            frm.objGrid(8, 1).Value = "旅行"
+            DoubleClickCell(frm.objGrid, 6, 2)
+            Assert.Equal({"変更", "変更", "変更"}, frm.objGrid.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(1).Value))
+            frm.CmdSave.PerformClick()
+
+            Assert.Equal({"", "", ""}, frm.objGrid.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(1).Value))
+            Dim rows = Query("SELECT アルバム名, いいねフラグ, 色変換 FROM T_JPGINFO ORDER BY ファイル名")
+            Assert.Equal({"旅行", "旅行", ""}, rows.Select(Function(r) pIn2String(r("アルバム名"))))
+            Assert.Equal({"0", "0", "1"}, rows.Select(Function(r) r("いいねフラグ").ToString))
+            Assert.Equal("セピア", rows(0)("色変換"))
+            ' The album list the cells' panel offers now holds the new name.
+            Assert.Contains("旅行", frm.LstAlbum.Items.Cast(Of Object).Select(Function(o) o.ToString))
+            frm.CmdClose.PerformClick()
+            Assert.False(pbolLoadFormPhotoInfo)
+        Finally
+            CloseList()
+            Directory.Delete(strDir, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A double-click on the photo view's shooting date opens 写真日付の変更 with the saved date; it
+    ''' refuses a day the month does not have and saves a good date to every selected photo.
+    ''' </summary>
+    <Fact>
+    Public Sub ShootingDateIsSavedToTheSelectedPhotos()
+        FreshDatabase()
+        Dim strDir As String = ImportPhotos(#2021/06/01 10:00#, #2021/06/02 11:30:15#, #2021/06/03 10:00#)
+        Try
+            ListFirstMonth()
+            SelectPhoto(1)
+            Forms.frmClass.LstFile.SetSelected(2, True)
+            Dim lstShown As New List(Of String)
+            Dim strMsg As String = Modal(Sub() DoubleClick(Forms.frmPhotoView.lblDatePhoto), DialogResult.Yes,
+                Sub(f)
+                    Dim frm As frmPhotoDate = CType(f, frmPhotoDate)
+                    lstShown.Add(String.Join(" ", {frm.TxtDateYY, frm.TxtDateMM, frm.TxtDateDD, frm.TxtTimeHH, frm.TxtTimeMM, frm.TxtTimeSS}.Select(Function(t) t.Text)))
+                    frm.TxtDateYY.Text = "2020" : frm.TxtDateMM.Text = "02" : frm.TxtDateDD.Text = "30"
+                    frm.CmdSave.PerformClick()
+                    Assert.True(frm.Visible)
+                    frm.TxtDateDD.Text = "29"
+                    frm.CmdSave.PerformClick()
+                End Sub)
+            Assert.Equal({"2021 06 02 11 30 15"}, lstShown)
+            Assert.Equal("年月日" & vbCrLf & "日付として正しくありません. / 複数の写真に撮影日を保存します.", strMsg)
+            Assert.Equal("2020/02/29 11:30:15", Forms.frmPhotoView.lblDatePhoto.Text)
+            Dim rows = Query("SELECT 撮影日DB FROM T_JPGINFO ORDER BY ファイル名")
+            Assert.Equal({#2021/06/01 10:00#, #2020/02/29 11:30:15#, #2020/02/29 11:30:15#}, rows.Select(Function(r) CDate(r("撮影日DB"))))
+            Assert.True(Forms.frmPhotoMDI.Enabled)
+        Finally
+            CloseList()
+            Directory.Delete(strDir, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The menu タイトル opens frmTitle: a new title is saved and shown on both forms;
+    ''' おすすめ度's value list takes an added value and loses a deleted one, and closing hands the
+    ''' list to the photo view's combo box.
+    ''' </summary>
+    <Fact>
+    Public Sub TitlesAndValueListsAreSavedAndHandedToThePhotoView()
+        FreshDatabase()
+        Forms.frmPhotoView.Show()
+        Try
+            Forms.frmPhotoMDI.objMenuToolsTitle.PerformClick()
+            Dim frm As frmTitle = Forms.frmTitle
+            Assert.True(frm.Visible)
+            Assert.True(pbolLoadFormTitle)
+            frm.TxtTitle01.Text = "評価"
+            frm.CmdSave.PerformClick()
+            Assert.Equal("評価", frm.LblTitle01.Text)
+            Assert.Equal("評価", Forms.frmPhotoView.LblTitle01.Text)
+            Assert.Equal("評価", Query("SELECT タイトル FROM M_TITLE WHERE ID = 1")(0)("タイトル"))
+
+            Click(frm.LblTitleSet01)
+            Assert.Equal("評価", frm.lblTitleCurrent.Text)
+            For Each strValue As String In {"また行く", "もう行かない"}
+                frm.TxtAtai.Text = strValue
+                frm.CmdAdd.PerformClick()
+            Next
+            frm.LstAtai.SelectedItem = "もう行かない"
+            frm.CmdDel.PerformClick()
+            Dim lstValues = Query("SELECT 値 FROM M_NAMELIST WHERE 分類 = 'おすすめ度'").Select(Function(r) r("値").ToString).ToList()
+            Assert.Contains("また行く", lstValues)
+            Assert.DoesNotContain("もう行かない", lstValues)
+            frm.CmdClose.PerformClick()
+            Assert.False(pbolLoadFormTitle)
+            Assert.Contains("また行く", Forms.frmPhotoView.CmbOsusume.Items.Cast(Of Object).Select(Function(o) o.ToString))
+            ' The photo view's fixed lists are filled again, not doubled.
+            Assert.Equal({"", "☆", "☆☆", "☆☆☆"}, Forms.frmPhotoView.CmbStar.Items.Cast(Of Object).Select(Function(o) o.ToString))
+            Assert.DoesNotContain("もう行かない", Forms.frmPhotoView.CmbOsusume.Items.Cast(Of Object).Select(Function(o) o.ToString))
+        Finally
+            Forms.frmPhotoView.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' 住所登録 on the map opens frmBookMark: a new name is saved for the clicked position and listed
+    ''' on the map; a name already listed is refused; with the map showing a bookmark, the dialog
+    ''' opens in 変更 mode with the name fixed and moves that bookmark to the new position; the list's
+    ''' 削除 takes it off again.
+    ''' </summary>
+    <Fact>
+    Public Sub BookmarkIsSavedRefusedMovedAndDeleted()
+        FreshDatabase()
+        Dim frmM As frmMap = Forms.frmMap
+        ' Mono's WebBrowser (the map) fails to paint its background here; without a handler Mono
+        ' ends the application on such an error, where .NET would show it.
+        Dim onError As Threading.ThreadExceptionEventHandler = Sub(o, ev) Return
+        AddHandler Application.ThreadException, onError
+        frmM.Show()
+        Try
+            Dim lstMode As New List(Of String)
+            Dim Register = Function(strIdo As String, strName As String, strBookMark As String) As String
+                               frmM.TxtIdoClick.Text = strIdo
+                               frmM.TxtKeidoClick.Text = "139.7671"
+                               frmM.txtAddressName.Text = "東京都千代田区丸の内1丁目"
+                               frmM.TxtPrif.Text = "東京都"
+                               frmM.TxtBookMark.Text = strBookMark
+                               Return Modal(Sub() frmM.CmdUpDateBookMark.PerformClick(), DialogResult.OK,
+                                   Sub(f)
+                                       Dim frm As frmBookMark = CType(f, frmBookMark)
+                                       lstMode.Add(frm.lblMode.Text & " " & frm.TxtIdoPrev.Visible)
+                                       If frm.TxtBookMark.Enabled Then frm.TxtBookMark.Text = strName
+                                       frm.CmdSave.PerformClick()
+                                       If frm.Visible Then frm.Close()
+                                   End Sub)
+                           End Function
+            Assert.Equal("", Register("35.6812", "会社", ""))
+            Assert.Equal("すでに登録済みです.", Register("35.6899", "会社", ""))
+            Assert.Equal("", Register("35.6813", "", "会社"))
+            Assert.Equal({"新規 False", "新規 False", "変更 True"}, lstMode)
+
+            Dim rows = Query("SELECT 緯度数値, 住所名, 都道府県名 FROM M_GEOINFO WHERE お気に入り = '会社'")
+            Assert.Equal(1, rows.Count)
+            Assert.Equal(35.6813, CDbl(rows(0)("緯度数値")))
+            Assert.Equal("東京都", rows(0)("都道府県名"))
+            Assert.Equal({"会社", "35.6813", "139.7671"}, frmM.LstBookMark.Items.Cast(Of Object).Last().ToString.Split(ControlChars.Tab).Select(Function(x) x.Trim))
+            ' The map's list menu 削除 takes the name off the position.
+            frmM.LstBookMark.SelectedIndex = frmM.LstBookMark.Items.Count - 1
+            Assert.Equal("登録住所を削除します.", Modal(Sub() frmM.objMenuPopUpDelBookMark.PerformClick(), DialogResult.Yes))
+            Assert.Equal("", Query("SELECT お気に入り FROM M_GEOINFO")(0)("お気に入り"))
+            Assert.Equal({"<閉じる>"}, frmM.LstBookMark.Items.Cast(Of Object).Select(Function(o) o.ToString))
+        Finally
+            frmM.Close()
+            RemoveHandler Application.ThreadException, onError
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' 住所のメンテ lists the stored positions with their photo counts; 空白住所名の取得 fills a blank
+    ''' address from the reverse geocoder, an edited cell marks its row, and 保存 writes both rows;
+    ''' 選択削除 deletes only a position no photo uses; a prefecture narrows the search.
+    ''' </summary>
+    <Fact>
+    Public Sub AddressMaintenanceFetchesEditsAndSavesAddresses()
+        FreshDatabase()
+        Dim strDir As String = ImportPhotos(#2021/07/01 10:00#)
+        ' The reverse geocoder's answer, as the Google service gives it, from a socket on this machine.
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        listener.Start()
+        Dim Answer As AsyncCallback = Nothing
+        Answer = Sub(ar)
+                     Try
+                         Using client As Net.Sockets.TcpClient = listener.EndAcceptTcpClient(ar)
+                             Dim stm As Net.Sockets.NetworkStream = client.GetStream()
+                             Dim buf(8191) As Byte
+                             stm.Read(buf, 0, buf.Length)
+                             Dim body() As Byte = Text.Encoding.UTF8.GetBytes("{" & vbLf & "   ""results"" : [" & vbLf & "      {" & vbLf &
+                                 "         ""formatted_address"" : ""日本、東京都千代田区丸の内1丁目""," & vbLf & "         ""geometry"" : {}" & vbLf &
+                                 "      }" & vbLf & "   ]," & vbLf & "   ""status"" : ""OK""" & vbLf & "}")
+                             Dim head() As Byte = Text.Encoding.ASCII.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "Content-Type: application/json; charset=utf-8" & vbCrLf &
+                                 "Content-Length: " & body.Length & vbCrLf & "Connection: close" & vbCrLf & vbCrLf)
+                             stm.Write(head, 0, head.Length)
+                             stm.Write(body, 0, body.Length)
+                         End Using
+                         listener.BeginAcceptTcpClient(Answer, Nothing)
+                     Catch ex As ObjectDisposedException
+                     End Try
+                 End Sub
+        listener.BeginAcceptTcpClient(Answer, Nothing)
+        Dim strRoot As String = CStr(Global.talviLor.My.MySettings.Default("GoogleApiRoot"))
+        Global.talviLor.My.MySettings.Default("GoogleApiRoot") = "http://127.0.0.1:" & CType(listener.LocalEndpoint, Net.IPEndPoint).Port
+        Try
+            Assert.Equal(eRetCode.ok, pOLEDBUpdateTJPGINFOIdoKeido(Key(strDir, 1), "35.6812", "139.7671"))
+            Assert.Equal(eRetCode.ok, pOLEDBWriteMGEOINFO(35.6812, 139.7671, "", "", ""))
+            Assert.Equal(eRetCode.ok, pOLEDBWriteMGEOINFO(34.6863, 135.52, "大阪府大阪市中央区大手前2丁目", "大阪府", ""))
+
+            Forms.frmPhotoMDI.objMenuToolsAddress.PerformClick()
+            Dim frm As frmEditAddress = Forms.frmEditAddress
+            Assert.True(frm.Visible)
+            frm.CmdSerch.PerformClick()
+            Dim Cells = Function(intCol As Integer) frm.objGrid.Rows.Cast(Of DataGridViewRow).Select(Function(r) pIn2String(r.Cells(intCol).Value)).ToArray()
+            Assert.Equal({"34.6863", "35.6812"}, Cells(1))
+            Assert.Equal({"0", "1"}, Cells(5))
+
+            frm.CmdSetAddrName.PerformClick()
+            Assert.Equal({"大阪府大阪市中央区大手前2丁目", "東京都千代田区丸の内1丁目"}, Cells(3))
+            Assert.Equal({"", "変更"}, Cells(0))
+            frm.objGrid(6, 0).Value = "お城"
+            Assert.Equal({"変更", "変更"}, Cells(0))
+            frm.CmdSave.PerformClick()
+            Assert.Equal({"", ""}, Cells(0))
+            Dim rows = Query("SELECT 住所名, 都道府県名, お気に入り FROM M_GEOINFO ORDER BY 緯度数値")
+            Assert.Equal({"大阪府", "東京都"}, rows.Select(Function(r) r("都道府県名").ToString))
+            Assert.Equal("東京都千代田区丸の内1丁目", rows(1)("住所名"))
+            Assert.Equal("お城", rows(0)("お気に入り"))
+
+            ' 選択削除 refuses a position that photos use and deletes one that none uses.
+            frm.objGrid.CurrentCell = frm.objGrid(1, 1)
+            Assert.Equal("写真情報に登録されています." & vbCrLf & "削除できません.", Modal(Sub() frm.objDeleteSelect.PerformClick(), DialogResult.OK))
+            frm.objGrid.CurrentCell = frm.objGrid(1, 0)
+            Assert.Equal("選択の住所情報を削除します.", Modal(Sub() frm.objDeleteSelect.PerformClick(), DialogResult.Yes))
+            Assert.Equal({"削除", ""}, Cells(0))
+            Assert.Equal({"35.6812"}, Query("SELECT 緯度数値 FROM M_GEOINFO").Select(Function(r) r("緯度数値").ToString))
+
+            frm.TxtPrif.Text = "東京都"
+            frm.CmdSerch.PerformClick()
+            Assert.Equal({"35.6812"}, Cells(1))
+            frm.CmdClose.PerformClick()
+            Assert.False(pbolLoadFormAddress)
+        Finally
+            Global.talviLor.My.MySettings.Default("GoogleApiRoot") = strRoot
+            listener.Stop()
+            Directory.Delete(strDir, True)
+        End Try
+    End Sub
+
+End Class
