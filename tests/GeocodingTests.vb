@@ -3,8 +3,8 @@ Imports talviLor.My
 
 ''' <summary>
 ''' The geocoding lookups against the stand-in of stubs/geocoder (GeoStandIn): the import's
-''' address lookup, the toolbar's place-name search and 住所のメンテ's lookup. Columns 3 and 4 of
-''' 住所のメンテ's grid are its address and prefecture.
+''' address lookup and the toolbar's place-name search. (住所のメンテ's lookup is tested in
+''' EditJobsTests.)
 ''' </summary>
 Public Class GeocodingTests
     Implements IDisposable
@@ -65,21 +65,6 @@ Public Class GeocodingTests
         Assert.Equal("確認 OK", ToolbarSearch("どこにもない村"))
         Assert.Equal("", MyProject.Forms.frmMap.txtIdo.Text)
         Assert.Equal("", MyProject.Forms.frmPhotoMDI.txtIdo.Text)
-    End Sub
-
-    <Fact>
-    Public Sub AddressUpkeepFillsABlankAddressFromTheJson()
-        ' 住所のメンテ: a place without an address near Sapporo, listed, then 住所名取得 for blank rows.
-        FreshDatabase()
-        Assert.Equal(eRetCode.ok, pOLEDBWriteIdoKeido2AddressName(43.1, 141.3, "", ""))
-        Dim frm As frmEditAddress = MyProject.Forms.frmEditAddress
-        frm.Show()
-        frm.CmdSerch.PerformClick()
-        Using New GeoStandIn
-            Assert.Equal("", DatabaseTests.ModalTexts(Sub() frm.CmdSetAddrName.PerformClick()))
-        End Using
-        Assert.Equal("北海道札幌市中央区北3条西6丁目", frm.objGrid(3, 0).Value)
-        Assert.Equal("北海道", frm.objGrid(4, 0).Value)
     End Sub
 
 End Class
