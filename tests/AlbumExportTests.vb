@@ -5,39 +5,6 @@ Imports talviLor.My
 ''' <summary>The HTML album and the captioned JPEG export, on photos imported by the program.</summary>
 Public Class AlbumExportTests
 
-    ''' <summary>
-    ''' Runs the action; from a timer, answers each message box it opens by answer(its text, which
-    ''' Mono's message box keeps in msgbox_text) and hands each other modal dialog once to
-    ''' onDialog. Returns the message texts, joined by " / ".
-    ''' </summary>
-    Private Shared Function Driving(action As Action, answer As Func(Of String, DialogResult),
-                                    Optional onDialog As Action(Of Form) = Nothing) As String
-        Dim lst As New List(Of String)
-        Dim handed As New List(Of Form)
-        Using tmr As New Timer With {.Interval = 200}
-            AddHandler tmr.Tick, Sub()
-                                     For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                                         If Not f.Modal OrElse handed.Contains(f) Then Continue For
-                                         Dim fld = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                                         If fld IsNot Nothing Then
-                                             lst.Add(CStr(fld.GetValue(f)))
-                                             f.DialogResult = answer(CStr(fld.GetValue(f)))
-                                         ElseIf onDialog IsNot Nothing Then
-                                             ' Begun later, so this tick ends and the next ones answer
-                                             ' the message boxes the dialog opens.
-                                             handed.Add(f)
-                                             f.BeginInvoke(Sub() onDialog(f))
-                                         End If
-                                         Exit Sub
-                                     Next
-                                 End Sub
-            tmr.Start()
-            action()
-            tmr.Stop()
-        End Using
-        Return String.Join(" / ", lst)
-    End Function
-
     Private Shared mstrPhotos As String
 
     ''' <summary>
@@ -47,7 +14,7 @@ Public Class AlbumExportTests
     Private Shared Function OpenExportOfTheMonth(m As frmPhotoMDI) As frmPutJPG
         Dim c As frmClass = MyProject.Forms.frmClass
         c.TxtClick.Text = "2020" & vbTab & "/05 (002)"
-        Assert.Equal("", Driving(Sub() c.pLoadList(False), Function(s) DialogResult.OK))
+        Assert.Equal("", AnswerDialogs(Sub() c.pLoadList(False), DialogResult.OK))
         m.CmdPutJPG.PerformClick()
         Dim p As frmPutJPG = MyProject.Forms.frmPutJPG
         p.CmdGetFilesAll.PerformClick()
@@ -78,7 +45,7 @@ Public Class AlbumExportTests
         Dim fi As frmImport = MyProject.Forms.frmImport
         fi.Show()
         fi.LstFolder.Items.Add(strDir, True)
-        Dim strMsg As String = Driving(Sub() fi.CmdSerch.PerformClick(), Function(s) DialogResult.Yes)
+        Dim strMsg As String = AnswerDialogs(Sub() fi.CmdSerch.PerformClick(), DialogResult.Yes)
         fi.Close()
         Dim intCount As Integer
         pOLEDBGetTJPINFO2PhotoCount(intCount)
@@ -86,10 +53,10 @@ Public Class AlbumExportTests
 
         ' The start's desktop-shortcut question is answered No.
         Dim m As frmPhotoMDI = MyProject.Forms.frmPhotoMDI
-        Driving(Sub()
+        AnswerDialogs(Sub()
                     m.Show()
                     Application.DoEvents()
-                End Sub, Function(s) DialogResult.No)
+                End Sub, DialogResult.No)
         Return m
     End Function
 
@@ -99,8 +66,8 @@ Public Class AlbumExportTests
     ''' </summary>
     Private Shared Function MakeHtmlAlbum(m As frmPhotoMDI, strSelect As String) As String
         Try
-            MakeHtmlAlbum = Driving(Sub() m.objMenuToolsHtml.PerformClick(),
-                                    Function(s) If(s.Contains("開きますか"), DialogResult.No, DialogResult.Yes),
+            MakeHtmlAlbum = AnswerDialogs(Sub() m.objMenuToolsHtml.PerformClick(),
+                                    Function(f, s) If(s.Contains("開きますか"), DialogResult.No, DialogResult.Yes),
                                     Sub(f)
                                         Dim h As frmHtml = CType(f, frmHtml)
                                         h.CmbBunrui.Text = strSelect
@@ -188,7 +155,7 @@ Public Class AlbumExportTests
         Directory.CreateDirectory(strOut)
         Dim strMsg As String
         Try
-            Driving(Sub() m.CmdOutPut.PerformClick(), Function(s) DialogResult.OK,
+            AnswerDialogs(Sub() m.CmdOutPut.PerformClick(), DialogResult.OK,
                     Sub(f)
                         Dim o As frmOutPut = CType(f, frmOutPut)
                         o.lblFontFolor.ForeColor = Color.Red
@@ -203,7 +170,7 @@ Public Class AlbumExportTests
             p.ChkOutPut.Checked = True
             p.ChkCurtailment.Checked = True
             p.rad400.Checked = True
-            strMsg = Driving(Sub() p.CmdPut.PerformClick(), Function(s) If(s.Contains("よろしいですか"), DialogResult.Yes, DialogResult.OK))
+            strMsg = AnswerDialogs(Sub() p.CmdPut.PerformClick(), Function(f, s) If(s.Contains("よろしいですか"), DialogResult.Yes, DialogResult.OK))
             p.CmdClose.PerformClick()
         Finally
             m.Close()
@@ -242,7 +209,7 @@ Public Class AlbumExportTests
         Try
             Dim p As frmPutJPG = OpenExportOfTheMonth(m)
             p.TxtPath.Text = mstrPhotos
-            strMsg = Driving(Sub() p.CmdPut.PerformClick(), Function(s) If(s.Contains("よろしいですか"), DialogResult.No, DialogResult.OK))
+            strMsg = AnswerDialogs(Sub() p.CmdPut.PerformClick(), Function(f, s) If(s.Contains("よろしいですか"), DialogResult.No, DialogResult.OK))
             p.CmdClose.PerformClick()
         Finally
             m.Close()
@@ -269,7 +236,7 @@ Public Class AlbumExportTests
             Dim p As frmPutJPG = OpenExportOfTheMonth(m)
             p.TxtPath.Text = strOut
             p.ChkGood.Checked = True
-            strMsg = Driving(Sub() p.CmdPut.PerformClick(), Function(s) If(s.Contains("よろしいですか"), DialogResult.Yes, DialogResult.OK))
+            strMsg = AnswerDialogs(Sub() p.CmdPut.PerformClick(), Function(f, s) If(s.Contains("よろしいですか"), DialogResult.Yes, DialogResult.OK))
             p.CmdClose.PerformClick()
         Finally
             m.Close()

@@ -4,33 +4,6 @@ Imports System.Collections.Generic
 Public Class DatabaseTests
 
     ''' <summary>
-    ''' Runs the action; a modal window it opens (a message box) is recorded and closed by a timer
-    ''' on this thread, so the test does not hang. Returns the texts of those windows.
-    ''' </summary>
-    Friend Shared Function ModalTexts(action As Action) As String
-        Dim lst As New List(Of String)
-        Using tmr As New System.Windows.Forms.Timer
-            tmr.Interval = 200
-            AddHandler tmr.Tick, Sub()
-                                     For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                                         If f.Modal Then
-                                             Dim strText As String = f.Text
-                                             For Each c As Control In f.Controls
-                                                 strText &= " " & c.Text
-                                             Next
-                                             lst.Add(strText)
-                                             f.Close()
-                                         End If
-                                     Next
-                                 End Sub
-            tmr.Start()
-            action()
-            tmr.Stop()
-        End Using
-        Return String.Join(" / ", lst)
-    End Function
-
-    ''' <summary>
     ''' Runs SQL on the program's database through its connection pOLEDB, to set up rows or, with
     ''' strColumn, to read that column of the first row. The OleDb types are named only by
     ''' inference: System.Data.dll has them too.
@@ -77,7 +50,7 @@ Public Class DatabaseTests
         Dim shipped As SortedDictionary(Of String, String) = Schema(pAdd_PathFile(pGetExePath(), pFILE_MDB))
         Assert.False(shipped.ContainsKey("S_PHOTEFRAME"))
         Assert.DoesNotContain("色変換", shipped("T_JPGINFO").Split(","c))
-        Assert.Equal("", ModalTexts(AddressOf FreshDatabase))
+        Assert.Equal("", AnswerDialogs(AddressOf FreshDatabase))
 
         Dim before As SortedDictionary(Of String, String) = Schema(pGetMDBFile())
         Assert.Equal({"M_ADDRESS", "M_GEOINFO", "M_NAMELIST", "M_PREFECTURE", "M_TITLE", "S_PHOTEFRAME", "T_JPGINFO", "WK_M_GEOINFO"}, before.Keys)
@@ -89,7 +62,7 @@ Public Class DatabaseTests
         Assert.Equal(cols.Length, cols.Distinct().Count())
 
         ' A second start finds everything in place and changes nothing.
-        Assert.Equal("", ModalTexts(Sub() pChkTable()))
+        Assert.Equal("", AnswerDialogs(Sub() pChkTable()))
         Assert.Equal(before, Schema(pGetMDBFile()))
     End Sub
 
@@ -127,7 +100,7 @@ Public Class DatabaseTests
             Forms.frmPhotoView.ChkDustBox.Checked = False
             Forms.frmClass.CmbDateWhere.Text = "全て"
             Forms.frmClass.TxtClick.Text = "2020" & vbTab & "/05 (002)"
-            Assert.Equal("", ModalTexts(Sub() Forms.frmClass.pLoadList(True)))
+            Assert.Equal("", AnswerDialogs(Sub() Forms.frmClass.pLoadList(True)))
 
             Assert.Equal("2019: 12 (001) | 2020: 05 (002), 06 (001)", TreeText())
             ' The month's list holds the photos from the 1st up to, not including, the 1st of the next month.
@@ -141,7 +114,7 @@ Public Class DatabaseTests
 
             ' 今日: only photos imported within the last day.
             Forms.frmClass.CmbDateWhere.Text = "今日"
-            Assert.Equal("", ModalTexts(Sub() Forms.frmClass.pLoadList(True)))
+            Assert.Equal("", AnswerDialogs(Sub() Forms.frmClass.pLoadList(True)))
             Assert.Equal("2020: 05 (002), 06 (001)", TreeText())
         Finally
             Forms.frmClass.Close()
@@ -155,7 +128,7 @@ Public Class DatabaseTests
               "P.JPG_100", 100.0, #2021/03/04 05:06:07#, #2021/03/04 05:06:07#)
         Dim dblIdo As Double = 35.681236
         Dim dblKeido As Double = 139.767125
-        Dim strMsg As String = ModalTexts(
+        Dim strMsg As String = AnswerDialogs(
             Sub()
                 Dim inf As New pInftJPGinf
                 inf.bolUpDateIdoKeido = True

@@ -13,38 +13,6 @@ Public Class EditJobsTests
         End Get
     End Property
 
-    ''' <summary>
-    ''' Runs the action. A timer on this thread hands each modal window it opens to onDialog (a
-    ''' dialog of the program, which must close it) or answers a message box with the button of
-    ''' the given result. Returns the message boxes' texts.
-    ''' </summary>
-    Private Shared Function Modal(action As Action, answer As DialogResult, Optional onDialog As Action(Of Form) = Nothing) As String
-        Dim lst As New List(Of String)
-        Dim seen As New HashSet(Of Form)
-        Using tmr As New Timer With {.Interval = 150}
-            AddHandler tmr.Tick,
-                Sub()
-                    Dim f As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal AndAlso Not seen.Contains(x))
-                    If f Is Nothing Then Exit Sub
-                    seen.Add(f)
-                    If onDialog IsNot Nothing AndAlso f.Name.StartsWith("frm") Then
-                        ' Run from the dialog's own loop, so this timer ticks again for its boxes.
-                        f.BeginInvoke(Sub() onDialog(f))
-                        Exit Sub
-                    End If
-                    ' Mono's message box draws its text itself and keeps it in a field.
-                    Dim fld = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                    lst.Add(If(fld Is Nothing, f.Text, CStr(fld.GetValue(f))))
-                    Dim btn As Button = f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text = answer.ToString())
-                    If btn Is Nothing Then f.Close() Else btn.PerformClick()
-                End Sub
-            tmr.Start()
-            action()
-            tmr.Stop()
-        End Using
-        Return String.Join(" / ", lst)
-    End Function
-
     ''' <summary>The rows of a SELECT on the program's database, through its connection.</summary>
     Private Shared Function Query(strSQL As String, ParamArray values() As Object) As List(Of Dictionary(Of String, Object))
         Dim rows As New List(Of Dictionary(Of String, Object))
@@ -88,7 +56,7 @@ Public Class EditJobsTests
         Next
         Forms.frmImport.Show()
         Forms.frmImport.LstFolder.Items.Add(strDir, True)
-        Assert.Equal("指定フォルダの写真ファイルを検索します. / 終了しました.", Modal(Sub() Forms.frmImport.CmdSerch.PerformClick(), DialogResult.Yes))
+        Assert.Equal("指定フォルダの写真ファイルを検索します. / 終了しました.", AnswerDialogs(Sub() Forms.frmImport.CmdSerch.PerformClick(), DialogResult.Yes))
         Forms.frmImport.Close()
         Return strDir
     End Function
@@ -176,7 +144,7 @@ Public Class EditJobsTests
             Dim frm As frmEditDustBox = Forms.frmEditDustBox
             Assert.True(frm.Visible)
             Assert.Equal("ごみ箱の整理", frm.Text)
-            Assert.Equal("", Modal(Sub() frm.CmdDustBoxFind.PerformClick(), DialogResult.OK))
+            Assert.Equal("", AnswerDialogs(Sub() frm.CmdDustBoxFind.PerformClick(), DialogResult.OK))
             Assert.Equal(2, frm.objGrid.RowCount)
             Assert.Equal(Key(strDir, 1), frm.objGrid(3, 0).Value)
             Assert.Equal({"○", ""}, frm.objGrid.Rows.Cast(Of DataGridViewRow).Select(Function(r) pIn2String(r.Cells(6).Value)))
@@ -190,7 +158,7 @@ Public Class EditJobsTests
             ' The full delete removes the file of the photo still marked, keeps its row flagged, and
             ' the reload finds the bin empty.
             Assert.Equal("ごみ箱フラグのファイルを完全削除します." & vbCrLf & "写真が消えますが宜しいですか。 / 本当に削除します.宜しいですか. / ごみ箱は空でした.",
-                         Modal(Sub() frm.CmdDelete.PerformClick(), DialogResult.Yes))
+                         AnswerDialogs(Sub() frm.CmdDelete.PerformClick(), DialogResult.Yes))
             Assert.False(File.Exists(Path.Combine(strDir, "IMG_0002.jpg")))
             Assert.Equal("01", Flags(strKey2))
             frm.CmdClose.PerformClick()
@@ -271,7 +239,7 @@ Public Class EditJobsTests
             SelectPhoto(1)
             Forms.frmClass.LstFile.SetSelected(2, True)
             Dim lstShown As New List(Of String)
-            Dim strMsg As String = Modal(Sub() DoubleClick(Forms.frmPhotoView.lblDatePhoto), DialogResult.Yes,
+            Dim strMsg As String = AnswerDialogs(Sub() DoubleClick(Forms.frmPhotoView.lblDatePhoto), DialogResult.Yes,
                 Sub(f)
                     Dim frm As frmPhotoDate = CType(f, frmPhotoDate)
                     lstShown.Add(String.Join(" ", {frm.TxtDateYY, frm.TxtDateMM, frm.TxtDateDD, frm.TxtTimeHH, frm.TxtTimeMM, frm.TxtTimeSS}.Select(Function(t) t.Text)))
@@ -358,7 +326,7 @@ Public Class EditJobsTests
                                frmM.txtAddressName.Text = "東京都千代田区丸の内1丁目"
                                frmM.TxtPrif.Text = "東京都"
                                frmM.TxtBookMark.Text = strBookMark
-                               Return Modal(Sub() frmM.CmdUpDateBookMark.PerformClick(), DialogResult.OK,
+                               Return AnswerDialogs(Sub() frmM.CmdUpDateBookMark.PerformClick(), DialogResult.OK,
                                    Sub(f)
                                        Dim frm As frmBookMark = CType(f, frmBookMark)
                                        lstMode.Add(frm.lblMode.Text & " " & frm.TxtIdoPrev.Visible)
@@ -379,7 +347,7 @@ Public Class EditJobsTests
             Assert.Equal({"会社", "35.6813", "139.7671"}, frmM.LstBookMark.Items.Cast(Of Object).Last().ToString.Split(ControlChars.Tab).Select(Function(x) x.Trim))
             ' The map's list menu 削除 takes the name off the position.
             frmM.LstBookMark.SelectedIndex = frmM.LstBookMark.Items.Count - 1
-            Assert.Equal("登録住所を削除します.", Modal(Sub() frmM.objMenuPopUpDelBookMark.PerformClick(), DialogResult.Yes))
+            Assert.Equal("登録住所を削除します.", AnswerDialogs(Sub() frmM.objMenuPopUpDelBookMark.PerformClick(), DialogResult.Yes))
             Assert.Equal("", Query("SELECT お気に入り FROM M_GEOINFO")(0)("お気に入り"))
             Assert.Equal({"<閉じる>"}, frmM.LstBookMark.Items.Cast(Of Object).Select(Function(o) o.ToString))
         Finally
@@ -449,9 +417,9 @@ Public Class EditJobsTests
 
             ' 選択削除 refuses a position that photos use and deletes one that none uses.
             frm.objGrid.CurrentCell = frm.objGrid(1, 1)
-            Assert.Equal("写真情報に登録されています." & vbCrLf & "削除できません.", Modal(Sub() frm.objDeleteSelect.PerformClick(), DialogResult.OK))
+            Assert.Equal("写真情報に登録されています." & vbCrLf & "削除できません.", AnswerDialogs(Sub() frm.objDeleteSelect.PerformClick(), DialogResult.OK))
             frm.objGrid.CurrentCell = frm.objGrid(1, 0)
-            Assert.Equal("選択の住所情報を削除します.", Modal(Sub() frm.objDeleteSelect.PerformClick(), DialogResult.Yes))
+            Assert.Equal("選択の住所情報を削除します.", AnswerDialogs(Sub() frm.objDeleteSelect.PerformClick(), DialogResult.Yes))
             Assert.Equal({"削除", ""}, Cells(0))
             Assert.Equal({"35.6812"}, Query("SELECT 緯度数値 FROM M_GEOINFO").Select(Function(r) r("緯度数値").ToString))
 

@@ -36,10 +36,10 @@ Public Class GeocodingTests
     Private Function ToolbarSearch(strName As String) As String
         Dim frm As frmPhotoMDI = MyProject.Forms.frmPhotoMDI
         ' On an empty database the window's load offers a shortcut and the import: both are closed.
-        DatabaseTests.ModalTexts(Sub() frm.Show())
+        AnswerDialogs(Sub() frm.Show())
         frm.TxtAddressName.Text = strName
         Using New GeoStandIn
-            Return DatabaseTests.ModalTexts(Sub() frm.CmdToolConvert.PerformClick())
+            Return AnswerDialogs(Sub() frm.CmdToolConvert.PerformClick())
         End Using
     End Function
 
@@ -60,9 +60,9 @@ Public Class GeocodingTests
     Public Sub ToolbarSearchForAnUnknownNameClearsTheCoordinates()
         FreshDatabase()
         MyProject.Forms.frmMap.txtIdo.Text = "35.0214"
-        ' Both lookups find nothing: one box, the program's "not found" (Mono's message box shows
-        ' its text outside its controls); an exception would add its own box before it.
-        Assert.Equal("確認 OK", ToolbarSearch("どこにもない村"))
+        ' Both lookups find nothing: one box, the program's "not found"; an exception would add its
+        ' own box before it.
+        Assert.Equal("住所名に一致した緯度・経度がありませんでした.", ToolbarSearch("どこにもない村"))
         Assert.Equal("", MyProject.Forms.frmMap.txtIdo.Text)
         Assert.Equal("", MyProject.Forms.frmPhotoMDI.txtIdo.Text)
     End Sub

@@ -75,32 +75,6 @@ Public Class JpgInfoTests
     End Function
 
     ''' <summary>
-    ''' Runs the action while a timer answers every modal box the program shows with its Yes or OK
-    ''' button (the confirmations and the closing "終了しました.").
-    ''' </summary>
-    Private Sub AnswerDialogs(action As Action)
-        Dim tmr As New Timer With {.Interval = 200}
-        AddHandler tmr.Tick,
-            Sub()
-                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                    If f.Modal Then
-                        ' Mono's message box has plain buttons named by their text.
-                        Dim btn = f.Controls.OfType(Of Button)().FirstOrDefault(
-                            Function(b) b.Text = "Yes" OrElse b.Text = "OK")
-                        If btn IsNot Nothing Then btn.PerformClick()
-                    End If
-                Next
-            End Sub
-        tmr.Start()
-        Try
-            action()
-        Finally
-            tmr.Stop()
-            tmr.Dispose()
-        End Try
-    End Sub
-
-    ''' <summary>
     ''' The import as the user runs it: the folder checked in the list, 検索 pressed; its address
     ''' lookups go to the geocoding stand-in.
     ''' </summary>
@@ -109,7 +83,7 @@ Public Class JpgInfoTests
         frm.Show()
         frm.LstFolder.Items.Add(mstrDir, True)
         Using New GeoStandIn
-            AnswerDialogs(Sub() frm.CmdSerch.PerformClick())
+            AnswerDialogs(Sub() frm.CmdSerch.PerformClick(), DialogResult.Yes)
         End Using
         frm.Close()
     End Sub
@@ -175,7 +149,7 @@ Public Class JpgInfoTests
                               frm.CmdPut.PerformClick()
                           Catch ex As System.ComponentModel.Win32Exception
                           End Try
-                      End Sub)
+                      End Sub, DialogResult.Yes)
 
         ' The 800x600 photo taken upright is turned, and its long side cut to 400.
         Using bmp As New Bitmap(Directory.GetFiles(strOut, "*.jpg").Single())

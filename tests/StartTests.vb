@@ -11,11 +11,11 @@ Public Class StartTests
         Dim modals As New List(Of String)
         Dim children As New List(Of String)
         Dim ticks As Integer = 0
+        ' Once the import dialog has been closed (or after 30 s) and no modal window is open, a timer
+        ' notes the main window's children and closes it.
         Using tmr As New Timer With {.Interval = 300}
             AddHandler tmr.Tick, Sub()
-                                     For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                                         If f.Modal Then modals.Add(f.Name) : f.Close() : Exit Sub
-                                     Next
+                                     If Application.OpenForms.Cast(Of Form).Any(Function(f) f.Modal) Then Exit Sub
                                      ticks += 1
                                      If modals.Contains("frmImport") OrElse ticks > 100 Then
                                          children.AddRange(talviLor.My.MyProject.Forms.frmPhotoMDI.MdiChildren.Select(Function(c) c.Name))
@@ -24,7 +24,11 @@ Public Class StartTests
                                      End If
                                  End Sub
             tmr.Start()
-            talviLor.My.MyApplication.Main(New String() {})
+            AnswerDialogs(Sub() talviLor.My.MyApplication.Main(New String() {}),
+                          Function(f, s)
+                              modals.Add(f.Name)
+                              Return DialogResult.Cancel
+                          End Function)
         End Using
         Assert.Contains("frmImport", modals)
         Assert.Contains("frmClass", children)

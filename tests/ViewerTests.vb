@@ -13,16 +13,11 @@ Public Class ViewerTests
             bmp.Save(strJpg, Imaging.ImageFormat.Jpeg)
         End Using
         ' The main window shows the photo view. Its first-start import dialog, and any message box,
-        ' is closed by a timer.
-        Dim closer As New Windows.Forms.Timer With {.Interval = 200}
-        AddHandler closer.Tick, Sub()
-                                    For Each f As Form In Application.OpenForms
-                                        If f.Modal Then f.Close() : Exit For
-                                    Next
-                                End Sub
-        closer.Start()
-        MyProject.Forms.frmPhotoMDI.Show()
-        Application.DoEvents()
+        ' is closed.
+        AnswerDialogs(Sub()
+                          MyProject.Forms.frmPhotoMDI.Show()
+                          Application.DoEvents()
+                      End Sub)
         Dim view As frmPhotoView = MyProject.Forms.frmPhotoView
         Dim viewer As frmViewer = MyProject.Forms.frmViewer
         Try
@@ -44,7 +39,6 @@ Public Class ViewerTests
             Assert.False(viewer.Visible)
             Assert.Same(viewer, MyProject.Forms.frmViewer)
         Finally
-            closer.Stop()
             MyProject.Forms.frmPhotoMDI.Close()
             viewer.Close()
             pbolLoadFormViewer = False

@@ -2,28 +2,6 @@ Imports System.IO
 
 Public Class WindowsPiecesTests
 
-    ''' <summary>
-    ''' Answers the next modal message boxes in turn with the given buttons, from a timer on the UI
-    ''' thread (under Xvfb with no window manager, Form.ActiveForm stays Nothing).
-    ''' </summary>
-    Private Shared Sub AnswerMessageBoxes(ParamArray answers() As DialogResult)
-        Dim i As Integer = 0
-        Dim last As Form = Nothing
-        Dim t As New Timer With {.Interval = 200}
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms
-                                   If f.Modal AndAlso f IsNot last Then
-                                       last = f
-                                       f.DialogResult = answers(i)
-                                       i += 1
-                                       If i = answers.Length Then t.Stop()
-                                       Return
-                                   End If
-                               Next
-                           End Sub
-        t.Start()
-    End Sub
-
     <Fact>
     Public Sub OutPutChoicesComeBackInPhotoViewCaption()
         Using f As New frmOutPut
@@ -77,8 +55,7 @@ Public Class WindowsPiecesTests
         File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), "写真の整理.lnk"))
         Assert.Equal(eRetCode.failed, pChk_ShortcutMyApp("写真の整理"))
         Using m As New frmPhotoMDI
-            AnswerMessageBoxes(DialogResult.Yes)
-            m.objMenuFileDeskTop.PerformClick()
+            AnswerDialogs(Sub() m.objMenuFileDeskTop.PerformClick(), DialogResult.Yes)
         End Using
         Assert.Equal(eRetCode.ok, pChk_ShortcutMyApp("写真の整理"))
     End Sub
@@ -89,8 +66,7 @@ Public Class WindowsPiecesTests
         File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), "写真一覧html.lnk"))
         Using h As New frmHtml
             h.Show()
-            AnswerMessageBoxes(DialogResult.Yes, DialogResult.No)
-            h.CmdPutHtml.PerformClick()
+            AnswerDialogs(Sub() h.CmdPutHtml.PerformClick(), Function(f, s) If(s.Contains("開きますか"), DialogResult.No, DialogResult.Yes))
         End Using
         Assert.Equal(eRetCode.ok, pChk_ShortcutMyApp("写真一覧html"))
     End Sub
