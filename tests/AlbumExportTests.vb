@@ -23,33 +23,18 @@ Public Class AlbumExportTests
     End Function
 
     ''' <summary>
-    ''' On a fresh database, makes two photos in a new folder (shot, by their file time, on
-    ''' 2020/05/02 10:20 and 2020/05/20 08:00), imports them with the import dialog's search and
-    ''' opens the main window on them. mstrPhotos is the folder.
+    ''' On a fresh database, makes two photos without red in a new folder, shot on 2020/05/02 10:20
+    ''' and 2020/05/20 08:00, imports them and opens the main window on them. mstrPhotos is the folder.
     ''' </summary>
     Private Shared Function ImportTwoPhotosAndStart() As frmPhotoMDI
         FreshDatabase()
-        Dim strDir As String = Path.Combine(Path.GetTempPath(), "Photos" & Guid.NewGuid().ToString("N"))
-        mstrPhotos = strDir
-        Directory.CreateDirectory(strDir)
-        For Each p In {("IMG_0001.JPG", #2020/05/02 10:20:30#), ("IMG_0002.JPG", #2020/05/20 08:00:00#)}
-            Dim strFile As String = Path.Combine(strDir, p.Item1)
-            Using b As New Bitmap(800, 600)
-                Using g As Graphics = Graphics.FromImage(b)
-                    g.Clear(Color.SkyBlue)
-                End Using
-                b.Save(strFile, Imaging.ImageFormat.Jpeg)
-            End Using
-            File.SetLastWriteTime(strFile, p.Item2)
-        Next
-        Dim fi As frmImport = MyProject.Forms.frmImport
-        fi.Show()
-        fi.LstFolder.Items.Add(strDir, True)
-        Dim strMsg As String = AnswerDialogs(Sub() fi.CmdSerch.PerformClick(), DialogResult.Yes)
-        fi.Close()
+        mstrPhotos = NewFolder()
+        MakeJpeg(Path.Combine(mstrPhotos, "IMG_0001.JPG"), #2020/05/02 10:20:30#, colUpper:=Color.SkyBlue)
+        MakeJpeg(Path.Combine(mstrPhotos, "IMG_0002.JPG"), #2020/05/20 08:00:00#, colUpper:=Color.SkyBlue)
+        ImportFolder(mstrPhotos)
         Dim intCount As Integer
         pOLEDBGetTJPINFO2PhotoCount(intCount)
-        Assert.True(2 = intCount, strMsg)
+        Assert.Equal(2, intCount)
 
         ' The start's desktop-shortcut question is answered No.
         Dim m As frmPhotoMDI = MyProject.Forms.frmPhotoMDI

@@ -37,27 +37,15 @@ Public Class EditJobsTests
     End Function
 
     ''' <summary>
-    ''' Makes small JPEG photos IMG_0001.jpg, ... in a new folder, one for each date (their file
-    ''' time, as photos without EXIF are dated), and imports the folder through the import
-    ''' dialog's search. Returns the folder.
+    ''' Makes photos IMG_0001.jpg, ... without EXIF in a new folder, one shot at each date, and
+    ''' imports the folder. Returns the folder.
     ''' </summary>
     Private Shared Function ImportPhotos(ParamArray dates() As Date) As String
-        Dim strDir As String = Path.Combine(Path.GetTempPath(), "talviLor-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(strDir)
+        Dim strDir As String = NewFolder()
         For i As Integer = 0 To dates.Length - 1
-            Dim strFile As String = Path.Combine(strDir, "IMG_" & (i + 1).ToString("0000") & ".jpg")
-            Using bmp As New Bitmap(64, 48)
-                Using g As Graphics = Graphics.FromImage(bmp)
-                    g.Clear(Color.FromArgb(60 * i Mod 256, 120, 200))
-                End Using
-                bmp.Save(strFile, Imaging.ImageFormat.Jpeg)
-            End Using
-            File.SetLastWriteTime(strFile, dates(i))
+            MakeJpeg(Path.Combine(strDir, "IMG_" & (i + 1).ToString("0000") & ".jpg"), dates(i))
         Next
-        Forms.frmImport.Show()
-        Forms.frmImport.LstFolder.Items.Add(strDir, True)
-        Assert.Equal("指定フォルダの写真ファイルを検索します. / 終了しました.", AnswerDialogs(Sub() Forms.frmImport.CmdSerch.PerformClick(), DialogResult.Yes))
-        Forms.frmImport.Close()
+        ImportFolder(strDir)
         Return strDir
     End Function
 

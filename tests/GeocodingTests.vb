@@ -19,11 +19,12 @@ Public Class GeocodingTests
     Public Sub ImportedPhotosAreFiledUnderTheirPrefectures()
         ' One photo taken in Tokyo (N 35°40'30" E 139°45'18"), one in Osaka (N 34°41'10.67"
         ' E 135°31'12"); the import asks the stand-in for their addresses.
-        Using jpg As New JpgInfoTests
-            jpg.MakeJpeg("tokyo.jpg", True)
-            jpg.MakeJpeg("osaka.jpg", True, {34, 1, 41, 1, 1067, 100, 135, 1, 31, 1, 1200, 100})
-            jpg.ImportFolder()
-        End Using
+        FreshDatabase()
+        Dim strDir As String = NewFolder()
+        MakeJpeg(IO.Path.Combine(strDir, "tokyo.jpg"), #2021/07/04 12:34:56#, True)
+        MakeJpeg(IO.Path.Combine(strDir, "osaka.jpg"), #2021/07/04 12:34:56#, True, {34, 1, 41, 1, 1067, 100, 135, 1, 31, 1, 1200, 100})
+        ImportFolder(strDir)
+        IO.Directory.Delete(strDir, True)
         Dim frm As frmClass = MyProject.Forms.frmClass
         frm.Show()
         frm.lblClassName.Text = "年月一覧"

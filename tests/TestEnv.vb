@@ -1,3 +1,5 @@
+Imports System.IO
+
 ' The program's modules keep their state in shared fields, so the tests run one at a time.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
@@ -64,4 +66,77 @@ Public Module TestEnv
                                   Optional fillDialog As Action(Of Form) = Nothing) As String
         Return AnswerDialogs(action, Function(f, s) result, fillDialog)
     End Function
+
+    ''' <summary>A new empty folder in the temporary folder (its name has capitals).</summary>
+    Public Function NewFolder() As String
+        Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "Photos" & Guid.NewGuid().ToString("N"))).FullName
+    End Function
+
+    ''' <summary>
+    ''' Writes the 800x600 JPEG photo strFile, its upper half colUpper (red if not given) and its
+    ''' lower half blue, shot at datShot. Without bolExif datShot is the file's time, as the program
+    ''' dates a photo without EXIF; with bolExif it is in the EXIF of a camera held upright
+    ''' (orientation 6), TestMaker TestModel, at N 35°40'30" E 139°45'18" (or intGps: the six
+    ''' numerator/denominator pairs of latitude and longitude). Returns strFile.
+    ''' </summary>
+    Public Function MakeJpeg(strFile As String, datShot As Date, Optional bolExif As Boolean = False,
+                             Optional intGps() As Integer = Nothing, Optional colUpper As Color? = Nothing) As String
+        Dim ms As New MemoryStream()
+        Using bmp As New Bitmap(800, 600), gra As Graphics = Graphics.FromImage(bmp)
+            gra.Clear(If(colUpper, Color.Red))
+            gra.FillRectangle(Brushes.Blue, 0, 300, 800, 300)
+            bmp.Save(ms, Imaging.ImageFormat.Jpeg)
+        End Using
+        Dim bytJpeg() As Byte = ms.ToArray()
+        If Not bolExif Then
+            File.WriteAllBytes(strFile, bytJpeg)
+            File.SetLastWriteTime(strFile, datShot)
+            Return strFile
+        End If
+
+        ' A little-endian TIFF block: IFD0 at 8 (Make, Model, Orientation, Exif and GPS
+        ' pointers), its strings at 74 and 84, the Exif IFD at 94 with the date at 112, the GPS
+        ' IFD at 132 with the latitude at 186 and the longitude at 210.
+        Dim tiff As New MemoryStream()
+        Dim w As New BinaryWriter(tiff)
+        Dim entry = Sub(intTag As Integer, intType As Integer, intCount As Integer, intValue As Integer)
+                        w.Write(CUShort(intTag)) : w.Write(CUShort(intType)) : w.Write(intCount) : w.Write(intValue)
+                    End Sub
+        w.Write(New Byte() {AscW("I"c), AscW("I"c)}) : w.Write(CUShort(42)) : w.Write(8)
+        w.Write(CUShort(5))
+        entry(&H10F, 2, 10, 74) : entry(&H110, 2, 10, 84) : entry(&H112, 3, 1, 6)
+        entry(&H8769, 4, 1, 94) : entry(&H8825, 4, 1, 132)
+        w.Write(0)
+        w.Write(Text.Encoding.ASCII.GetBytes("TestMaker" & vbNullChar & "TestModel" & vbNullChar))
+        w.Write(CUShort(1)) : entry(&H9003, 2, 20, 112) : w.Write(0)
+        w.Write(Text.Encoding.ASCII.GetBytes(datShot.ToString("yyyy:MM:dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & vbNullChar))
+        w.Write(CUShort(4))
+        entry(1, 2, 2, AscW("N"c)) : entry(2, 5, 3, 186) : entry(3, 2, 2, AscW("E"c)) : entry(4, 5, 3, 210)
+        w.Write(0)
+        For Each intPart As Integer In If(intGps, New Integer() {35, 1, 40, 1, 3000, 100, 139, 1, 45, 1, 1800, 100})
+            w.Write(intPart)
+        Next
+        w.Flush()
+
+        Dim bytApp1() As Byte = Text.Encoding.ASCII.GetBytes("Exif" & vbNullChar & vbNullChar).Concat(tiff.ToArray()).ToArray()
+        Dim intLen As Integer = bytApp1.Length + 2
+        ' The APP1 segment goes right after the JPEG's start marker.
+        File.WriteAllBytes(strFile, bytJpeg.Take(2).Concat(New Byte() {&HFF, &HE1, CByte(intLen \ 256), CByte(intLen Mod 256)}) _
+                           .Concat(bytApp1).Concat(bytJpeg.Skip(2)).ToArray())
+        Return strFile
+    End Function
+
+    ''' <summary>
+    ''' The import as the user runs it: the folder checked in frmImport's list and 検索 pressed, its
+    ''' question answered Yes; the address lookups go to the geocoding stand-in.
+    ''' </summary>
+    Public Sub ImportFolder(strDir As String)
+        Dim frm As frmImport = Global.talviLor.My.MyProject.Forms.frmImport
+        frm.Show()
+        frm.LstFolder.Items.Add(strDir, True)
+        Using New GeoStandIn
+            Assert.Equal("指定フォルダの写真ファイルを検索します. / 終了しました.", AnswerDialogs(Sub() frm.CmdSerch.PerformClick(), DialogResult.Yes))
+        End Using
+        frm.Close()
+    End Sub
 End Module
