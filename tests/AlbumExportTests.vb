@@ -94,19 +94,8 @@ Public Class AlbumExportTests
     <Fact>
     Public Sub HtmlAlbumOfTheClassListWritesItsMonthPages()
         Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
-        pConnectPhotoInfoMDB(pOLEDB)
-        Dim cmd = pOLEDB.CreateCommand()
-        cmd.CommandText = "UPDATE T_JPGINFO SET 分類名 = ?, コメント = ?"
-        cmd.Parameters.AddWithValue("@分類名", "旅行")
-        cmd.Parameters.AddWithValue("@コメント", "海辺にて")
-        cmd.ExecuteNonQuery()
-        cmd.Parameters.Clear()
-        cmd.CommandText = "UPDATE T_JPGINFO SET 撮影日 = ?, 撮影日DB = ? WHERE ファイル名 = ?"
-        cmd.Parameters.AddWithValue("@撮影日", #2020/06/20 08:00:00#)
-        cmd.Parameters.AddWithValue("@撮影日DB", #2020/06/20 08:00:00#)
-        cmd.Parameters.AddWithValue("@ファイル名", "IMG_0002.JPG")
-        cmd.ExecuteNonQuery()
-        pOLEDBDisConnectDB(pOLEDB)
+        Query("UPDATE T_JPGINFO SET 分類名 = ?, コメント = ?", "旅行", "海辺にて")
+        Query("UPDATE T_JPGINFO SET 撮影日 = ?, 撮影日DB = ? WHERE ファイル名 = ?", #2020/06/20 08:00:00#, #2020/06/20 08:00:00#, "IMG_0002.JPG")
         Assert.Equal("Htmlを出力します. / htmlを開きますか?", MakeHtmlAlbum(m, "分類一覧"))
 
         Dim strOut As String = Path.Combine(pGetPath2AppDataRoamingGalratecAppExeRoute(), "html")
@@ -131,11 +120,7 @@ Public Class AlbumExportTests
     <Fact>
     Public Sub ExportWritesCaptionedShrunkCopies()
         Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
-        pConnectPhotoInfoMDB(pOLEDB)
-        Dim cmd = pOLEDB.CreateCommand()
-        cmd.CommandText = "UPDATE T_JPGINFO SET 緯度数値 = 35.681236, 経度数値 = 139.767125 WHERE ファイル名 = 'IMG_0002.JPG'"
-        cmd.ExecuteNonQuery()
-        pOLEDBDisConnectDB(pOLEDB)
+        Query("UPDATE T_JPGINFO SET 緯度数値 = 35.681236, 経度数値 = 139.767125 WHERE ファイル名 = 'IMG_0002.JPG'")
         Dim strOut As String = Path.Combine(Path.GetTempPath(), "out" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(strOut)
         Dim strMsg As String
@@ -209,11 +194,7 @@ Public Class AlbumExportTests
     <Fact>
     Public Sub ExportOfTheLikedOnly()
         Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
-        pConnectPhotoInfoMDB(pOLEDB)
-        Dim cmd = pOLEDB.CreateCommand()
-        cmd.CommandText = "UPDATE T_JPGINFO SET いいねフラグ = 1 WHERE ファイル名 = 'IMG_0002.JPG'"
-        cmd.ExecuteNonQuery()
-        pOLEDBDisConnectDB(pOLEDB)
+        Query("UPDATE T_JPGINFO SET いいねフラグ = 1 WHERE ファイル名 = 'IMG_0002.JPG'")
         Dim strOut As String = Path.Combine(Path.GetTempPath(), "out" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(strOut)
         Dim strMsg As String

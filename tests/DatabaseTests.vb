@@ -3,34 +3,6 @@ Imports System.Collections.Generic
 ''' <summary>The photo database: the shipped PRINERIA.mdb, its upgrade at start and the program's queries on it.</summary>
 Public Class DatabaseTests
 
-    ''' <summary>
-    ''' Runs SQL on the program's database through its connection pOLEDB, to set up rows or, with
-    ''' strColumn, to read that column of the first row. The OleDb types are named only by
-    ''' inference: System.Data.dll has them too.
-    ''' </summary>
-    Private Shared Function Query(strSQL As String, strColumn As String, ParamArray values() As Object) As Object
-        Dim result As Object = Nothing
-        Assert.Equal(eRetCode.ok, pConnectPhotoInfoMDB(pOLEDB))
-        Try
-            Dim cmd = pOLEDB.CreateCommand()
-            cmd.CommandText = strSQL
-            For Each v As Object In values
-                cmd.Parameters.AddWithValue("?", v)
-            Next
-            If strColumn = "" Then
-                result = cmd.ExecuteNonQuery()
-            Else
-                Dim r = cmd.ExecuteReader()
-                Assert.True(r.Read())
-                result = r(strColumn)
-                r.Close()
-            End If
-        Finally
-            pOLEDBDisConnectDB(pOLEDB)
-        End Try
-        Return result
-    End Function
-
     ''' <summary>The tables and their columns as the ADOX catalog lists them (as pChkTable reads them).</summary>
     Private Shared Function Schema(strFile As String) As SortedDictionary(Of String, String)
         Dim dic As New SortedDictionary(Of String, String)
@@ -88,10 +60,10 @@ Public Class DatabaseTests
                       ("C.JPG", #2020/06/01 00:00:00#, 0), ("D.JPG", #2019/12/31 08:00:00#, 0),
                       ("E.JPG", #2020/05/15 12:00:00#, 1)}
         For Each p In photos
-            Query("INSERT INTO T_JPGINFO (ファイルキー, ファイル名, パス名, 撮影日, 緯度数値, ファイル削除フラグ, ごみ箱フラグ) VALUES (?, ?, '/photos', ?, 0, 0, ?)", "",
+            Query("INSERT INTO T_JPGINFO (ファイルキー, ファイル名, パス名, 撮影日, 緯度数値, ファイル削除フラグ, ごみ箱フラグ) VALUES (?, ?, '/photos', ?, 0, 0, ?)",
                   p.Item1 & "_1", p.Item1, p.Item2, p.Item3)
         Next
-        Query("UPDATE T_JPGINFO SET 作成日 = #2019/01/01 09:00:00# WHERE ファイル名 = 'D.JPG'", "")
+        Query("UPDATE T_JPGINFO SET 作成日 = #2019/01/01 09:00:00# WHERE ファイル名 = 'D.JPG'")
 
         Forms.frmClass.Show()
         Try
@@ -110,7 +82,7 @@ Public Class DatabaseTests
             Assert.Contains("A.JPG", lines(0))
             Assert.StartsWith("31-23:59", lines(1))
             Assert.Contains("B.JPG", lines(1))
-            Assert.Equal(#2020/05/31 23:59:59#, Query("SELECT 撮影日DB FROM T_JPGINFO WHERE ファイル名 = 'b.jpg'", "撮影日DB"))
+            Assert.Equal(#2020/05/31 23:59:59#, Query("SELECT 撮影日DB FROM T_JPGINFO WHERE ファイル名 = 'b.jpg'")(0)("撮影日DB"))
 
             ' 今日: only photos imported within the last day.
             Forms.frmClass.CmbDateWhere.Text = "今日"
@@ -124,7 +96,7 @@ Public Class DatabaseTests
     <Fact>
     Public Sub RowsWrittenByTheProgramReadBackWithDatesAndCoordinates()
         FreshDatabase()
-        Query("INSERT INTO T_JPGINFO (ファイルキー, ファイル名, パス名, ファイルサイズ, 撮影日, 撮影日DB, 緯度数値, 経度数値, 緯度数値ORG, 経度数値ORG, ファイル削除フラグ, ごみ箱フラグ) VALUES (?, 'P.JPG', '/photos', ?, ?, ?, 0, 0, 0, 0, 0, 0)", "",
+        Query("INSERT INTO T_JPGINFO (ファイルキー, ファイル名, パス名, ファイルサイズ, 撮影日, 撮影日DB, 緯度数値, 経度数値, 緯度数値ORG, 経度数値ORG, ファイル削除フラグ, ごみ箱フラグ) VALUES (?, 'P.JPG', '/photos', ?, ?, ?, 0, 0, 0, 0, 0, 0)",
               "P.JPG_100", 100.0, #2021/03/04 05:06:07#, #2021/03/04 05:06:07#)
         Dim dblIdo As Double = 35.681236
         Dim dblKeido As Double = 139.767125
@@ -146,7 +118,7 @@ Public Class DatabaseTests
         Assert.Equal(dblIdo, r.dblIdo)
         Assert.Equal(dblKeido, r.dblKeido)
         Assert.Equal("東京都千代田区丸の内1丁目", r.str住所名)
-        Assert.Equal(#2021/03/04 05:06:07#, Query("SELECT 撮影日 FROM T_JPGINFO", "撮影日"))
+        Assert.Equal(#2021/03/04 05:06:07#, Query("SELECT 撮影日 FROM T_JPGINFO")(0)("撮影日"))
 
         Dim strName As String = "", strPrif As String = "", strBookMark As String = ""
         Assert.Equal(eRetCode.ok, pOLEDBGetIdoKeido2AddressName(dblIdo, dblKeido, strName, strPrif, strBookMark))
@@ -157,13 +129,13 @@ Public Class DatabaseTests
     Public Sub PhotoCountCountsTheRowsOutsideTheDustBox()
         FreshDatabase()
         For i As Integer = 1 To 3
-            Query("INSERT INTO T_JPGINFO (ファイルキー, ファイル名, 撮影日, ファイル削除フラグ, ごみ箱フラグ) VALUES (?, ?, ?, 0, ?)", "",
+            Query("INSERT INTO T_JPGINFO (ファイルキー, ファイル名, 撮影日, ファイル削除フラグ, ごみ箱フラグ) VALUES (?, ?, ?, 0, ?)",
                   "IMG_000" & i & ".JPG_1", "IMG_000" & i & ".JPG", New Date(2020, 5, i, 10, 20, 30), If(i = 3, 1, 0))
         Next
         Dim intCount As Integer = -1
         Assert.Equal(eRetCode.ok, pOLEDBGetTJPINFO2PhotoCount(intCount))
         Assert.Equal(2, intCount)
-        Assert.Equal(New Date(2020, 5, 2, 10, 20, 30), Query("SELECT 撮影日 FROM T_JPGINFO WHERE ファイルキー = ?", "撮影日", "img_0002.jpg_1"))
+        Assert.Equal(New Date(2020, 5, 2, 10, 20, 30), Query("SELECT 撮影日 FROM T_JPGINFO WHERE ファイルキー = ?", "img_0002.jpg_1")(0)("撮影日"))
     End Sub
 
 End Class

@@ -13,29 +13,6 @@ Public Class EditJobsTests
         End Get
     End Property
 
-    ''' <summary>The rows of a SELECT on the program's database, through its connection.</summary>
-    Private Shared Function Query(strSQL As String, ParamArray values() As Object) As List(Of Dictionary(Of String, Object))
-        Dim rows As New List(Of Dictionary(Of String, Object))
-        Assert.Equal(eRetCode.ok, pConnectPhotoInfoMDB(pOLEDB))
-        Try
-            Dim cmd = pOLEDB.CreateCommand()
-            cmd.CommandText = strSQL
-            For Each v As Object In values
-                cmd.Parameters.AddWithValue("?", v)
-            Next
-            ' The columns are read by the names listed between SELECT and FROM.
-            Dim strCols() As String = strSQL.Substring(7, strSQL.IndexOf(" FROM ") - 7).Split(","c).Select(Function(c) c.Trim()).ToArray()
-            Dim r = cmd.ExecuteReader()
-            While r.Read()
-                rows.Add(strCols.ToDictionary(Function(c) c, Function(c) r(c)))
-            End While
-            r.Close()
-        Finally
-            pOLEDBDisConnectDB(pOLEDB)
-        End Try
-        Return rows
-    End Function
-
     ''' <summary>
     ''' Makes photos IMG_0001.jpg, ... without EXIF in a new folder, one shot at each date, and
     ''' imports the folder. Returns the folder.

@@ -139,4 +139,35 @@ Public Module TestEnv
         End Using
         frm.Close()
     End Sub
+
+    ''' <summary>
+    ''' Runs SQL on the program's database through its connection pOLEDB, the values filling its ?
+    ''' marks. A SELECT returns its rows, each read by the column names listed between SELECT and
+    ''' FROM; other SQL (to set up rows) returns no rows. The OleDb types are named only by
+    ''' inference: System.Data.dll has them too.
+    ''' </summary>
+    Public Function Query(strSQL As String, ParamArray values() As Object) As List(Of Dictionary(Of String, Object))
+        Dim rows As New List(Of Dictionary(Of String, Object))
+        Assert.Equal(eRetCode.ok, pConnectPhotoInfoMDB(pOLEDB))
+        Try
+            Dim cmd = pOLEDB.CreateCommand()
+            cmd.CommandText = strSQL
+            For Each v As Object In values
+                cmd.Parameters.AddWithValue("?", v)
+            Next
+            If Not strSQL.StartsWith("SELECT ") Then
+                cmd.ExecuteNonQuery()
+                Return rows
+            End If
+            Dim strCols() As String = strSQL.Substring(7, strSQL.IndexOf(" FROM ") - 7).Split(","c).Select(Function(c) c.Trim()).ToArray()
+            Dim r = cmd.ExecuteReader()
+            While r.Read()
+                rows.Add(strCols.ToDictionary(Function(c) c, Function(c) r(c)))
+            End While
+            r.Close()
+        Finally
+            pOLEDBDisConnectDB(pOLEDB)
+        End Try
+        Return rows
+    End Function
 End Module
