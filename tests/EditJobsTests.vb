@@ -330,34 +330,11 @@ Public Class EditJobsTests
     Public Sub AddressMaintenanceFetchesEditsAndSavesAddresses()
         FreshDatabase()
         Dim strDir As String = ImportPhotos(#2021/07/01 10:00#)
-        ' The reverse geocoder's answer, as the Google service gives it, from a socket on this machine.
-        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        listener.Start()
-        Dim Answer As AsyncCallback = Nothing
-        Answer = Sub(ar)
-                     Try
-                         Using client As Net.Sockets.TcpClient = listener.EndAcceptTcpClient(ar)
-                             Dim stm As Net.Sockets.NetworkStream = client.GetStream()
-                             Dim buf(8191) As Byte
-                             stm.Read(buf, 0, buf.Length)
-                             Dim body() As Byte = Text.Encoding.UTF8.GetBytes("{" & vbLf & "   ""results"" : [" & vbLf & "      {" & vbLf &
-                                 "         ""formatted_address"" : ""日本、東京都千代田区丸の内1丁目""," & vbLf & "         ""geometry"" : {}" & vbLf &
-                                 "      }" & vbLf & "   ]," & vbLf & "   ""status"" : ""OK""" & vbLf & "}")
-                             Dim head() As Byte = Text.Encoding.ASCII.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "Content-Type: application/json; charset=utf-8" & vbCrLf &
-                                 "Content-Length: " & body.Length & vbCrLf & "Connection: close" & vbCrLf & vbCrLf)
-                             stm.Write(head, 0, head.Length)
-                             stm.Write(body, 0, body.Length)
-                         End Using
-                         listener.BeginAcceptTcpClient(Answer, Nothing)
-                     Catch ex As ObjectDisposedException
-                     End Try
-                 End Sub
-        listener.BeginAcceptTcpClient(Answer, Nothing)
-        Dim strRoot As String = CStr(Global.talviLor.My.MySettings.Default("GoogleApiRoot"))
-        Global.talviLor.My.MySettings.Default("GoogleApiRoot") = "http://127.0.0.1:" & CType(listener.LocalEndpoint, Net.IPEndPoint).Port
+        ' The reverse geocoder is the stand-in; the photo was taken at the Tokyo metropolitan office.
+        Dim geo As New GeoStandIn
         Try
-            Assert.Equal(eRetCode.ok, pOLEDBUpdateTJPGINFOIdoKeido(Key(strDir, 1), "35.6812", "139.7671"))
-            Assert.Equal(eRetCode.ok, pOLEDBWriteMGEOINFO(35.6812, 139.7671, "", "", ""))
+            Assert.Equal(eRetCode.ok, pOLEDBUpdateTJPGINFOIdoKeido(Key(strDir, 1), "35.6895", "139.6917"))
+            Assert.Equal(eRetCode.ok, pOLEDBWriteMGEOINFO(35.6895, 139.6917, "", "", ""))
             Assert.Equal(eRetCode.ok, pOLEDBWriteMGEOINFO(34.6863, 135.52, "大阪府大阪市中央区大手前2丁目", "大阪府", ""))
 
             Forms.frmPhotoMDI.objMenuToolsAddress.PerformClick()
@@ -365,11 +342,11 @@ Public Class EditJobsTests
             Assert.True(frm.Visible)
             frm.CmdSerch.PerformClick()
             Dim Cells = Function(intCol As Integer) frm.objGrid.Rows.Cast(Of DataGridViewRow).Select(Function(r) pIn2String(r.Cells(intCol).Value)).ToArray()
-            Assert.Equal({"34.6863", "35.6812"}, Cells(1))
+            Assert.Equal({"34.6863", "35.6895"}, Cells(1))
             Assert.Equal({"0", "1"}, Cells(5))
 
             frm.CmdSetAddrName.PerformClick()
-            Assert.Equal({"大阪府大阪市中央区大手前2丁目", "東京都千代田区丸の内1丁目"}, Cells(3))
+            Assert.Equal({"大阪府大阪市中央区大手前2丁目", "東京都新宿区西新宿2丁目8-1"}, Cells(3))
             Assert.Equal({"", "変更"}, Cells(0))
             frm.objGrid(6, 0).Value = "お城"
             Assert.Equal({"変更", "変更"}, Cells(0))
@@ -377,7 +354,7 @@ Public Class EditJobsTests
             Assert.Equal({"", ""}, Cells(0))
             Dim rows = Query("SELECT 住所名, 都道府県名, お気に入り FROM M_GEOINFO ORDER BY 緯度数値")
             Assert.Equal({"大阪府", "東京都"}, rows.Select(Function(r) r("都道府県名").ToString))
-            Assert.Equal("東京都千代田区丸の内1丁目", rows(1)("住所名"))
+            Assert.Equal("東京都新宿区西新宿2丁目8-1", rows(1)("住所名"))
             Assert.Equal("お城", rows(0)("お気に入り"))
 
             ' 選択削除 refuses a position that photos use and deletes one that none uses.
@@ -386,16 +363,15 @@ Public Class EditJobsTests
             frm.objGrid.CurrentCell = frm.objGrid(1, 0)
             Assert.Equal("選択の住所情報を削除します.", AnswerDialogs(Sub() frm.objDeleteSelect.PerformClick(), DialogResult.Yes))
             Assert.Equal({"削除", ""}, Cells(0))
-            Assert.Equal({"35.6812"}, Query("SELECT 緯度数値 FROM M_GEOINFO").Select(Function(r) r("緯度数値").ToString))
+            Assert.Equal({"35.6895"}, Query("SELECT 緯度数値 FROM M_GEOINFO").Select(Function(r) r("緯度数値").ToString))
 
             frm.TxtPrif.Text = "東京都"
             frm.CmdSerch.PerformClick()
-            Assert.Equal({"35.6812"}, Cells(1))
+            Assert.Equal({"35.6895"}, Cells(1))
             frm.CmdClose.PerformClick()
             Assert.False(pbolLoadFormAddress)
         Finally
-            Global.talviLor.My.MySettings.Default("GoogleApiRoot") = strRoot
-            listener.Stop()
+            geo.Dispose()
             Directory.Delete(strDir, True)
         End Try
     End Sub
