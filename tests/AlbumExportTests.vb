@@ -23,14 +23,15 @@ Public Class AlbumExportTests
     End Function
 
     ''' <summary>
-    ''' On a fresh database, makes two photos without red in a new folder, shot on 2020/05/02 10:20
-    ''' and 2020/05/20 08:00, imports them and opens the main window on them. mstrPhotos is the folder.
+    ''' On a fresh database, makes two 800x600 photos without red in a new folder, shot on
+    ''' 2020/05/02 10:20 and, with a position and the camera held upright (EXIF), on 2020/05/20
+    ''' 08:00, imports them and opens the main window on them. mstrPhotos is the folder.
     ''' </summary>
     Private Shared Function ImportTwoPhotosAndStart() As frmPhotoMDI
         FreshDatabase()
         mstrPhotos = NewFolder()
         MakeJpeg(Path.Combine(mstrPhotos, "IMG_0001.JPG"), #2020/05/02 10:20:30#, colUpper:=Color.SkyBlue)
-        MakeJpeg(Path.Combine(mstrPhotos, "IMG_0002.JPG"), #2020/05/20 08:00:00#, colUpper:=Color.SkyBlue)
+        MakeJpeg(Path.Combine(mstrPhotos, "IMG_0002.JPG"), #2020/05/20 08:00:00#, True, colUpper:=Color.SkyBlue)
         ImportFolder(mstrPhotos)
         Dim intCount As Integer
         pOLEDBGetTJPINFO2PhotoCount(intCount)
@@ -67,12 +68,15 @@ Public Class AlbumExportTests
 
     ''' <summary>
     ''' ツール → Html: the 年月一覧 album of the two photos is written beside the settings: the
-    ''' index, the year list and the year's page with its one month.
+    ''' index, the year list and the year's page with its one month; a shortcut to the album is
+    ''' left on the desktop.
     ''' </summary>
     <Fact>
     Public Sub HtmlAlbumOfTheYearMonthList()
         Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
+        File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), "写真一覧html.lnk"))
         Assert.Equal("Htmlを出力します. / htmlを開きますか?", MakeHtmlAlbum(m, "年月一覧"))
+        Assert.Equal(eRetCode.ok, pChk_ShortcutMyApp("写真一覧html"))
 
         Dim strOut As String = Path.Combine(pGetPath2AppDataRoamingGalratecAppExeRoute(), "html")
         Dim sjis As Text.Encoding = Text.Encoding.GetEncoding("Shift-JIS")
@@ -114,13 +118,13 @@ Public Class AlbumExportTests
 
     ''' <summary>
     ''' 文字の出力設定 (red, 大, no address), then 写真出力 of the month's two photos, shrunk to 400,
-    ''' one of them with a position and the map output on: each is written as 撮影日時 + ファイル名
-    ''' with its date in red at the top left and the shooting time; no map under Mono.
+    ''' the map output on for the one with a position: each is written as 撮影日時 + ファイル名 with
+    ''' its date in red at the top left and the shooting time, the one taken upright turned
+    ''' upright; no map under Mono.
     ''' </summary>
     <Fact>
     Public Sub ExportWritesCaptionedShrunkCopies()
         Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
-        Query("UPDATE T_JPGINFO SET 緯度数値 = 35.681236, 経度数値 = 139.767125 WHERE ファイル名 = 'IMG_0002.JPG'")
         Dim strOut As String = Path.Combine(Path.GetTempPath(), "out" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(strOut)
         Dim strMsg As String
@@ -165,6 +169,9 @@ Public Class AlbumExportTests
             Next
             Assert.True(intTop > 100, "red caption pixels: " & intTop)
             Assert.Equal(0, intRest)
+        End Using
+        Using b As New Bitmap(Path.Combine(strOut, "20200520_0800_IMG_0002.jpg"))
+            Assert.Equal(New Size(300, 400), b.Size)
         End Using
     End Sub
 

@@ -2,8 +2,9 @@ Imports System.IO
 Imports System.Drawing.Imaging
 
 ''' <summary>
-''' basJPGInfo and basMedia through the screens that call them: the import (frmImport), the
-''' photo view and the export (frmPutJPG), on photos made by MakeJpeg, with or without EXIF.
+''' basJPGInfo and basMedia through the screens that call them: the import (frmImport) and the
+''' photo view, on photos made by MakeJpeg, with or without EXIF. (The export's upright copy is
+''' tested in AlbumExportTests.)
 ''' </summary>
 Public Class JpgInfoTests
     Implements IDisposable
@@ -55,38 +56,6 @@ Public Class JpgInfoTests
         Assert.Equal(New Date(2019, 3, 2, 8, 9, 10), inf.infJPG.datPhoto)
         Assert.Equal("", inf.infJPG.strMakerName)
         Assert.Equal(0.0, inf.infJPG.dblIdo)
-    End Sub
-
-    <Fact>
-    Public Sub ExportCutsTheUprightCopyTo400()
-        Dim strFile As String = MakeJpeg(Path.Combine(mstrDir, "exif.jpg"), #2021/07/04 12:34:56#, True)
-        ImportFolder(mstrDir)
-        Dim strOut As String = Directory.CreateDirectory(Path.Combine(mstrDir, "out")).FullName
-
-        ' The export is opened from the photo view, which it draws each photo in.
-        talviLor.My.MyProject.Forms.frmPhotoView.Show()
-        Dim frm As New frmPutJPG
-        frm.Show()
-        frm.TxtPath.Text = strOut
-        frm.ChkPutMap.Checked = False
-        frm.ChkCurtailment.Checked = True
-        frm.rad400.Checked = True
-        ' The list holds date, key and the path as the program joins it from the row (with \).
-        Dim inf As pInftJPGinf = StoredRow(strFile)
-        frm.LstFile.Items.Add("2021/07/04 12:34" & vbTab & inf.strKey & vbTab & inf.infJPG.infF.FullName)
-        ' Last of all the program opens the output folder with the desktop's file manager;
-        ' where there is none, Process.Start throws after the copies are written.
-        AnswerDialogs(Sub()
-                          Try
-                              frm.CmdPut.PerformClick()
-                          Catch ex As System.ComponentModel.Win32Exception
-                          End Try
-                      End Sub, DialogResult.Yes)
-
-        ' The 800x600 photo taken upright is turned, and its long side cut to 400.
-        Using bmp As New Bitmap(Directory.GetFiles(strOut, "*.jpg").Single())
-            Assert.Equal(New Size(300, 400), bmp.Size)
-        End Using
     End Sub
 
     <Fact>

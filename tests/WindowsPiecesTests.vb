@@ -60,15 +60,4 @@ Public Class WindowsPiecesTests
         Assert.Equal(eRetCode.ok, pChk_ShortcutMyApp("写真の整理"))
     End Sub
 
-    <Fact>
-    Public Sub HtmlAlbumLeavesItsShortcutOnTheDesktop()
-        FreshDatabase()
-        File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), "写真一覧html.lnk"))
-        Using h As New frmHtml
-            h.Show()
-            AnswerDialogs(Sub() h.CmdPutHtml.PerformClick(), Function(f, s) If(s.Contains("開きますか"), DialogResult.No, DialogResult.Yes))
-        End Using
-        Assert.Equal(eRetCode.ok, pChk_ShortcutMyApp("写真一覧html"))
-    End Sub
-
 End Class
