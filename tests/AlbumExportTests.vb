@@ -9,17 +9,27 @@ Public Class AlbumExportTests
 
     ''' <summary>
     ''' Selects the 年月 tree's 2020/05 in the main window, opens 写真出力 and adds the month's
-    ''' photos to its list.
+    ''' photos to its list; with the output folder strOut and the options choose sets, writes the
+    ''' copies, its question answered with answer; closes it and the main window. Returns the
+    ''' message texts.
     ''' </summary>
-    Private Shared Function OpenExportOfTheMonth(m As frmPhotoMDI) As frmPutJPG
-        Dim c As frmClass = MyProject.Forms.frmClass
-        c.TxtClick.Text = "2020" & vbTab & "/05 (002)"
-        Assert.Equal("", AnswerDialogs(Sub() c.pLoadList(False), DialogResult.OK))
-        m.CmdPutJPG.PerformClick()
-        Dim p As frmPutJPG = MyProject.Forms.frmPutJPG
-        p.CmdGetFilesAll.PerformClick()
-        Assert.Equal(2, p.LstFile.Items.Count)
-        Return p
+    Private Shared Function ExportTheMonth(m As frmPhotoMDI, strOut As String, answer As DialogResult,
+                                           Optional choose As Action(Of frmPutJPG) = Nothing) As String
+        Try
+            Dim c As frmClass = MyProject.Forms.frmClass
+            c.TxtClick.Text = "2020" & vbTab & "/05 (002)"
+            Assert.Equal("", AnswerDialogs(Sub() c.pLoadList(False), DialogResult.OK))
+            m.CmdPutJPG.PerformClick()
+            Dim p As frmPutJPG = MyProject.Forms.frmPutJPG
+            p.CmdGetFilesAll.PerformClick()
+            Assert.Equal(2, p.LstFile.Items.Count)
+            p.TxtPath.Text = strOut
+            If choose IsNot Nothing Then choose(p)
+            ExportTheMonth = AnswerDialogs(Sub() p.CmdPut.PerformClick(), Function(f, s) If(s.Contains("よろしいですか"), answer, DialogResult.OK))
+            p.CmdClose.PerformClick()
+        Finally
+            m.Close()
+        End Try
     End Function
 
     ''' <summary>
@@ -125,30 +135,23 @@ Public Class AlbumExportTests
     <Fact>
     Public Sub ExportWritesCaptionedShrunkCopies()
         Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
-        Dim strOut As String = Path.Combine(Path.GetTempPath(), "out" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(strOut)
-        Dim strMsg As String
-        Try
-            AnswerDialogs(Sub() m.CmdOutPut.PerformClick(), DialogResult.OK,
-                    Sub(f)
-                        Dim o As frmOutPut = CType(f, frmOutPut)
-                        o.lblFontFolor.ForeColor = Color.Red
-                        o.CmbFontSize.Text = frmOutPut.FONT_SIZE_03
-                        o.ChkAddress.Checked = False
-                        o.CmdClose.PerformClick()
-                    End Sub)
-            Dim p As frmPutJPG = OpenExportOfTheMonth(m)
-            Assert.True(p.ChkPutMap.Checked)
-            p.TxtPath.Text = strOut
-            p.ChkGood.Checked = False
-            p.ChkOutPut.Checked = True
-            p.ChkCurtailment.Checked = True
-            p.rad400.Checked = True
-            strMsg = AnswerDialogs(Sub() p.CmdPut.PerformClick(), Function(f, s) If(s.Contains("よろしいですか"), DialogResult.Yes, DialogResult.OK))
-            p.CmdClose.PerformClick()
-        Finally
-            m.Close()
-        End Try
+        AnswerDialogs(Sub() m.CmdOutPut.PerformClick(), DialogResult.OK,
+                      Sub(f)
+                          Dim o As frmOutPut = CType(f, frmOutPut)
+                          o.lblFontFolor.ForeColor = Color.Red
+                          o.CmbFontSize.Text = frmOutPut.FONT_SIZE_03
+                          o.ChkAddress.Checked = False
+                          o.CmdClose.PerformClick()
+                      End Sub)
+        Dim strOut As String = NewFolder()
+        Dim strMsg As String = ExportTheMonth(m, strOut, DialogResult.Yes,
+                                              Sub(p)
+                                                  Assert.True(p.ChkPutMap.Checked)
+                                                  p.ChkGood.Checked = False
+                                                  p.ChkOutPut.Checked = True
+                                                  p.ChkCurtailment.Checked = True
+                                                  p.rad400.Checked = True
+                                              End Sub)
         Assert.Equal("ファイルを出力します." & vbCrLf & "よろしいですか / 終了しました." & vbCrLf & "出力先フォルダを開きます.", strMsg)
 
         Assert.Equal({"20200502_1020_IMG_0001.jpg", "20200520_0800_IMG_0002.jpg"},
@@ -182,16 +185,8 @@ Public Class AlbumExportTests
     <Fact>
     Public Sub ExportIntoThePhotosFolderIsRefused()
         Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
-        Dim strMsg As String
-        Try
-            Dim p As frmPutJPG = OpenExportOfTheMonth(m)
-            p.TxtPath.Text = mstrPhotos
-            strMsg = AnswerDialogs(Sub() p.CmdPut.PerformClick(), Function(f, s) If(s.Contains("よろしいですか"), DialogResult.No, DialogResult.OK))
-            p.CmdClose.PerformClick()
-        Finally
-            m.Close()
-        End Try
-        Assert.Equal("出力先フォルダは、入力画像ファイルのフォルダと同じです." & vbCrLf & "出力先フォルダを変更してください.", strMsg)
+        Assert.Equal("出力先フォルダは、入力画像ファイルのフォルダと同じです." & vbCrLf & "出力先フォルダを変更してください.",
+                     ExportTheMonth(m, mstrPhotos, DialogResult.No))
         Assert.Equal(2, Directory.GetFiles(mstrPhotos).Length)
     End Sub
 
@@ -202,18 +197,8 @@ Public Class AlbumExportTests
     Public Sub ExportOfTheLikedOnly()
         Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
         Query("UPDATE T_JPGINFO SET いいねフラグ = 1 WHERE ファイル名 = 'IMG_0002.JPG'")
-        Dim strOut As String = Path.Combine(Path.GetTempPath(), "out" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(strOut)
-        Dim strMsg As String
-        Try
-            Dim p As frmPutJPG = OpenExportOfTheMonth(m)
-            p.TxtPath.Text = strOut
-            p.ChkGood.Checked = True
-            strMsg = AnswerDialogs(Sub() p.CmdPut.PerformClick(), Function(f, s) If(s.Contains("よろしいですか"), DialogResult.Yes, DialogResult.OK))
-            p.CmdClose.PerformClick()
-        Finally
-            m.Close()
-        End Try
+        Dim strOut As String = NewFolder()
+        Dim strMsg As String = ExportTheMonth(m, strOut, DialogResult.Yes, Sub(p) p.ChkGood.Checked = True)
         Assert.StartsWith("ファイルを出力します." & vbCrLf & "「いいね」のみ出力となっています.", strMsg)
         Assert.Equal({"20200520_0800_IMG_0002.jpg"}, Directory.GetFiles(strOut).Select(Function(x) Path.GetFileName(x)))
     End Sub

@@ -38,13 +38,6 @@ Public Class DatabaseTests
         Assert.Equal(before, Schema(pGetMDBFile()))
     End Sub
 
-    ''' <summary>The program's default form instances (My.Forms).</summary>
-    Private Shared ReadOnly Property Forms As Global.talviLor.My.MyProject.MyForms
-        Get
-            Return Global.talviLor.My.MyProject.Forms
-        End Get
-    End Property
-
     ''' <summary>The 年月 tree as text: "year: month (count), ...".</summary>
     Private Shared Function TreeText() As String
         Return String.Join(" | ", Forms.frmClass.objTree.Nodes.Cast(Of TreeNode).Select(

@@ -7,12 +7,6 @@ Imports System.IO
 ''' </summary>
 Public Class EditJobsTests
 
-    Private Shared ReadOnly Property Forms As Global.talviLor.My.MyProject.MyForms
-        Get
-            Return Global.talviLor.My.MyProject.Forms
-        End Get
-    End Property
-
     ''' <summary>
     ''' Makes photos IMG_0001.jpg, ... without EXIF in a new folder, one shot at each date, and
     ''' imports the folder. Returns the folder.

@@ -5,6 +5,13 @@ Imports System.IO
 
 ''' <summary>Helpers shared by the tests.</summary>
 Public Module TestEnv
+    ''' <summary>The program's default form instances (My.Forms).</summary>
+    Friend ReadOnly Property Forms As Global.talviLor.My.MyProject.MyForms
+        Get
+            Return Global.talviLor.My.MyProject.Forms
+        End Get
+    End Property
+
     ''' <summary>
     ''' Starts a test on a fresh copy of the shipped database: closes the program's connection if
     ''' it is open, deletes the copy in the settings folder and lets the program copy the shipped
