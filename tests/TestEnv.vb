@@ -68,7 +68,7 @@ Public Module TestEnv
         Return String.Join(" / ", lstTexts)
     End Function
 
-    ''' <summary>AnswerDialogs closing every window but the dialogs handed to fillDialog with the one result.</summary>
+    ''' <summary>AnswerDialogs giving every window it closes the one result (Cancel: just closed).</summary>
     Public Function AnswerDialogs(action As Action, Optional result As DialogResult = DialogResult.Cancel,
                                   Optional fillDialog As Action(Of Form) = Nothing) As String
         Return AnswerDialogs(action, Function(f, s) result, fillDialog)
