@@ -5,91 +5,54 @@ Imports talviLor.My
 ''' <summary>The HTML album and the captioned JPEG export, on photos imported by the program.</summary>
 Public Class AlbumExportTests
 
-    ''' <summary>
-    ''' Runs the action; from a timer, answers each message box it opens by answer(its text, which
-    ''' Mono's message box keeps in msgbox_text) and hands each other modal dialog once to
-    ''' onDialog. Returns the message texts, joined by " / ".
-    ''' </summary>
-    Private Shared Function Driving(action As Action, answer As Func(Of String, DialogResult),
-                                    Optional onDialog As Action(Of Form) = Nothing) As String
-        Dim lst As New List(Of String)
-        Dim handed As New List(Of Form)
-        Using tmr As New Timer With {.Interval = 200}
-            AddHandler tmr.Tick, Sub()
-                                     For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                                         If Not f.Modal OrElse handed.Contains(f) Then Continue For
-                                         Dim fld = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                                         If fld IsNot Nothing Then
-                                             lst.Add(CStr(fld.GetValue(f)))
-                                             f.DialogResult = answer(CStr(fld.GetValue(f)))
-                                         ElseIf onDialog IsNot Nothing Then
-                                             ' Begun later, so this tick ends and the next ones answer
-                                             ' the message boxes the dialog opens.
-                                             handed.Add(f)
-                                             f.BeginInvoke(Sub() onDialog(f))
-                                         End If
-                                         Exit Sub
-                                     Next
-                                 End Sub
-            tmr.Start()
-            action()
-            tmr.Stop()
-        End Using
-        Return String.Join(" / ", lst)
-    End Function
-
     Private Shared mstrPhotos As String
 
     ''' <summary>
     ''' Selects the 年月 tree's 2020/05 in the main window, opens 写真出力 and adds the month's
-    ''' photos to its list.
+    ''' photos to its list; with the output folder strOut and the options choose sets, writes the
+    ''' copies, its question answered with answer; closes it and the main window. Returns the
+    ''' message texts.
     ''' </summary>
-    Private Shared Function OpenExportOfTheMonth(m As frmPhotoMDI) As frmPutJPG
-        Dim c As frmClass = MyProject.Forms.frmClass
-        c.TxtClick.Text = "2020" & vbTab & "/05 (002)"
-        Assert.Equal("", Driving(Sub() c.pLoadList(False), Function(s) DialogResult.OK))
-        m.CmdPutJPG.PerformClick()
-        Dim p As frmPutJPG = MyProject.Forms.frmPutJPG
-        p.CmdGetFilesAll.PerformClick()
-        Assert.Equal(2, p.LstFile.Items.Count)
-        Return p
+    Private Shared Function ExportTheMonth(m As frmPhotoMDI, strOut As String, answer As DialogResult,
+                                           Optional choose As Action(Of frmPutJPG) = Nothing) As String
+        Try
+            Dim c As frmClass = MyProject.Forms.frmClass
+            c.TxtClick.Text = "2020" & vbTab & "/05 (002)"
+            Assert.Equal("", AnswerDialogs(Sub() c.pLoadList(False), DialogResult.OK))
+            m.CmdPutJPG.PerformClick()
+            Dim p As frmPutJPG = MyProject.Forms.frmPutJPG
+            p.CmdGetFilesAll.PerformClick()
+            Assert.Equal(2, p.LstFile.Items.Count)
+            p.TxtPath.Text = strOut
+            If choose IsNot Nothing Then choose(p)
+            ExportTheMonth = AnswerDialogs(Sub() p.CmdPut.PerformClick(), Function(f, s) If(s.Contains("よろしいですか"), answer, DialogResult.OK))
+            p.CmdClose.PerformClick()
+        Finally
+            m.Close()
+        End Try
     End Function
 
     ''' <summary>
-    ''' On a fresh database, makes two photos in a new folder (shot, by their file time, on
-    ''' 2020/05/02 10:20 and 2020/05/20 08:00), imports them with the import dialog's search and
-    ''' opens the main window on them. mstrPhotos is the folder.
+    ''' On a fresh database, makes two 800x600 photos without red in a new folder, shot on
+    ''' 2020/05/02 10:20 and, with a position and the camera held upright (EXIF), on 2020/05/20
+    ''' 08:00, imports them and opens the main window on them. mstrPhotos is the folder.
     ''' </summary>
     Private Shared Function ImportTwoPhotosAndStart() As frmPhotoMDI
         FreshDatabase()
-        Dim strDir As String = Path.Combine(Path.GetTempPath(), "Photos" & Guid.NewGuid().ToString("N"))
-        mstrPhotos = strDir
-        Directory.CreateDirectory(strDir)
-        For Each p In {("IMG_0001.JPG", #2020/05/02 10:20:30#), ("IMG_0002.JPG", #2020/05/20 08:00:00#)}
-            Dim strFile As String = Path.Combine(strDir, p.Item1)
-            Using b As New Bitmap(800, 600)
-                Using g As Graphics = Graphics.FromImage(b)
-                    g.Clear(Color.SkyBlue)
-                End Using
-                b.Save(strFile, Imaging.ImageFormat.Jpeg)
-            End Using
-            File.SetLastWriteTime(strFile, p.Item2)
-        Next
-        Dim fi As frmImport = MyProject.Forms.frmImport
-        fi.Show()
-        fi.LstFolder.Items.Add(strDir, True)
-        Dim strMsg As String = Driving(Sub() fi.CmdSerch.PerformClick(), Function(s) DialogResult.Yes)
-        fi.Close()
+        mstrPhotos = NewFolder()
+        MakeJpeg(Path.Combine(mstrPhotos, "IMG_0001.JPG"), #2020/05/02 10:20:30#, colUpper:=Color.SkyBlue)
+        MakeJpeg(Path.Combine(mstrPhotos, "IMG_0002.JPG"), #2020/05/20 08:00:00#, True, colUpper:=Color.SkyBlue)
+        ImportFolder(mstrPhotos)
         Dim intCount As Integer
         pOLEDBGetTJPINFO2PhotoCount(intCount)
-        Assert.True(2 = intCount, strMsg)
+        Assert.Equal(2, intCount)
 
         ' The start's desktop-shortcut question is answered No.
         Dim m As frmPhotoMDI = MyProject.Forms.frmPhotoMDI
-        Driving(Sub()
+        AnswerDialogs(Sub()
                     m.Show()
                     Application.DoEvents()
-                End Sub, Function(s) DialogResult.No)
+                End Sub, DialogResult.No)
         Return m
     End Function
 
@@ -99,8 +62,8 @@ Public Class AlbumExportTests
     ''' </summary>
     Private Shared Function MakeHtmlAlbum(m As frmPhotoMDI, strSelect As String) As String
         Try
-            MakeHtmlAlbum = Driving(Sub() m.objMenuToolsHtml.PerformClick(),
-                                    Function(s) If(s.Contains("開きますか"), DialogResult.No, DialogResult.Yes),
+            MakeHtmlAlbum = AnswerDialogs(Sub() m.objMenuToolsHtml.PerformClick(),
+                                    Function(f, s) If(s.Contains("開きますか"), DialogResult.No, DialogResult.Yes),
                                     Sub(f)
                                         Dim h As frmHtml = CType(f, frmHtml)
                                         h.CmbBunrui.Text = strSelect
@@ -115,12 +78,15 @@ Public Class AlbumExportTests
 
     ''' <summary>
     ''' ツール → Html: the 年月一覧 album of the two photos is written beside the settings: the
-    ''' index, the year list and the year's page with its one month.
+    ''' index, the year list and the year's page with its one month; a shortcut to the album is
+    ''' left on the desktop.
     ''' </summary>
     <Fact>
     Public Sub HtmlAlbumOfTheYearMonthList()
         Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
+        File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), "写真一覧html.lnk"))
         Assert.Equal("Htmlを出力します. / htmlを開きますか?", MakeHtmlAlbum(m, "年月一覧"))
+        Assert.Equal(eRetCode.ok, pChk_ShortcutMyApp("写真一覧html"))
 
         Dim strOut As String = Path.Combine(pGetPath2AppDataRoamingGalratecAppExeRoute(), "html")
         Dim sjis As Text.Encoding = Text.Encoding.GetEncoding("Shift-JIS")
@@ -142,19 +108,8 @@ Public Class AlbumExportTests
     <Fact>
     Public Sub HtmlAlbumOfTheClassListWritesItsMonthPages()
         Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
-        pConnectPhotoInfoMDB(pOLEDB)
-        Dim cmd = pOLEDB.CreateCommand()
-        cmd.CommandText = "UPDATE T_JPGINFO SET 分類名 = ?, コメント = ?"
-        cmd.Parameters.AddWithValue("@分類名", "旅行")
-        cmd.Parameters.AddWithValue("@コメント", "海辺にて")
-        cmd.ExecuteNonQuery()
-        cmd.Parameters.Clear()
-        cmd.CommandText = "UPDATE T_JPGINFO SET 撮影日 = ?, 撮影日DB = ? WHERE ファイル名 = ?"
-        cmd.Parameters.AddWithValue("@撮影日", #2020/06/20 08:00:00#)
-        cmd.Parameters.AddWithValue("@撮影日DB", #2020/06/20 08:00:00#)
-        cmd.Parameters.AddWithValue("@ファイル名", "IMG_0002.JPG")
-        cmd.ExecuteNonQuery()
-        pOLEDBDisConnectDB(pOLEDB)
+        Query("UPDATE T_JPGINFO SET 分類名 = ?, コメント = ?", "旅行", "海辺にて")
+        Query("UPDATE T_JPGINFO SET 撮影日 = ?, 撮影日DB = ? WHERE ファイル名 = ?", #2020/06/20 08:00:00#, #2020/06/20 08:00:00#, "IMG_0002.JPG")
         Assert.Equal("Htmlを出力します. / htmlを開きますか?", MakeHtmlAlbum(m, "分類一覧"))
 
         Dim strOut As String = Path.Combine(pGetPath2AppDataRoamingGalratecAppExeRoute(), "html")
@@ -173,41 +128,30 @@ Public Class AlbumExportTests
 
     ''' <summary>
     ''' 文字の出力設定 (red, 大, no address), then 写真出力 of the month's two photos, shrunk to 400,
-    ''' one of them with a position and the map output on: each is written as 撮影日時 + ファイル名
-    ''' with its date in red at the top left and the shooting time; no map under Mono.
+    ''' the map output on for the one with a position: each is written as 撮影日時 + ファイル名 with
+    ''' its date in red at the top left and the shooting time, the one taken upright turned
+    ''' upright; no map under Mono.
     ''' </summary>
     <Fact>
     Public Sub ExportWritesCaptionedShrunkCopies()
         Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
-        pConnectPhotoInfoMDB(pOLEDB)
-        Dim cmd = pOLEDB.CreateCommand()
-        cmd.CommandText = "UPDATE T_JPGINFO SET 緯度数値 = 35.681236, 経度数値 = 139.767125 WHERE ファイル名 = 'IMG_0002.JPG'"
-        cmd.ExecuteNonQuery()
-        pOLEDBDisConnectDB(pOLEDB)
-        Dim strOut As String = Path.Combine(Path.GetTempPath(), "out" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(strOut)
-        Dim strMsg As String
-        Try
-            Driving(Sub() m.CmdOutPut.PerformClick(), Function(s) DialogResult.OK,
-                    Sub(f)
-                        Dim o As frmOutPut = CType(f, frmOutPut)
-                        o.lblFontFolor.ForeColor = Color.Red
-                        o.CmbFontSize.Text = frmOutPut.FONT_SIZE_03
-                        o.ChkAddress.Checked = False
-                        o.CmdClose.PerformClick()
-                    End Sub)
-            Dim p As frmPutJPG = OpenExportOfTheMonth(m)
-            Assert.True(p.ChkPutMap.Checked)
-            p.TxtPath.Text = strOut
-            p.ChkGood.Checked = False
-            p.ChkOutPut.Checked = True
-            p.ChkCurtailment.Checked = True
-            p.rad400.Checked = True
-            strMsg = Driving(Sub() p.CmdPut.PerformClick(), Function(s) If(s.Contains("よろしいですか"), DialogResult.Yes, DialogResult.OK))
-            p.CmdClose.PerformClick()
-        Finally
-            m.Close()
-        End Try
+        AnswerDialogs(Sub() m.CmdOutPut.PerformClick(), DialogResult.OK,
+                      Sub(f)
+                          Dim o As frmOutPut = CType(f, frmOutPut)
+                          o.lblFontFolor.ForeColor = Color.Red
+                          o.CmbFontSize.Text = frmOutPut.FONT_SIZE_03
+                          o.ChkAddress.Checked = False
+                          o.CmdClose.PerformClick()
+                      End Sub)
+        Dim strOut As String = NewFolder()
+        Dim strMsg As String = ExportTheMonth(m, strOut, DialogResult.Yes,
+                                              Sub(p)
+                                                  Assert.True(p.ChkPutMap.Checked)
+                                                  p.ChkGood.Checked = False
+                                                  p.ChkOutPut.Checked = True
+                                                  p.ChkCurtailment.Checked = True
+                                                  p.rad400.Checked = True
+                                              End Sub)
         Assert.Equal("ファイルを出力します." & vbCrLf & "よろしいですか / 終了しました." & vbCrLf & "出力先フォルダを開きます.", strMsg)
 
         Assert.Equal({"20200502_1020_IMG_0001.jpg", "20200520_0800_IMG_0002.jpg"},
@@ -229,6 +173,9 @@ Public Class AlbumExportTests
             Assert.True(intTop > 100, "red caption pixels: " & intTop)
             Assert.Equal(0, intRest)
         End Using
+        Using b As New Bitmap(Path.Combine(strOut, "20200520_0800_IMG_0002.jpg"))
+            Assert.Equal(New Size(300, 400), b.Size)
+        End Using
     End Sub
 
     ''' <summary>
@@ -238,16 +185,8 @@ Public Class AlbumExportTests
     <Fact>
     Public Sub ExportIntoThePhotosFolderIsRefused()
         Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
-        Dim strMsg As String
-        Try
-            Dim p As frmPutJPG = OpenExportOfTheMonth(m)
-            p.TxtPath.Text = mstrPhotos
-            strMsg = Driving(Sub() p.CmdPut.PerformClick(), Function(s) If(s.Contains("よろしいですか"), DialogResult.No, DialogResult.OK))
-            p.CmdClose.PerformClick()
-        Finally
-            m.Close()
-        End Try
-        Assert.Equal("出力先フォルダは、入力画像ファイルのフォルダと同じです." & vbCrLf & "出力先フォルダを変更してください.", strMsg)
+        Assert.Equal("出力先フォルダは、入力画像ファイルのフォルダと同じです." & vbCrLf & "出力先フォルダを変更してください.",
+                     ExportTheMonth(m, mstrPhotos, DialogResult.No))
         Assert.Equal(2, Directory.GetFiles(mstrPhotos).Length)
     End Sub
 
@@ -257,23 +196,9 @@ Public Class AlbumExportTests
     <Fact>
     Public Sub ExportOfTheLikedOnly()
         Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
-        pConnectPhotoInfoMDB(pOLEDB)
-        Dim cmd = pOLEDB.CreateCommand()
-        cmd.CommandText = "UPDATE T_JPGINFO SET いいねフラグ = 1 WHERE ファイル名 = 'IMG_0002.JPG'"
-        cmd.ExecuteNonQuery()
-        pOLEDBDisConnectDB(pOLEDB)
-        Dim strOut As String = Path.Combine(Path.GetTempPath(), "out" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(strOut)
-        Dim strMsg As String
-        Try
-            Dim p As frmPutJPG = OpenExportOfTheMonth(m)
-            p.TxtPath.Text = strOut
-            p.ChkGood.Checked = True
-            strMsg = Driving(Sub() p.CmdPut.PerformClick(), Function(s) If(s.Contains("よろしいですか"), DialogResult.Yes, DialogResult.OK))
-            p.CmdClose.PerformClick()
-        Finally
-            m.Close()
-        End Try
+        Query("UPDATE T_JPGINFO SET いいねフラグ = 1 WHERE ファイル名 = 'IMG_0002.JPG'")
+        Dim strOut As String = NewFolder()
+        Dim strMsg As String = ExportTheMonth(m, strOut, DialogResult.Yes, Sub(p) p.ChkGood.Checked = True)
         Assert.StartsWith("ファイルを出力します." & vbCrLf & "「いいね」のみ出力となっています.", strMsg)
         Assert.Equal({"20200520_0800_IMG_0002.jpg"}, Directory.GetFiles(strOut).Select(Function(x) Path.GetFileName(x)))
     End Sub

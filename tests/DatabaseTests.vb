@@ -3,61 +3,6 @@ Imports System.Collections.Generic
 ''' <summary>The photo database: the shipped PRINERIA.mdb, its upgrade at start and the program's queries on it.</summary>
 Public Class DatabaseTests
 
-    ''' <summary>
-    ''' Runs the action; a modal window it opens (a message box) is recorded and closed by a timer
-    ''' on this thread, so the test does not hang. Returns the texts of those windows.
-    ''' </summary>
-    Friend Shared Function ModalTexts(action As Action) As String
-        Dim lst As New List(Of String)
-        Using tmr As New System.Windows.Forms.Timer
-            tmr.Interval = 200
-            AddHandler tmr.Tick, Sub()
-                                     For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                                         If f.Modal Then
-                                             Dim strText As String = f.Text
-                                             For Each c As Control In f.Controls
-                                                 strText &= " " & c.Text
-                                             Next
-                                             lst.Add(strText)
-                                             f.Close()
-                                         End If
-                                     Next
-                                 End Sub
-            tmr.Start()
-            action()
-            tmr.Stop()
-        End Using
-        Return String.Join(" / ", lst)
-    End Function
-
-    ''' <summary>
-    ''' Runs SQL on the program's database through its connection pOLEDB, to set up rows or, with
-    ''' strColumn, to read that column of the first row. The OleDb types are named only by
-    ''' inference: System.Data.dll has them too.
-    ''' </summary>
-    Private Shared Function Query(strSQL As String, strColumn As String, ParamArray values() As Object) As Object
-        Dim result As Object = Nothing
-        Assert.Equal(eRetCode.ok, pConnectPhotoInfoMDB(pOLEDB))
-        Try
-            Dim cmd = pOLEDB.CreateCommand()
-            cmd.CommandText = strSQL
-            For Each v As Object In values
-                cmd.Parameters.AddWithValue("?", v)
-            Next
-            If strColumn = "" Then
-                result = cmd.ExecuteNonQuery()
-            Else
-                Dim r = cmd.ExecuteReader()
-                Assert.True(r.Read())
-                result = r(strColumn)
-                r.Close()
-            End If
-        Finally
-            pOLEDBDisConnectDB(pOLEDB)
-        End Try
-        Return result
-    End Function
-
     ''' <summary>The tables and their columns as the ADOX catalog lists them (as pChkTable reads them).</summary>
     Private Shared Function Schema(strFile As String) As SortedDictionary(Of String, String)
         Dim dic As New SortedDictionary(Of String, String)
@@ -77,7 +22,7 @@ Public Class DatabaseTests
         Dim shipped As SortedDictionary(Of String, String) = Schema(pAdd_PathFile(pGetExePath(), pFILE_MDB))
         Assert.False(shipped.ContainsKey("S_PHOTEFRAME"))
         Assert.DoesNotContain("色変換", shipped("T_JPGINFO").Split(","c))
-        Assert.Equal("", ModalTexts(AddressOf FreshDatabase))
+        Assert.Equal("", AnswerDialogs(AddressOf FreshDatabase))
 
         Dim before As SortedDictionary(Of String, String) = Schema(pGetMDBFile())
         Assert.Equal({"M_ADDRESS", "M_GEOINFO", "M_NAMELIST", "M_PREFECTURE", "M_TITLE", "S_PHOTEFRAME", "T_JPGINFO", "WK_M_GEOINFO"}, before.Keys)
@@ -89,16 +34,9 @@ Public Class DatabaseTests
         Assert.Equal(cols.Length, cols.Distinct().Count())
 
         ' A second start finds everything in place and changes nothing.
-        Assert.Equal("", ModalTexts(Sub() pChkTable()))
+        Assert.Equal("", AnswerDialogs(Sub() pChkTable()))
         Assert.Equal(before, Schema(pGetMDBFile()))
     End Sub
-
-    ''' <summary>The program's default form instances (My.Forms).</summary>
-    Private Shared ReadOnly Property Forms As Global.talviLor.My.MyProject.MyForms
-        Get
-            Return Global.talviLor.My.MyProject.Forms
-        End Get
-    End Property
 
     ''' <summary>The 年月 tree as text: "year: month (count), ...".</summary>
     Private Shared Function TreeText() As String
@@ -115,10 +53,10 @@ Public Class DatabaseTests
                       ("C.JPG", #2020/06/01 00:00:00#, 0), ("D.JPG", #2019/12/31 08:00:00#, 0),
                       ("E.JPG", #2020/05/15 12:00:00#, 1)}
         For Each p In photos
-            Query("INSERT INTO T_JPGINFO (ファイルキー, ファイル名, パス名, 撮影日, 緯度数値, ファイル削除フラグ, ごみ箱フラグ) VALUES (?, ?, '/photos', ?, 0, 0, ?)", "",
+            Query("INSERT INTO T_JPGINFO (ファイルキー, ファイル名, パス名, 撮影日, 緯度数値, ファイル削除フラグ, ごみ箱フラグ) VALUES (?, ?, '/photos', ?, 0, 0, ?)",
                   p.Item1 & "_1", p.Item1, p.Item2, p.Item3)
         Next
-        Query("UPDATE T_JPGINFO SET 作成日 = #2019/01/01 09:00:00# WHERE ファイル名 = 'D.JPG'", "")
+        Query("UPDATE T_JPGINFO SET 作成日 = #2019/01/01 09:00:00# WHERE ファイル名 = 'D.JPG'")
 
         Forms.frmClass.Show()
         Try
@@ -127,7 +65,7 @@ Public Class DatabaseTests
             Forms.frmPhotoView.ChkDustBox.Checked = False
             Forms.frmClass.CmbDateWhere.Text = "全て"
             Forms.frmClass.TxtClick.Text = "2020" & vbTab & "/05 (002)"
-            Assert.Equal("", ModalTexts(Sub() Forms.frmClass.pLoadList(True)))
+            Assert.Equal("", AnswerDialogs(Sub() Forms.frmClass.pLoadList(True)))
 
             Assert.Equal("2019: 12 (001) | 2020: 05 (002), 06 (001)", TreeText())
             ' The month's list holds the photos from the 1st up to, not including, the 1st of the next month.
@@ -137,11 +75,11 @@ Public Class DatabaseTests
             Assert.Contains("A.JPG", lines(0))
             Assert.StartsWith("31-23:59", lines(1))
             Assert.Contains("B.JPG", lines(1))
-            Assert.Equal(#2020/05/31 23:59:59#, Query("SELECT 撮影日DB FROM T_JPGINFO WHERE ファイル名 = 'b.jpg'", "撮影日DB"))
+            Assert.Equal(#2020/05/31 23:59:59#, Query("SELECT 撮影日DB FROM T_JPGINFO WHERE ファイル名 = 'b.jpg'")(0)("撮影日DB"))
 
             ' 今日: only photos imported within the last day.
             Forms.frmClass.CmbDateWhere.Text = "今日"
-            Assert.Equal("", ModalTexts(Sub() Forms.frmClass.pLoadList(True)))
+            Assert.Equal("", AnswerDialogs(Sub() Forms.frmClass.pLoadList(True)))
             Assert.Equal("2020: 05 (002), 06 (001)", TreeText())
         Finally
             Forms.frmClass.Close()
@@ -151,11 +89,11 @@ Public Class DatabaseTests
     <Fact>
     Public Sub RowsWrittenByTheProgramReadBackWithDatesAndCoordinates()
         FreshDatabase()
-        Query("INSERT INTO T_JPGINFO (ファイルキー, ファイル名, パス名, ファイルサイズ, 撮影日, 撮影日DB, 緯度数値, 経度数値, 緯度数値ORG, 経度数値ORG, ファイル削除フラグ, ごみ箱フラグ) VALUES (?, 'P.JPG', '/photos', ?, ?, ?, 0, 0, 0, 0, 0, 0)", "",
+        Query("INSERT INTO T_JPGINFO (ファイルキー, ファイル名, パス名, ファイルサイズ, 撮影日, 撮影日DB, 緯度数値, 経度数値, 緯度数値ORG, 経度数値ORG, ファイル削除フラグ, ごみ箱フラグ) VALUES (?, 'P.JPG', '/photos', ?, ?, ?, 0, 0, 0, 0, 0, 0)",
               "P.JPG_100", 100.0, #2021/03/04 05:06:07#, #2021/03/04 05:06:07#)
         Dim dblIdo As Double = 35.681236
         Dim dblKeido As Double = 139.767125
-        Dim strMsg As String = ModalTexts(
+        Dim strMsg As String = AnswerDialogs(
             Sub()
                 Dim inf As New pInftJPGinf
                 inf.bolUpDateIdoKeido = True
@@ -173,7 +111,7 @@ Public Class DatabaseTests
         Assert.Equal(dblIdo, r.dblIdo)
         Assert.Equal(dblKeido, r.dblKeido)
         Assert.Equal("東京都千代田区丸の内1丁目", r.str住所名)
-        Assert.Equal(#2021/03/04 05:06:07#, Query("SELECT 撮影日 FROM T_JPGINFO", "撮影日"))
+        Assert.Equal(#2021/03/04 05:06:07#, Query("SELECT 撮影日 FROM T_JPGINFO")(0)("撮影日"))
 
         Dim strName As String = "", strPrif As String = "", strBookMark As String = ""
         Assert.Equal(eRetCode.ok, pOLEDBGetIdoKeido2AddressName(dblIdo, dblKeido, strName, strPrif, strBookMark))
@@ -184,13 +122,13 @@ Public Class DatabaseTests
     Public Sub PhotoCountCountsTheRowsOutsideTheDustBox()
         FreshDatabase()
         For i As Integer = 1 To 3
-            Query("INSERT INTO T_JPGINFO (ファイルキー, ファイル名, 撮影日, ファイル削除フラグ, ごみ箱フラグ) VALUES (?, ?, ?, 0, ?)", "",
+            Query("INSERT INTO T_JPGINFO (ファイルキー, ファイル名, 撮影日, ファイル削除フラグ, ごみ箱フラグ) VALUES (?, ?, ?, 0, ?)",
                   "IMG_000" & i & ".JPG_1", "IMG_000" & i & ".JPG", New Date(2020, 5, i, 10, 20, 30), If(i = 3, 1, 0))
         Next
         Dim intCount As Integer = -1
         Assert.Equal(eRetCode.ok, pOLEDBGetTJPINFO2PhotoCount(intCount))
         Assert.Equal(2, intCount)
-        Assert.Equal(New Date(2020, 5, 2, 10, 20, 30), Query("SELECT 撮影日 FROM T_JPGINFO WHERE ファイルキー = ?", "撮影日", "img_0002.jpg_1"))
+        Assert.Equal(New Date(2020, 5, 2, 10, 20, 30), Query("SELECT 撮影日 FROM T_JPGINFO WHERE ファイルキー = ?", "img_0002.jpg_1")(0)("撮影日"))
     End Sub
 
 End Class

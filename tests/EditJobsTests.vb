@@ -7,89 +7,16 @@ Imports System.IO
 ''' </summary>
 Public Class EditJobsTests
 
-    Private Shared ReadOnly Property Forms As Global.talviLor.My.MyProject.MyForms
-        Get
-            Return Global.talviLor.My.MyProject.Forms
-        End Get
-    End Property
-
     ''' <summary>
-    ''' Runs the action. A timer on this thread hands each modal window it opens to onDialog (a
-    ''' dialog of the program, which must close it) or answers a message box with the button of
-    ''' the given result. Returns the message boxes' texts.
-    ''' </summary>
-    Private Shared Function Modal(action As Action, answer As DialogResult, Optional onDialog As Action(Of Form) = Nothing) As String
-        Dim lst As New List(Of String)
-        Dim seen As New HashSet(Of Form)
-        Using tmr As New Timer With {.Interval = 150}
-            AddHandler tmr.Tick,
-                Sub()
-                    Dim f As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal AndAlso Not seen.Contains(x))
-                    If f Is Nothing Then Exit Sub
-                    seen.Add(f)
-                    If onDialog IsNot Nothing AndAlso f.Name.StartsWith("frm") Then
-                        ' Run from the dialog's own loop, so this timer ticks again for its boxes.
-                        f.BeginInvoke(Sub() onDialog(f))
-                        Exit Sub
-                    End If
-                    ' Mono's message box draws its text itself and keeps it in a field.
-                    Dim fld = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                    lst.Add(If(fld Is Nothing, f.Text, CStr(fld.GetValue(f))))
-                    Dim btn As Button = f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text = answer.ToString())
-                    If btn Is Nothing Then f.Close() Else btn.PerformClick()
-                End Sub
-            tmr.Start()
-            action()
-            tmr.Stop()
-        End Using
-        Return String.Join(" / ", lst)
-    End Function
-
-    ''' <summary>The rows of a SELECT on the program's database, through its connection.</summary>
-    Private Shared Function Query(strSQL As String, ParamArray values() As Object) As List(Of Dictionary(Of String, Object))
-        Dim rows As New List(Of Dictionary(Of String, Object))
-        Assert.Equal(eRetCode.ok, pConnectPhotoInfoMDB(pOLEDB))
-        Try
-            Dim cmd = pOLEDB.CreateCommand()
-            cmd.CommandText = strSQL
-            For Each v As Object In values
-                cmd.Parameters.AddWithValue("?", v)
-            Next
-            ' The columns are read by the names listed between SELECT and FROM.
-            Dim strCols() As String = strSQL.Substring(7, strSQL.IndexOf(" FROM ") - 7).Split(","c).Select(Function(c) c.Trim()).ToArray()
-            Dim r = cmd.ExecuteReader()
-            While r.Read()
-                rows.Add(strCols.ToDictionary(Function(c) c, Function(c) r(c)))
-            End While
-            r.Close()
-        Finally
-            pOLEDBDisConnectDB(pOLEDB)
-        End Try
-        Return rows
-    End Function
-
-    ''' <summary>
-    ''' Makes small JPEG photos IMG_0001.jpg, ... in a new folder, one for each date (their file
-    ''' time, as photos without EXIF are dated), and imports the folder through the import
-    ''' dialog's search. Returns the folder.
+    ''' Makes photos IMG_0001.jpg, ... without EXIF in a new folder, one shot at each date, and
+    ''' imports the folder. Returns the folder.
     ''' </summary>
     Private Shared Function ImportPhotos(ParamArray dates() As Date) As String
-        Dim strDir As String = Path.Combine(Path.GetTempPath(), "talviLor-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(strDir)
+        Dim strDir As String = NewFolder()
         For i As Integer = 0 To dates.Length - 1
-            Dim strFile As String = Path.Combine(strDir, "IMG_" & (i + 1).ToString("0000") & ".jpg")
-            Using bmp As New Bitmap(64, 48)
-                Using g As Graphics = Graphics.FromImage(bmp)
-                    g.Clear(Color.FromArgb(60 * i Mod 256, 120, 200))
-                End Using
-                bmp.Save(strFile, Imaging.ImageFormat.Jpeg)
-            End Using
-            File.SetLastWriteTime(strFile, dates(i))
+            MakeJpeg(Path.Combine(strDir, "IMG_" & (i + 1).ToString("0000") & ".jpg"), dates(i))
         Next
-        Forms.frmImport.Show()
-        Forms.frmImport.LstFolder.Items.Add(strDir, True)
-        Assert.Equal("指定フォルダの写真ファイルを検索します. / 終了しました.", Modal(Sub() Forms.frmImport.CmdSerch.PerformClick(), DialogResult.Yes))
-        Forms.frmImport.Close()
+        ImportFolder(strDir)
         Return strDir
     End Function
 
@@ -176,7 +103,7 @@ Public Class EditJobsTests
             Dim frm As frmEditDustBox = Forms.frmEditDustBox
             Assert.True(frm.Visible)
             Assert.Equal("ごみ箱の整理", frm.Text)
-            Assert.Equal("", Modal(Sub() frm.CmdDustBoxFind.PerformClick(), DialogResult.OK))
+            Assert.Equal("", AnswerDialogs(Sub() frm.CmdDustBoxFind.PerformClick(), DialogResult.OK))
             Assert.Equal(2, frm.objGrid.RowCount)
             Assert.Equal(Key(strDir, 1), frm.objGrid(3, 0).Value)
             Assert.Equal({"○", ""}, frm.objGrid.Rows.Cast(Of DataGridViewRow).Select(Function(r) pIn2String(r.Cells(6).Value)))
@@ -190,7 +117,7 @@ Public Class EditJobsTests
             ' The full delete removes the file of the photo still marked, keeps its row flagged, and
             ' the reload finds the bin empty.
             Assert.Equal("ごみ箱フラグのファイルを完全削除します." & vbCrLf & "写真が消えますが宜しいですか。 / 本当に削除します.宜しいですか. / ごみ箱は空でした.",
-                         Modal(Sub() frm.CmdDelete.PerformClick(), DialogResult.Yes))
+                         AnswerDialogs(Sub() frm.CmdDelete.PerformClick(), DialogResult.Yes))
             Assert.False(File.Exists(Path.Combine(strDir, "IMG_0002.jpg")))
             Assert.Equal("01", Flags(strKey2))
             frm.CmdClose.PerformClick()
@@ -271,7 +198,7 @@ Public Class EditJobsTests
             SelectPhoto(1)
             Forms.frmClass.LstFile.SetSelected(2, True)
             Dim lstShown As New List(Of String)
-            Dim strMsg As String = Modal(Sub() DoubleClick(Forms.frmPhotoView.lblDatePhoto), DialogResult.Yes,
+            Dim strMsg As String = AnswerDialogs(Sub() DoubleClick(Forms.frmPhotoView.lblDatePhoto), DialogResult.Yes,
                 Sub(f)
                     Dim frm As frmPhotoDate = CType(f, frmPhotoDate)
                     lstShown.Add(String.Join(" ", {frm.TxtDateYY, frm.TxtDateMM, frm.TxtDateDD, frm.TxtTimeHH, frm.TxtTimeMM, frm.TxtTimeSS}.Select(Function(t) t.Text)))
@@ -358,7 +285,7 @@ Public Class EditJobsTests
                                frmM.txtAddressName.Text = "東京都千代田区丸の内1丁目"
                                frmM.TxtPrif.Text = "東京都"
                                frmM.TxtBookMark.Text = strBookMark
-                               Return Modal(Sub() frmM.CmdUpDateBookMark.PerformClick(), DialogResult.OK,
+                               Return AnswerDialogs(Sub() frmM.CmdUpDateBookMark.PerformClick(), DialogResult.OK,
                                    Sub(f)
                                        Dim frm As frmBookMark = CType(f, frmBookMark)
                                        lstMode.Add(frm.lblMode.Text & " " & frm.TxtIdoPrev.Visible)
@@ -379,7 +306,7 @@ Public Class EditJobsTests
             Assert.Equal({"会社", "35.6813", "139.7671"}, frmM.LstBookMark.Items.Cast(Of Object).Last().ToString.Split(ControlChars.Tab).Select(Function(x) x.Trim))
             ' The map's list menu 削除 takes the name off the position.
             frmM.LstBookMark.SelectedIndex = frmM.LstBookMark.Items.Count - 1
-            Assert.Equal("登録住所を削除します.", Modal(Sub() frmM.objMenuPopUpDelBookMark.PerformClick(), DialogResult.Yes))
+            Assert.Equal("登録住所を削除します.", AnswerDialogs(Sub() frmM.objMenuPopUpDelBookMark.PerformClick(), DialogResult.Yes))
             Assert.Equal("", Query("SELECT お気に入り FROM M_GEOINFO")(0)("お気に入り"))
             Assert.Equal({"<閉じる>"}, frmM.LstBookMark.Items.Cast(Of Object).Select(Function(o) o.ToString))
         Finally
@@ -397,34 +324,11 @@ Public Class EditJobsTests
     Public Sub AddressMaintenanceFetchesEditsAndSavesAddresses()
         FreshDatabase()
         Dim strDir As String = ImportPhotos(#2021/07/01 10:00#)
-        ' The reverse geocoder's answer, as the Google service gives it, from a socket on this machine.
-        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        listener.Start()
-        Dim Answer As AsyncCallback = Nothing
-        Answer = Sub(ar)
-                     Try
-                         Using client As Net.Sockets.TcpClient = listener.EndAcceptTcpClient(ar)
-                             Dim stm As Net.Sockets.NetworkStream = client.GetStream()
-                             Dim buf(8191) As Byte
-                             stm.Read(buf, 0, buf.Length)
-                             Dim body() As Byte = Text.Encoding.UTF8.GetBytes("{" & vbLf & "   ""results"" : [" & vbLf & "      {" & vbLf &
-                                 "         ""formatted_address"" : ""日本、東京都千代田区丸の内1丁目""," & vbLf & "         ""geometry"" : {}" & vbLf &
-                                 "      }" & vbLf & "   ]," & vbLf & "   ""status"" : ""OK""" & vbLf & "}")
-                             Dim head() As Byte = Text.Encoding.ASCII.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "Content-Type: application/json; charset=utf-8" & vbCrLf &
-                                 "Content-Length: " & body.Length & vbCrLf & "Connection: close" & vbCrLf & vbCrLf)
-                             stm.Write(head, 0, head.Length)
-                             stm.Write(body, 0, body.Length)
-                         End Using
-                         listener.BeginAcceptTcpClient(Answer, Nothing)
-                     Catch ex As ObjectDisposedException
-                     End Try
-                 End Sub
-        listener.BeginAcceptTcpClient(Answer, Nothing)
-        Dim strRoot As String = CStr(Global.talviLor.My.MySettings.Default("GoogleApiRoot"))
-        Global.talviLor.My.MySettings.Default("GoogleApiRoot") = "http://127.0.0.1:" & CType(listener.LocalEndpoint, Net.IPEndPoint).Port
+        ' The reverse geocoder is the stand-in; the photo was taken at the Tokyo metropolitan office.
+        Dim geo As New GeoStandIn
         Try
-            Assert.Equal(eRetCode.ok, pOLEDBUpdateTJPGINFOIdoKeido(Key(strDir, 1), "35.6812", "139.7671"))
-            Assert.Equal(eRetCode.ok, pOLEDBWriteMGEOINFO(35.6812, 139.7671, "", "", ""))
+            Assert.Equal(eRetCode.ok, pOLEDBUpdateTJPGINFOIdoKeido(Key(strDir, 1), "35.6895", "139.6917"))
+            Assert.Equal(eRetCode.ok, pOLEDBWriteMGEOINFO(35.6895, 139.6917, "", "", ""))
             Assert.Equal(eRetCode.ok, pOLEDBWriteMGEOINFO(34.6863, 135.52, "大阪府大阪市中央区大手前2丁目", "大阪府", ""))
 
             Forms.frmPhotoMDI.objMenuToolsAddress.PerformClick()
@@ -432,11 +336,11 @@ Public Class EditJobsTests
             Assert.True(frm.Visible)
             frm.CmdSerch.PerformClick()
             Dim Cells = Function(intCol As Integer) frm.objGrid.Rows.Cast(Of DataGridViewRow).Select(Function(r) pIn2String(r.Cells(intCol).Value)).ToArray()
-            Assert.Equal({"34.6863", "35.6812"}, Cells(1))
+            Assert.Equal({"34.6863", "35.6895"}, Cells(1))
             Assert.Equal({"0", "1"}, Cells(5))
 
             frm.CmdSetAddrName.PerformClick()
-            Assert.Equal({"大阪府大阪市中央区大手前2丁目", "東京都千代田区丸の内1丁目"}, Cells(3))
+            Assert.Equal({"大阪府大阪市中央区大手前2丁目", "東京都新宿区西新宿2丁目8-1"}, Cells(3))
             Assert.Equal({"", "変更"}, Cells(0))
             frm.objGrid(6, 0).Value = "お城"
             Assert.Equal({"変更", "変更"}, Cells(0))
@@ -444,25 +348,24 @@ Public Class EditJobsTests
             Assert.Equal({"", ""}, Cells(0))
             Dim rows = Query("SELECT 住所名, 都道府県名, お気に入り FROM M_GEOINFO ORDER BY 緯度数値")
             Assert.Equal({"大阪府", "東京都"}, rows.Select(Function(r) r("都道府県名").ToString))
-            Assert.Equal("東京都千代田区丸の内1丁目", rows(1)("住所名"))
+            Assert.Equal("東京都新宿区西新宿2丁目8-1", rows(1)("住所名"))
             Assert.Equal("お城", rows(0)("お気に入り"))
 
             ' 選択削除 refuses a position that photos use and deletes one that none uses.
             frm.objGrid.CurrentCell = frm.objGrid(1, 1)
-            Assert.Equal("写真情報に登録されています." & vbCrLf & "削除できません.", Modal(Sub() frm.objDeleteSelect.PerformClick(), DialogResult.OK))
+            Assert.Equal("写真情報に登録されています." & vbCrLf & "削除できません.", AnswerDialogs(Sub() frm.objDeleteSelect.PerformClick(), DialogResult.OK))
             frm.objGrid.CurrentCell = frm.objGrid(1, 0)
-            Assert.Equal("選択の住所情報を削除します.", Modal(Sub() frm.objDeleteSelect.PerformClick(), DialogResult.Yes))
+            Assert.Equal("選択の住所情報を削除します.", AnswerDialogs(Sub() frm.objDeleteSelect.PerformClick(), DialogResult.Yes))
             Assert.Equal({"削除", ""}, Cells(0))
-            Assert.Equal({"35.6812"}, Query("SELECT 緯度数値 FROM M_GEOINFO").Select(Function(r) r("緯度数値").ToString))
+            Assert.Equal({"35.6895"}, Query("SELECT 緯度数値 FROM M_GEOINFO").Select(Function(r) r("緯度数値").ToString))
 
             frm.TxtPrif.Text = "東京都"
             frm.CmdSerch.PerformClick()
-            Assert.Equal({"35.6812"}, Cells(1))
+            Assert.Equal({"35.6895"}, Cells(1))
             frm.CmdClose.PerformClick()
             Assert.False(pbolLoadFormAddress)
         Finally
-            Global.talviLor.My.MySettings.Default("GoogleApiRoot") = strRoot
-            listener.Stop()
+            geo.Dispose()
             Directory.Delete(strDir, True)
         End Try
     End Sub

@@ -19,11 +19,12 @@ Public Class GeocodingTests
     Public Sub ImportedPhotosAreFiledUnderTheirPrefectures()
         ' One photo taken in Tokyo (N 35°40'30" E 139°45'18"), one in Osaka (N 34°41'10.67"
         ' E 135°31'12"); the import asks the stand-in for their addresses.
-        Using jpg As New JpgInfoTests
-            jpg.MakeJpeg("tokyo.jpg", True)
-            jpg.MakeJpeg("osaka.jpg", True, {34, 1, 41, 1, 1067, 100, 135, 1, 31, 1, 1200, 100})
-            jpg.ImportFolder()
-        End Using
+        FreshDatabase()
+        Dim strDir As String = NewFolder()
+        MakeJpeg(IO.Path.Combine(strDir, "tokyo.jpg"), #2021/07/04 12:34:56#, True)
+        MakeJpeg(IO.Path.Combine(strDir, "osaka.jpg"), #2021/07/04 12:34:56#, True, {34, 1, 41, 1, 1067, 100, 135, 1, 31, 1, 1200, 100})
+        ImportFolder(strDir)
+        IO.Directory.Delete(strDir, True)
         Dim frm As frmClass = MyProject.Forms.frmClass
         frm.Show()
         frm.lblClassName.Text = "年月一覧"
@@ -36,10 +37,10 @@ Public Class GeocodingTests
     Private Function ToolbarSearch(strName As String) As String
         Dim frm As frmPhotoMDI = MyProject.Forms.frmPhotoMDI
         ' On an empty database the window's load offers a shortcut and the import: both are closed.
-        DatabaseTests.ModalTexts(Sub() frm.Show())
+        AnswerDialogs(Sub() frm.Show())
         frm.TxtAddressName.Text = strName
         Using New GeoStandIn
-            Return DatabaseTests.ModalTexts(Sub() frm.CmdToolConvert.PerformClick())
+            Return AnswerDialogs(Sub() frm.CmdToolConvert.PerformClick())
         End Using
     End Function
 
@@ -60,9 +61,9 @@ Public Class GeocodingTests
     Public Sub ToolbarSearchForAnUnknownNameClearsTheCoordinates()
         FreshDatabase()
         MyProject.Forms.frmMap.txtIdo.Text = "35.0214"
-        ' Both lookups find nothing: one box, the program's "not found" (Mono's message box shows
-        ' its text outside its controls); an exception would add its own box before it.
-        Assert.Equal("確認 OK", ToolbarSearch("どこにもない村"))
+        ' Both lookups find nothing: one box, the program's "not found"; an exception would add its
+        ' own box before it.
+        Assert.Equal("住所名に一致した緯度・経度がありませんでした.", ToolbarSearch("どこにもない村"))
         Assert.Equal("", MyProject.Forms.frmMap.txtIdo.Text)
         Assert.Equal("", MyProject.Forms.frmPhotoMDI.txtIdo.Text)
     End Sub
