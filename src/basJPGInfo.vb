@@ -197,11 +197,7 @@ Module basJPGInfo
                 ' As on the screen, a brightened photo gets the caption at 75%.
                 Dim sngSize As Single = intFontSize
                 If intBrightness <> 0 Then sngSize *= 0.75F
-                Using gra As Graphics = Graphics.FromImage(img),
-                      drawFont As New Font("ＭＳ Ｐゴシック", sngSize),
-                      drawBrush As New SolidBrush(colText)
-                    gra.DrawString(strText, drawFont, drawBrush, 10, 10)
-                End Using
+                DrawMoji(img, strText, sngSize, colText)
             End If
 
             WriteJpeg(img, strDst)
@@ -247,11 +243,7 @@ Module basJPGInfo
         Dim img As Image = Nothing
         Try
             img = ReadImage(strFile)
-            Using gra As Graphics = Graphics.FromImage(img),
-                  drawFont As New Font("ＭＳ Ｐゴシック", intSize),
-                  drawBrush As New SolidBrush(colText)
-                gra.DrawString(strText, drawFont, drawBrush, 10, 10)
-            End Using
+            DrawMoji(img, strText, intSize, colText)
             WriteJpeg(img, strFile)
             pJPGSetMoji = eRetCode.ok
         Catch ex As Exception
@@ -259,6 +251,15 @@ Module basJPGInfo
             If img IsNot Nothing Then img.Dispose()
         End Try
     End Function
+
+    ''' <summary>Draws strText at 10,10 on img, as the photo view draws its caption.</summary>
+    Private Sub DrawMoji(ByVal img As Image, ByVal strText As String, ByVal sngSize As Single, ByVal colText As Color)
+        Using gra As Graphics = Graphics.FromImage(img),
+              drawFont As New Font("ＭＳ Ｐゴシック", sngSize),
+              drawBrush As New SolidBrush(colText)
+            gra.DrawString(strText, drawFont, drawBrush, 10, 10)
+        End Using
+    End Sub
 
     ''' <summary>
     ''' The picture of a file as a new bitmap; the file is not kept open, so it can be written
