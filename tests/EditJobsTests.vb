@@ -26,20 +26,6 @@ Public Class EditJobsTests
         Return fi.Name & "_" & fi.Length
     End Function
 
-    ''' <summary>
-    ''' Opens the photo view and the list window and lists the first month of the 年月 tree, as a
-    ''' click on the tree does; the first photo is selected and shown.
-    ''' </summary>
-    Private Shared Sub ListFirstMonth()
-        Forms.frmPhotoView.Show()
-        Forms.frmClass.Show()
-        Forms.frmClass.lblClassName.Text = "年月一覧"
-        Forms.frmClass.ChkCharacter.Checked = True
-        Forms.frmClass.CmbDateWhere.Text = "全て"
-        Forms.frmClass.pLoadList(True)
-        Forms.frmClass.objTree.SelectedNode = Forms.frmClass.objTree.Nodes(0).Nodes(0)
-    End Sub
-
     Private Shared Sub CloseList()
         Forms.frmClass.Close()
         Forms.frmPhotoView.Close()

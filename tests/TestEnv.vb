@@ -148,6 +148,20 @@ Public Module TestEnv
     End Sub
 
     ''' <summary>
+    ''' Opens the photo view and the list window and lists the first month of the 年月 tree, as a
+    ''' click on the tree does; the first photo is selected and shown.
+    ''' </summary>
+    Public Sub ListFirstMonth()
+        Forms.frmPhotoView.Show()
+        Forms.frmClass.Show()
+        Forms.frmClass.lblClassName.Text = "年月一覧"
+        Forms.frmClass.ChkCharacter.Checked = True
+        Forms.frmClass.CmbDateWhere.Text = "全て"
+        Forms.frmClass.pLoadList(True)
+        Forms.frmClass.objTree.SelectedNode = Forms.frmClass.objTree.Nodes(0).Nodes(0)
+    End Sub
+
+    ''' <summary>
     ''' Runs SQL on the program's database through its connection pOLEDB, the values filling its ?
     ''' marks. A SELECT returns its rows, each read by the column names listed between SELECT and
     ''' FROM; other SQL (to set up rows) returns no rows. The OleDb types are named only by

@@ -2,28 +2,21 @@ Imports talviLor.My
 
 Public Class ViewerTests
     ''' <summary>
-    ''' With 拡大 ticked, the photo of the view is drawn in frmViewer at the chosen zoom and follows
-    ''' a new zoom; unticked, the window is hidden and kept for the next time.
+    ''' With 拡大 ticked, the photo selected in the list is drawn in frmViewer at the chosen zoom and
+    ''' follows a new zoom; unticked, the window is hidden and kept for the next time.
     ''' </summary>
     <Fact>
     Public Sub ViewerShowsThePhotoAtTheZoomAndHides()
         FreshDatabase()
-        Dim strJpg As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "talviLor_viewer.jpg")
-        Using bmp As New Bitmap(160, 120)
-            bmp.Save(strJpg, Imaging.ImageFormat.Jpeg)
-        End Using
-        ' The main window shows the photo view. Its first-start import dialog, and any message box,
-        ' is closed.
-        AnswerDialogs(Sub()
-                          MyProject.Forms.frmPhotoMDI.Show()
-                          Application.DoEvents()
-                      End Sub)
+        Dim strDir As String = NewFolder()
+        MakeJpeg(IO.Path.Combine(strDir, "IMG_0001.jpg"), #5/2/2020 10:20:00 AM#)
+        ImportFolder(strDir)
         Dim view As frmPhotoView = MyProject.Forms.frmPhotoView
         Dim viewer As frmViewer = MyProject.Forms.frmViewer
         Try
-            ' What selecting the photo in frmClass and drawing it in the view leave there.
-            view.lblFileJPG.Text = strJpg
-            view.lblKey.Text = "talviLor_viewer.jpg_" & New IO.FileInfo(strJpg).Length
+            ' The photo is selected in the list window and shown in the photo view.
+            ListFirstMonth()
+            Assert.EndsWith("IMG_0001.jpg", view.lblFileJPG.Text)
             view.CmbZoom.Text = "2.0"
             view.ChkViewer.Checked = True
             Assert.True(viewer.Visible)
@@ -39,7 +32,8 @@ Public Class ViewerTests
             Assert.False(viewer.Visible)
             Assert.Same(viewer, MyProject.Forms.frmViewer)
         Finally
-            MyProject.Forms.frmPhotoMDI.Close()
+            MyProject.Forms.frmClass.Close()
+            view.Close()
             viewer.Close()
             pbolLoadFormViewer = False
         End Try
