@@ -256,15 +256,15 @@ Partial Public Class frmPhotoView
     End Sub
 
     Private Sub CmdSlide_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdSlide.Click
-        If mbolEvents Then Exit Sub
-        mbolEvents = True
-        ' The same button starts the slideshow and stops it.
+        ' The same button starts the slideshow and stops it. The running show holds mbolEvents,
+        ' so the stop is taken before that guard.
         If frmClass.pSlideShowRun Then
             frmClass.pSlideShowRun = False
-        Else
+        ElseIf Not mbolEvents Then
+            mbolEvents = True
             frmClass.pSlideShow()
+            mbolEvents = False
         End If
-        mbolEvents = False
     End Sub
 
     Private Sub ChkOutPut_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChkOutPut.CheckedChanged

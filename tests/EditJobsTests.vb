@@ -356,4 +356,34 @@ Public Class EditJobsTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The photo view's スライド button starts the slideshow on the listed photos, a photo a second;
+    ''' clicked again as 中止 it stops the show at the photo on display.
+    ''' </summary>
+    <Fact>
+    Public Sub SlideshowStopsAtItsButton()
+        FreshDatabase()
+        Dim strDir As String = ImportPhotos(#2021/06/01 10:00#, #2021/06/02 10:00#, #2021/06/03 10:00#)
+        Dim strStopText As String = ""
+        Try
+            ListFirstMonth()
+            Dim cmd As Button = Forms.frmPhotoView.CmdSlide
+            Using tmr As New Timer With {.Interval = 300}
+                AddHandler tmr.Tick, Sub()
+                                         tmr.Stop()
+                                         strStopText = cmd.Text
+                                         cmd.PerformClick()
+                                     End Sub
+                tmr.Start()
+                cmd.PerformClick()
+            End Using
+            Assert.Equal("中止", strStopText)
+            Assert.Equal("スライド", cmd.Text)
+            Assert.Equal(Key(strDir, 1), Forms.frmPhotoView.lblKey.Text)
+        Finally
+            CloseList()
+            Directory.Delete(strDir, True)
+        End Try
+    End Sub
+
 End Class
