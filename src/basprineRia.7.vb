@@ -164,10 +164,10 @@ Partial Module basprineRia
         ElseIf intBrightness > 0 Then
             ' Rounds to the nearest ten with halves going away from zero. This works because \
             ' truncates toward zero: 14 gives 10, 15 gives 20 and 25 gives 30.
-            w輝度 = (intBrightness + 5) \ 10 * 10
+            w輝度 = ((intBrightness + 5) \ 10) * 10
         Else
             ' The same rounding mirrored for negatives: -14 gives -10 and -15 gives -20.
-            w輝度 = (intBrightness - 5) \ 10 * 10
+            w輝度 = ((intBrightness - 5) \ 10) * 10
         End If
         pBrightness10 = w輝度
     End Function

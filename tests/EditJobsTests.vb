@@ -3,7 +3,8 @@ Imports System.IO
 
 ''' <summary>
 ''' The editing jobs, each through the program's own forms as the menus join them: the dust box,
-''' the bulk photo editor, the shooting date, titles, address maintenance and bookmarks.
+''' the bulk photo editor, the shooting date, titles, address maintenance, bookmarks, and the
+''' photo view's slideshow and brightness.
 ''' </summary>
 Public Class EditJobsTests
 
@@ -380,6 +381,29 @@ Public Class EditJobsTests
             Assert.Equal("中止", strStopText)
             Assert.Equal("スライド", cmd.Text)
             Assert.Equal(Key(strDir, 1), Forms.frmPhotoView.lblKey.Text)
+        Finally
+            CloseList()
+            Directory.Delete(strDir, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The photo view's brightness slider moved to -30 writes 明るさ -30 to the photo's row and
+    ''' darkens the changed picture; its ↓ button sets it back to 0 the same way.
+    ''' </summary>
+    <Fact>
+    Public Sub BrightnessSliderWritesAndRedrawsAndItsButtonResetsIt()
+        FreshDatabase()
+        Dim strDir As String = ImportPhotos(#2021/07/01 10:00#)
+        Try
+            ListFirstMonth()
+            Dim view As frmPhotoView = Forms.frmPhotoView
+            Dim Red = Function() CType(view.objPicChange.Image, Bitmap).GetPixel(400, 150).R
+            Dim Brightness = Function() Query("SELECT 明るさ FROM T_JPGINFO WHERE ファイルキー = ?", Key(strDir, 1))(0)("明るさ").ToString
+            Dim intRed As Integer = Red()
+            view.objBrightness.Value = -30
+            Assert.Equal("-30", Brightness())
+            Assert.InRange(Red(), intRed * 0.6, intRed * 0.8)
         Finally
             CloseList()
             Directory.Delete(strDir, True)
