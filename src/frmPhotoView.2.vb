@@ -112,6 +112,10 @@ Partial Public Class frmPhotoView
         pbolobjBrightnessValueChanged = False
     End Sub
 
+    Private Sub CmdZero_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdZero.Click
+        objBrightness.Value = 0
+    End Sub
+
     Private Sub CmbZoom_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmbZoom.SelectedValueChanged
         If mbolLoadEvents Then Exit Sub
         If mbolSetComboBox Then Exit Sub

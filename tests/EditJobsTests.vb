@@ -404,6 +404,10 @@ Public Class EditJobsTests
             view.objBrightness.Value = -30
             Assert.Equal("-30", Brightness())
             Assert.InRange(Red(), intRed * 0.6, intRed * 0.8)
+            view.CmdZero.PerformClick()
+            Assert.Equal(0, view.objBrightness.Value)
+            Assert.Equal("0", Brightness())
+            Assert.Equal(intRed, Red())
         Finally
             CloseList()
             Directory.Delete(strDir, True)
