@@ -129,6 +129,32 @@ Public Class EditJobsTests
     End Sub
 
     ''' <summary>
+    ''' The list's menu: 同一日付の写真 lists the two photos of the shown one's day, the one far away
+    ''' too; 同一住所の写真 0.5km範囲 lists the shown one and the one taken near it on another day.
+    ''' </summary>
+    <Fact>
+    Public Sub RelatedPhotosOfTheSameDayAndPlace()
+        FreshDatabase()
+        Dim strDir As String = NewFolder()
+        MakeJpeg(Path.Combine(strDir, "IMG_0001.jpg"), #2021/07/10 09:00#, True)
+        MakeJpeg(Path.Combine(strDir, "IMG_0002.jpg"), #2021/07/10 15:00#, True, {34, 1, 41, 1, 1000, 100, 135, 1, 31, 1, 1200, 100})
+        MakeJpeg(Path.Combine(strDir, "IMG_0003.jpg"), #2021/07/20 10:00#, True, {35, 1, 40, 1, 3600, 100, 139, 1, 45, 1, 1800, 100})
+        ImportFolder(strDir)
+        Try
+            ListFirstMonth()
+            Dim Listed = Function() plstFileList.Select(Function(l) Path.GetFileName(l.strFileFull)).ToArray()
+            Assert.Equal({"IMG_0001.jpg", "IMG_0002.jpg", "IMG_0003.jpg"}, Listed())
+            Forms.frmClass.objMenuWhereDate.PerformClick()
+            Assert.Equal({"IMG_0001.jpg", "IMG_0002.jpg"}, Listed())
+            Forms.frmClass.objArea500m.PerformClick()
+            Assert.Equal({"IMG_0001.jpg", "IMG_0003.jpg"}, Listed())
+        Finally
+            CloseList()
+            Directory.Delete(strDir, True)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The bulk editor takes in the listed photos; typed cells and a double-click on いいね mark their
     ''' rows 変更, and 保存 writes those rows only.
     ''' </summary>
@@ -165,6 +191,48 @@ Public Class EditJobsTests
             Assert.Contains("旅行", frm.LstAlbum.Items.Cast(Of Object).Select(Function(o) o.ToString))
             frm.CmdClose.PerformClick()
             Assert.False(pbolLoadFormPhotoInfo)
+        Finally
+            CloseList()
+            Directory.Delete(strDir, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The photo view's 保存 refuses 詳細編集 without a 価格, then writes the typed attributes and
+    ''' details to the shown photo's row (the photo has no position, which it says); selecting the
+    ''' photo again shows them.
+    ''' </summary>
+    <Fact>
+    Public Sub PhotoViewSavesTheAttributes()
+        FreshDatabase()
+        Dim strDir As String = ImportPhotos(#2021/08/01 10:00#, #2021/08/02 10:00#)
+        Try
+            ListFirstMonth()
+            Dim v As frmPhotoView = Forms.frmPhotoView
+            Dim boxes() As Control = {v.TxtAlbum, v.txtBunrui, v.TxtTenpo, v.TxtComment, v.TxtURL, v.CmbStar, v.TxtTabeta, v.CmbOsusume,
+                                      v.CmbAji, v.CmbDashi, v.CmbAsari, v.CmbMen, v.CmbKarai, v.CmbKomiguai, v.CmbMachiTime}
+            Dim strCols() As String = {"アルバム名", "分類名", "施設店舗名", "コメント", "URL", "ほし", "食べたもの", "おススメ度",
+                                       "味", "だし", "あっさりこってり度", "めん", "辛さ", "行ったときの混み具合", "待ち時間"}
+            Dim strValues() As String = {"夏休み", "旅行", "海の家", "晴れ", "http://example.com/", "☆☆", "塩ラーメン", "知人に教えたい",
+                                         "塩", "魚介", "あっさり", "細麺", "普通", "はんぶん", "～15分"}
+            For i As Integer = 0 To boxes.Length - 1
+                boxes(i).Text = strValues(i)
+            Next
+            v.ChkGood.Checked = True
+            v.ChkEditDetail.Checked = True
+            Assert.StartsWith("価格が未設定です." & vbCrLf, AnswerDialogs(Sub() v.CmdSave.PerformClick(), DialogResult.OK))
+            Assert.IsType(Of DBNull)(Query("SELECT アルバム名 FROM T_JPGINFO WHERE ファイルキー = ?", Key(strDir, 1))(0)("アルバム名"))
+            v.TxtPrice.Text = "800"
+            Assert.Equal("緯度DB・経度DBが、0(ゼロ)です. / 保存しました.", AnswerDialogs(Sub() v.CmdSave.PerformClick(), DialogResult.OK))
+            Dim row = Query("SELECT " & String.Join(", ", strCols) & ", いいねフラグ, 価格 FROM T_JPGINFO WHERE ファイルキー = ?", Key(strDir, 1))(0)
+            Assert.Equal(strValues, strCols.Select(Function(c) row(c).ToString))
+            Assert.Equal("1 800", row("いいねフラグ").ToString & " " & row("価格").ToString)
+
+            SelectPhoto(1)
+            Assert.Equal("", v.TxtAlbum.Text)
+            SelectPhoto(0)
+            Assert.Equal(strValues, boxes.Select(Function(c) c.Text))
+            Assert.Equal("800 True True", v.TxtPrice.Text & " " & v.ChkGood.Checked & " " & v.ChkEditDetail.Checked)
         Finally
             CloseList()
             Directory.Delete(strDir, True)
