@@ -202,4 +202,28 @@ Public Class AlbumExportTests
         Assert.StartsWith("ファイルを出力します." & vbCrLf & "「いいね」のみ出力となっています.", strMsg)
         Assert.Equal({"20200520_0800_IMG_0002.jpg"}, Directory.GetFiles(strOut).Select(Function(x) Path.GetFileName(x)))
     End Sub
+
+    ''' <summary>
+    ''' 写真出力's ファイル削除 asks, then empties the output folder; the photos' own folder is refused
+    ''' and keeps its files.
+    ''' </summary>
+    <Fact>
+    Public Sub DeleteFilesEmptiesTheOutputFolderButNotThePhotos()
+        Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
+        Try
+            m.CmdPutJPG.PerformClick()
+            Dim p As frmPutJPG = MyProject.Forms.frmPutJPG
+            p.TxtPath.Text = NewFolder()
+            File.WriteAllText(Path.Combine(p.TxtPath.Text, "old.jpg"), "")
+            Assert.Equal("出力先フォルダのファイルを削除します.", AnswerDialogs(Sub() p.CmdDeleteFile.PerformClick(), DialogResult.Yes))
+            Assert.Empty(Directory.GetFiles(p.TxtPath.Text))
+            p.TxtPath.Text = mstrPhotos
+            Assert.Equal("出力先フォルダは、入力画像ファイルのフォルダと同じです." & vbCrLf & "出力先フォルダを変更してください.",
+                         AnswerDialogs(Sub() p.CmdDeleteFile.PerformClick(), DialogResult.Yes))
+            Assert.Equal(2, Directory.GetFiles(mstrPhotos).Length)
+            p.CmdClose.PerformClick()
+        Finally
+            m.Close()
+        End Try
+    End Sub
 End Class
