@@ -60,4 +60,37 @@ Public Class WindowsPiecesTests
         Assert.Equal(eRetCode.ok, pChk_ShortcutMyApp("写真の整理"))
     End Sub
 
+    ''' <summary>
+    ''' 画面の整列 (the main window's CmdWindow) puts the three children back where it arranges them
+    ''' (the list at the top left, the photo view right of it, the map below the view) after they
+    ''' were moved and the list and the map resized.
+    ''' </summary>
+    <Fact>
+    Public Sub WindowButtonArrangesTheChildrenAgain()
+        FreshDatabase()
+        Dim m As frmPhotoMDI = Forms.frmPhotoMDI
+        Dim children() As Form = {Forms.frmClass, Forms.frmPhotoView, Forms.frmMap}
+        ' The start's import dialog (an empty database) is closed.
+        AnswerDialogs(Sub()
+                          m.Show()
+                          Application.DoEvents()
+                      End Sub)
+        Try
+            m.CmdWindow.PerformClick()
+            Dim arranged() As Rectangle = children.Select(Function(f) f.Bounds).ToArray()
+            Assert.Equal(Point.Empty, arranged(0).Location)
+            Assert.Equal(New Point(arranged(0).Right, 0), arranged(1).Location)
+            Assert.Equal(New Point(arranged(0).Right, arranged(1).Bottom), arranged(2).Location)
+            For Each f As Form In children
+                f.Location = New Point(40, 50)
+            Next
+            children(0).Height = 200
+            children(2).Size = New Size(300, 150)
+            m.CmdWindow.PerformClick()
+            Assert.Equal(arranged, children.Select(Function(f) f.Bounds))
+        Finally
+            m.Close()
+        End Try
+    End Sub
+
 End Class
