@@ -1,26 +1,23 @@
 Imports System.Collections.Generic
+Imports System.IO
 
 Public Class StartTests
     ''' <summary>
-    ''' The program's own start (My.Application, main form frmPhotoMDI with its child windows) on a
-    ''' fresh database with no photo opens the import dialog; closing the main window ends the run.
+    ''' Runs the program's own start (My.Application, main form frmPhotoMDI with its child windows)
+    ''' on a fresh database with no photo, which opens the import dialog; its modal windows are
+    ''' closed. Once the import dialog has been closed (or after 30 s) and no modal window is open,
+    ''' a timer hands the main window to atIdle, which ends the run. Returns the modal windows' names.
     ''' </summary>
-    <Fact>
-    Public Sub StartOnAnEmptyDatabaseOpensTheImportDialog()
-        FreshDatabase()
+    Private Shared Function RunTheProgram(atIdle As Action(Of frmPhotoMDI)) As List(Of String)
         Dim modals As New List(Of String)
-        Dim children As New List(Of String)
         Dim ticks As Integer = 0
-        ' Once the import dialog has been closed (or after 30 s) and no modal window is open, a timer
-        ' notes the main window's children and closes it.
         Using tmr As New Timer With {.Interval = 300}
             AddHandler tmr.Tick, Sub()
                                      If Application.OpenForms.Cast(Of Form).Any(Function(f) f.Modal) Then Exit Sub
                                      ticks += 1
                                      If modals.Contains("frmImport") OrElse ticks > 100 Then
-                                         children.AddRange(talviLor.My.MyProject.Forms.frmPhotoMDI.MdiChildren.Select(Function(c) c.Name))
                                          tmr.Stop()
-                                         talviLor.My.MyProject.Forms.frmPhotoMDI.Close()
+                                         atIdle(talviLor.My.MyProject.Forms.frmPhotoMDI)
                                      End If
                                  End Sub
             tmr.Start()
@@ -30,9 +27,50 @@ Public Class StartTests
                               Return DialogResult.Cancel
                           End Function)
         End Using
+        Return modals
+    End Function
+
+    ''' <summary>
+    ''' The start on a fresh database with no photo opens the import dialog; closing the main window
+    ''' ends the run.
+    ''' </summary>
+    <Fact>
+    Public Sub StartOnAnEmptyDatabaseOpensTheImportDialog()
+        FreshDatabase()
+        Dim children As New List(Of String)
+        Dim modals As List(Of String) = RunTheProgram(Sub(m)
+                                                          children.AddRange(m.MdiChildren.Select(Function(c) c.Name))
+                                                          m.Close()
+                                                      End Sub)
         Assert.Contains("frmImport", modals)
         Assert.Contains("frmClass", children)
         Assert.Contains("frmPhotoView", children)
         Assert.Contains("frmMap", children)
+    End Sub
+
+    ''' <summary>
+    ''' ファイル → 終了 writes the main window's layout file and its settings file; the next start puts
+    ''' the main window back at the size and place it had.
+    ''' </summary>
+    <Fact>
+    Public Sub ExitSavesTheLayoutTheNextStartRestores()
+        FreshDatabase()
+        Dim strDir As String = pGetPath2GalratecAppSettingExeRoute()
+        Dim strFiles() As String = {Path.Combine(strDir, "frmPhotoMDI_frm.ini"), Path.Combine(strDir, pGetApp2RouteExecuteName() & "_frmPhotoMDI.ini")}
+        For Each strFile As String In strFiles
+            File.Delete(strFile)
+        Next
+        Dim rect As New Rectangle(30, 40, 900, 700)
+        RunTheProgram(Sub(m)
+                          m.Bounds = rect
+                          m.objMenuFileClose.PerformClick()
+                      End Sub)
+        Assert.All(strFiles, Sub(f) Assert.True(File.Exists(f), f))
+        Dim restored As Rectangle
+        RunTheProgram(Sub(m)
+                          restored = m.Bounds
+                          m.Close()
+                      End Sub)
+        Assert.Equal(rect, restored)
     End Sub
 End Class
