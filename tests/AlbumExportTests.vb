@@ -8,21 +8,28 @@ Public Class AlbumExportTests
     Private Shared mstrPhotos As String
 
     ''' <summary>
-    ''' Selects the 年月 tree's 2020/05 in the main window, opens 写真出力 and adds the month's
-    ''' photos to its list; with the output folder strOut and the options choose sets, writes the
+    ''' Selects the 年月 tree's 2020/05 in the main window, opens 写真出力 and adds the month's two
+    ''' photos to its list.
+    ''' </summary>
+    Private Shared Function ListTheMonthForExport(m As frmPhotoMDI) As frmPutJPG
+        Dim c As frmClass = MyProject.Forms.frmClass
+        c.TxtClick.Text = "2020" & vbTab & "/05 (002)"
+        Assert.Equal("", AnswerDialogs(Sub() c.pLoadList(False), DialogResult.OK))
+        m.CmdPutJPG.PerformClick()
+        ListTheMonthForExport = MyProject.Forms.frmPutJPG
+        ListTheMonthForExport.CmdGetFilesAll.PerformClick()
+        Assert.Equal(2, ListTheMonthForExport.LstFile.Items.Count)
+    End Function
+
+    ''' <summary>
+    ''' ListTheMonthForExport; with the output folder strOut and the options choose sets, writes the
     ''' copies, its question answered with answer; closes it and the main window. Returns the
     ''' message texts.
     ''' </summary>
     Private Shared Function ExportTheMonth(m As frmPhotoMDI, strOut As String, answer As DialogResult,
                                            Optional choose As Action(Of frmPutJPG) = Nothing) As String
         Try
-            Dim c As frmClass = MyProject.Forms.frmClass
-            c.TxtClick.Text = "2020" & vbTab & "/05 (002)"
-            Assert.Equal("", AnswerDialogs(Sub() c.pLoadList(False), DialogResult.OK))
-            m.CmdPutJPG.PerformClick()
-            Dim p As frmPutJPG = MyProject.Forms.frmPutJPG
-            p.CmdGetFilesAll.PerformClick()
-            Assert.Equal(2, p.LstFile.Items.Count)
+            Dim p As frmPutJPG = ListTheMonthForExport(m)
             p.TxtPath.Text = strOut
             If choose IsNot Nothing Then choose(p)
             ExportTheMonth = AnswerDialogs(Sub() p.CmdPut.PerformClick(), Function(f, s) If(s.Contains("よろしいですか"), answer, DialogResult.OK))
@@ -201,5 +208,37 @@ Public Class AlbumExportTests
         Dim strMsg As String = ExportTheMonth(m, strOut, DialogResult.Yes, Sub(p) p.ChkGood.Checked = True)
         Assert.StartsWith("ファイルを出力します." & vbCrLf & "「いいね」のみ出力となっています.", strMsg)
         Assert.Equal({"20200520_0800_IMG_0002.jpg"}, Directory.GetFiles(strOut).Select(Function(x) Path.GetFileName(x)))
+    End Sub
+
+    ''' <summary>
+    ''' 写真出力's saved lists (S_PHOTEFRAME): 保存 without a name is refused; the month's two photos
+    ''' saved as 旅行リスト are found by 検索 after 新規 has cleared the list, reloaded by a
+    ''' double-click on the name, and deleted.
+    ''' </summary>
+    <Fact>
+    Public Sub ExportListIsSavedFoundReloadedAndDeleted()
+        Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
+        Try
+            Dim p As frmPutJPG = ListTheMonthForExport(m)
+            Dim strItems() As String = p.LstFile.Items.Cast(Of String).ToArray()
+            Assert.Equal("作成リスト名が未設定です.", AnswerDialogs(Sub() p.CmdSave.PerformClick()))
+            p.TxtName.Text = "旅行リスト"
+            Assert.Equal("", AnswerDialogs(Sub() p.CmdSave.PerformClick()))
+            AnswerDialogs(Sub() p.CmdAddNew.PerformClick(), DialogResult.Yes)
+            Assert.Empty(p.LstFile.Items)
+            p.CmdFind.PerformClick()
+            Assert.Equal({"旅行リスト"}, p.LstFind.Items.Cast(Of String))
+            DoubleClick(p.LstFind)
+            Assert.Equal("旅行リスト", p.TxtName.Text)
+            Assert.Equal(strItems, p.LstFile.Items.Cast(Of String))
+            p.CmdFind.PerformClick()
+            Assert.Equal("登録済みのリストを削除します." & vbCrLf & " 名称:旅行リスト" & vbCrLf & "よろしいですか?",
+                         AnswerDialogs(Sub() p.CmdDelete.PerformClick(), DialogResult.Yes))
+            Assert.Empty(p.LstFind.Items)
+            Assert.Empty(Query("SELECT 出力名 FROM S_PHOTEFRAME"))
+            p.CmdClose.PerformClick()
+        Finally
+            m.Close()
+        End Try
     End Sub
 End Class

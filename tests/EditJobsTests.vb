@@ -48,11 +48,6 @@ Public Class EditJobsTests
         GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
     End Sub
 
-    ''' <summary>Double-clicks a control.</summary>
-    Private Shared Sub DoubleClick(c As Control)
-        GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
-    End Sub
-
     ''' <summary>A photo's ごみ箱フラグ and ファイル削除フラグ, e.g. "10" for a binned photo.</summary>
     Private Shared Function Flags(strKey As String) As String
         Dim r = Query("SELECT ごみ箱フラグ, ファイル削除フラグ FROM T_JPGINFO WHERE ファイルキー = ?", strKey)(0)

@@ -74,6 +74,11 @@ Public Module TestEnv
         Return AnswerDialogs(action, Function(f, s) result, fillDialog)
     End Function
 
+    ''' <summary>Double-clicks a control.</summary>
+    Public Sub DoubleClick(c As Control)
+        GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+    End Sub
+
     ''' <summary>A new empty folder in the temporary folder (its name has capitals).</summary>
     Public Function NewFolder() As String
         Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "Photos" & Guid.NewGuid().ToString("N"))).FullName
