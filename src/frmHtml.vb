@@ -11,7 +11,8 @@ Public Class frmHtml
         Dim strFileHtml As String
     End Structure
     ''' <summary>
-    ''' One month page: its file name and the title, year and month it covers.
+    ''' One month page: its file name and the title, year and month it covers. For 年月一覧 and
+    ''' 施設店舗一覧 a page of a title and its key (the month, or the shop) in strKeyYear, no month.
     ''' </summary>
     Private Structure minfPageRightDown
         Dim strFileHtml As String
@@ -326,16 +327,21 @@ Public Class frmHtml
         pRetVal = CreateHtml01toIndex(strFile, strSelect, strFileNameMemoLeftTop, strFileNameMemoLeftDown, strFileNameMemoRightTop, strFileNameMemoRightDown)
         If pRetVal <> eRetCode.failed Then
             pRetVal = CreateHtml02toRight(strPathRightDown)
+            pRetVal = CreateHtml02toRight(strPathLeftDown)
+            pRetVal = CreateHtml02toRight(pAdd_PathFile(strOutPath, strFileNameMemoRightTop))
 
             pRetVal = CreateHtml03ToLeftTop(strPathLeftTop, infPage, strSelect)
 
-            pRetVal = CreateHtml04ToLeftDown(strOutPath, infPage, strSelect)
+            pRetVal = CreateHtml04ToLeftDown(strOutPath, infPage, strSelect, rinfPage)
             '   年月一覧、 施設店舗一覧　のときは月別の右下のindex_" & strSelect & "がない.
             If pRetVal <> eRetCode.failed AndAlso Not (strSelect = "年月一覧" Or strSelect = "施設店舗一覧") Then
                 pRetVal = CreateHtml05ToMonth(strOutPath, strSelect, infPage, rinfPage)
                 If pRetVal = eRetCode.failed Then
                     pRetVal = CreateHtml06ToRightMonth(strOutPath, strSelect, rinfPage)
                 End If
+            ElseIf pRetVal <> eRetCode.failed Then
+                ' Their title-key pages list the photos themselves.
+                pRetVal = CreateHtml06ToRightMonth(strOutPath, strSelect, rinfPage)
             End If
         End If
 
@@ -764,7 +770,8 @@ Public Class frmHtml
     ''' <remarks></remarks>
     Private Function CreateHtml04ToLeftDown(ByVal strPath As String, _
                                        ByVal infPage As List(Of minfPage), _
-                                       ByVal strSelect As String) As eRetCode
+                                       ByVal strSelect As String, _
+                                       ByRef rPage As List(Of minfPageRightDown)) As eRetCode
 
         CreateHtml04ToLeftDown = eRetCode.failed
         Dim pRetVal As eRetCode ''''''eRetCode
@@ -779,6 +786,7 @@ Public Class frmHtml
 
 
         Try
+            rPage = New List(Of minfPageRightDown)
             For ii = 0 To infPage.Count - 1
                 If strTITLEBACK <> infPage(ii).strTitle Then
                     If bolOpen Then
@@ -828,6 +836,8 @@ Public Class frmHtml
                     ' 2019 gives 北海道-2019.html. CreateHtml05ToMonth writes that page as strKEY1 &
                     ' "-" & strKeyYear & ".html", so both sides must build the same name.
                     infImageHtml.strFileHtml = pReplaceInvalidChar(infPage(ii).strTitle & "-" & infPage(ii).arrKey(jj)) & ".html"
+                    ' For 年月一覧 and 施設店舗一覧 CreateHtml06ToRightMonth writes that page from rPage.
+                    rPage.Add(New minfPageRightDown With {.strFileHtml = infImageHtml.strFileHtml, .strKey1 = infPage(ii).strTitle, .strKeyYear = infPage(ii).arrKey(jj).ToString})
                     '   表示
                     '---------------------------------------
                     ''''''   印刷
@@ -1108,7 +1118,8 @@ Public Class frmHtml
         Try
             For ii = 0 To rPage.Count - 1
                 ' The same FROM and WHERE as CreateHtml05ToMonth's query for strSelect, narrowed to
-                ' the page's month.
+                ' the page's month; for 年月一覧 and 施設店舗一覧, as CreateHtml03ToLeftTop's query,
+                ' narrowed to the page's title and key.
                 Select Case strSelect
                     Case "都道府県一覧"
                         strSQL = " FROM M_PREFECTURE AS mp "
@@ -1133,21 +1144,40 @@ Public Class frmHtml
                         strSQL = strSQL & " And   t.ごみ箱フラグ <> 1 "
                         strSQL = strSQL & " And   t.分類名 <> '' "
                         strSQL = strSQL & " And  t.分類名 = ?"
+                    Case "年月一覧"
+                        ' The title is the year and the key (strKeyYear) the month, matched below.
+                        strSQL = " FROM T_JPGINFO AS t "
+                        strSQL = strSQL & " Where t.ファイル削除フラグ = 0"
+                        strSQL = strSQL & " And   t.ごみ箱フラグ <> 1 "
+                    Case "施設店舗一覧"
+                        ' The title is the prefecture and the key (strKeyYear) the shop.
+                        strSQL = " FROM T_JPGINFO As t "
+                        strSQL = strSQL & "       INNER JOIN M_GEOINFO As m "
+                        strSQL = strSQL & "           On  t.経度数値 = m.経度数値 "
+                        strSQL = strSQL & "           And t.緯度数値 = m.緯度数値 "
+                        strSQL = strSQL & " Where t.ファイル削除フラグ = 0"
+                        strSQL = strSQL & " And   t.ごみ箱フラグ <> 1 "
+                        strSQL = strSQL & " And   m.都道府県名 = ?"
+                        strSQL = strSQL & " And   t.施設店舗名 = ?"
                 End Select
                 strSQL = "SELECT t.パス名, t.ファイル名, t.撮影日, t.コメント" & strSQL
-                strSQL = strSQL & " And  Format$([撮影日DB],'YYYY') = ?"
-                strSQL = strSQL & " And  Format$([撮影日DB],'MM') = ?"
+                ' A shop's page (施設店舗一覧) is of any date.
+                If strSelect <> "施設店舗一覧" Then
+                    strSQL = strSQL & " And  Format$([撮影日DB],'YYYY') = ?"
+                    strSQL = strSQL & " And  Format$([撮影日DB],'MM') = ?"
+                End If
                 strSQL = strSQL & " ORDER BY t.撮影日DB"
-                ' OleDb binds the ? marks by position: KEY1, YEAR, MONTH.
+                ' OleDb binds the ? marks by position: KEY1, YEAR, MONTH (a page with a month).
                 cmdSelect.Parameters.Clear()
                 cmdSelect.Parameters.AddWithValue("@KEY1", rPage(ii).strKey1)
                 cmdSelect.Parameters.AddWithValue("@YEAR", rPage(ii).strKeyYear)
-                cmdSelect.Parameters.AddWithValue("@MONTH", rPage(ii).strKeyMonth)
+                If rPage(ii).strKeyMonth <> "" Then cmdSelect.Parameters.AddWithValue("@MONTH", rPage(ii).strKeyMonth)
                 cmdSelect.Connection = pOLEDB
                 cmdSelect.CommandText = strSQL
                 drSelect = cmdSelect.ExecuteReader()
 
-                ' The name CreateHtml05ToMonth's month links open in mNAME_LEFT_DOWN_MONTH.
+                ' The name the month links (CreateHtml05ToMonth's, or CreateHtml04ToLeftDown's for
+                ' 年月一覧 and 施設店舗一覧) open in mNAME_LEFT_DOWN_MONTH.
                 objWriter = New System.IO.StreamWriter(pAdd_PathFileNet(strPathPut, rPage(ii).strFileHtml), False, System.Text.Encoding.GetEncoding("Shift-JIS"))
                 objWriter.WriteLine("<!DOCTYPE HTML PUBLIC "" -// W3C // DTD HTML 4.01 Transitional//EN"">")
                 objWriter.WriteLine("<html lang=" & mCHR34 & "ja" & mCHR34 & ">")
@@ -1170,7 +1200,7 @@ Public Class frmHtml
                 objWriter.WriteLine("</head>")
                 objWriter.WriteLine("<body alink=" & mCHR34 & "#ff0000" & mCHR34 & " bgcolor=" & mCHR34 & "#faf7ff" & mCHR34 & " link=" & mCHR34 & "#0000ff" & mCHR34 & " vlink=" & mCHR34 & "#800080" & mCHR34 & ">")
                 objWriter.WriteLine("<br>")
-                objWriter.WriteLine(rPage(ii).strKey1 & "&nbsp;" & rPage(ii).strKeyYear & "/" & rPage(ii).strKeyMonth)
+                objWriter.WriteLine(rPage(ii).strKey1 & "&nbsp;" & rPage(ii).strKeyYear & If(rPage(ii).strKeyMonth = "", "", "/" & rPage(ii).strKeyMonth))
                 objWriter.WriteLine("<br>")
                 Do While drSelect.Read()
                     ' The photos sit outside strPathPut, so they are referenced by a file:/// URL.

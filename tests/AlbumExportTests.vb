@@ -64,47 +64,72 @@ Public Class AlbumExportTests
     End Function
 
     ''' <summary>
-    ''' ツール → Html with the grouping strSelect, the album not opened; closes the main window.
-    ''' Returns the message texts.
+    ''' ツール → Html with each grouping of strSelects in turn, its question answered Yes and the
+    ''' album not opened; after each, check (if given) is run with the grouping, since the next album
+    ''' replaces the folder's pages. Closes the main window.
     ''' </summary>
-    Private Shared Function MakeHtmlAlbum(m As frmPhotoMDI, strSelect As String) As String
+    Private Shared Sub MakeHtmlAlbums(m As frmPhotoMDI, check As Action(Of String), ParamArray strSelects() As String)
         Try
-            MakeHtmlAlbum = AnswerDialogs(Sub() m.objMenuToolsHtml.PerformClick(),
-                                    Function(f, s) If(s.Contains("開きますか"), DialogResult.No, DialogResult.Yes),
-                                    Sub(f)
-                                        Dim h As frmHtml = CType(f, frmHtml)
-                                        h.CmbBunrui.Text = strSelect
-                                        h.CmdPutHtml.PerformClick()
-                                        h.CmdClose.PerformClick()
-                                    End Sub)
-            Assert.True(m.Enabled)
+            For Each strSelect As String In strSelects
+                Assert.Equal("Htmlを出力します. / htmlを開きますか?",
+                             AnswerDialogs(Sub() m.objMenuToolsHtml.PerformClick(),
+                                           Function(f, s) If(s.Contains("開きますか"), DialogResult.No, DialogResult.Yes),
+                                           Sub(f)
+                                               Dim h As frmHtml = CType(f, frmHtml)
+                                               h.CmbBunrui.Text = strSelect
+                                               h.CmdPutHtml.PerformClick()
+                                               h.CmdClose.PerformClick()
+                                           End Sub))
+                Assert.True(m.Enabled)
+                If check IsNot Nothing Then check(strSelect)
+            Next
         Finally
             m.Close()
         End Try
-    End Function
+    End Sub
 
     ''' <summary>
     ''' ツール → Html: the 年月一覧 album of the two photos is written beside the settings: the
-    ''' index, the year list and the year's page with its one month; a shortcut to the album is
-    ''' left on the desktop.
+    ''' index, the year list, the year's page with its one month and the month's page with both
+    ''' photos and their shooting dates; a shortcut to the album is left on the desktop. Then the
+    ''' 施設店舗一覧 album, both photos at the shop 旅行の店: its 東京都 page leads to the shop's page
+    ''' with the photo taken there. Every page, frame and photo either album links to exists.
     ''' </summary>
     <Fact>
-    Public Sub HtmlAlbumOfTheYearMonthList()
+    Public Sub HtmlAlbumsOfTheYearMonthAndShopLists()
         Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
+        Query("UPDATE T_JPGINFO SET 施設店舗名 = ?", "旅行の店")
         File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), "写真一覧html.lnk"))
-        Assert.Equal("Htmlを出力します. / htmlを開きますか?", MakeHtmlAlbum(m, "年月一覧"))
-        Assert.Equal(eRetCode.ok, pChk_ShortcutMyApp("写真一覧html"))
-
         Dim strOut As String = Path.Combine(pGetPath2AppDataRoamingGalratecAppExeRoute(), "html")
         Dim sjis As Text.Encoding = Text.Encoding.GetEncoding("Shift-JIS")
-        Dim strIndex As String = File.ReadAllText(Path.Combine(strOut, "index_年月一覧.html"), sjis)
-        Assert.Contains("<frame src=""pageleftTop_年月一覧.html"" name=""frameLefTop""", strIndex)
-        ' The year list links to the year's page, the year's page to its month.
-        Assert.Contains("<a href=""2020.html"" target=""frameLefDown"">&nbsp;2020&nbsp;</a>",
-                        File.ReadAllText(Path.Combine(strOut, "pageleftTop_年月一覧.html"), sjis))
-        Dim strYear As String = File.ReadAllText(Path.Combine(strOut, "2020.html"), sjis)
-        Assert.Contains("<a href=""2020-05.html"" target=""frameLefDownMonth"">&nbsp;05月&nbsp;</a>", strYear)
-        Assert.Single(strYear.Split({"<a href="}, StringSplitOptions.None).Skip(1))
+        Dim strPhoto As Func(Of String, String) = Function(x) New Uri(Path.Combine(mstrPhotos, x)).AbsoluteUri
+        MakeHtmlAlbums(m, Sub(strSelect)
+                              For Each strPage As String In Directory.GetFiles(strOut, "*.html")
+                                  For Each l As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(File.ReadAllText(strPage, sjis), "(?:href|src)=""([^""]*)""")
+                                      Dim strLink As String = l.Groups(1).Value
+                                      Assert.True(File.Exists(If(strLink.StartsWith("file:"), New Uri(strLink).LocalPath, Path.Combine(strOut, strLink))), strPage & " → " & strLink)
+                                  Next
+                              Next
+                              If strSelect = "施設店舗一覧" Then
+                                  Assert.Contains("<a href=""東京都-旅行の店.html"" target=""frameLefDownMonth"">", File.ReadAllText(Path.Combine(strOut, "東京都.html"), sjis))
+                                  Dim strShop As String = File.ReadAllText(Path.Combine(strOut, "東京都-旅行の店.html"), sjis)
+                                  Assert.Contains("<img src=""" & strPhoto("IMG_0002.JPG") & """", strShop)
+                                  Assert.DoesNotContain("IMG_0001.JPG", strShop)
+                                  Exit Sub
+                              End If
+                              Assert.Equal(eRetCode.ok, pChk_ShortcutMyApp("写真一覧html"))
+                              Dim strIndex As String = File.ReadAllText(Path.Combine(strOut, "index_年月一覧.html"), sjis)
+                              Assert.Contains("<frame src=""pageleftTop_年月一覧.html"" name=""frameLefTop""", strIndex)
+                              ' The year list links to the year's page, the year's page to its month.
+                              Assert.Contains("<a href=""2020.html"" target=""frameLefDown"">&nbsp;2020&nbsp;</a>",
+                                              File.ReadAllText(Path.Combine(strOut, "pageleftTop_年月一覧.html"), sjis))
+                              Dim strYear As String = File.ReadAllText(Path.Combine(strOut, "2020.html"), sjis)
+                              Assert.Contains("<a href=""2020-05.html"" target=""frameLefDownMonth"">&nbsp;05月&nbsp;</a>", strYear)
+                              Assert.Single(strYear.Split({"<a href="}, StringSplitOptions.None).Skip(1))
+                              Dim strMonth As String = File.ReadAllText(Path.Combine(strOut, "2020-05.html"), sjis)
+                              Assert.Contains("<img src=""" & strPhoto("IMG_0001.JPG") & """ width=""80""></a><br>" & Environment.NewLine & "2020/05/02 10:20<br>", strMonth)
+                              Assert.Contains("<img src=""" & strPhoto("IMG_0002.JPG") & """ width=""80""></a><br>" & Environment.NewLine & "2020/05/20 08:00<br>", strMonth)
+                          End Sub, "年月一覧", "施設店舗一覧")
     End Sub
 
     ''' <summary>
@@ -117,7 +142,7 @@ Public Class AlbumExportTests
         Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
         Query("UPDATE T_JPGINFO SET 分類名 = ?, コメント = ?", "旅行", "海辺にて")
         Query("UPDATE T_JPGINFO SET 撮影日 = ?, 撮影日DB = ? WHERE ファイル名 = ?", #2020/06/20 08:00:00#, #2020/06/20 08:00:00#, "IMG_0002.JPG")
-        Assert.Equal("Htmlを出力します. / htmlを開きますか?", MakeHtmlAlbum(m, "分類一覧"))
+        MakeHtmlAlbums(m, Nothing, "分類一覧")
 
         Dim strOut As String = Path.Combine(pGetPath2AppDataRoamingGalratecAppExeRoute(), "html")
         Dim sjis As Text.Encoding = Text.Encoding.GetEncoding("Shift-JIS")
