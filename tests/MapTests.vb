@@ -55,4 +55,41 @@ Public Class MapTests
         mMap.CmbMapName.Text = "国土地理院"
         Assert.Equal("http://maps.gsi.go.jp/#18/34.686297/135.52&outtype=JSON", mMap.objWeb.Url.OriginalString)
     End Sub
+
+    ''' <summary>M_GEOINFO's name and prefecture for a position.</summary>
+    Private Shared Function GeoInfo(dblIdo As Double, dblKeido As Double) As String
+        Return String.Join(" / ", Query("SELECT 住所名, 都道府県名 FROM M_GEOINFO WHERE 緯度数値 = ? AND 経度数値 = ?", dblIdo, dblKeido).
+                           Select(Function(r) r("住所名") & " " & r("都道府県名")))
+    End Function
+
+    ''' <summary>
+    ''' A click on the map reaches the window through its scripting object and fills the 補正 fields;
+    ''' 補正緯度・経度保存 moves the shown photo there and files the place in M_GEOINFO.
+    ''' </summary>
+    <Fact>
+    Public Sub MapClickCorrectsThePhotosPosition()
+        ' The Bing page's script hands a click at the Tokyo metropolitan office to window.external.
+        mMap.objWeb.ObjectForScripting.MouseClickBing(35.6895, 139.6917)
+        Assert.Equal("35.689500", mMap.TxtIdoClick.Text)
+        Assert.Equal("139.691700", mMap.TxtKeidoClick.Text)
+        Assert.Equal("東京都新宿区西新宿2丁目8-1", mMap.txtAddressName.Text)
+        Assert.Equal("東京都", mMap.TxtPrif.Text)
+
+        mMap.CmdSetIdoKeido.PerformClick()
+        Dim row = Query("SELECT 緯度数値, 経度数値 FROM T_JPGINFO WHERE ファイルキー = ?", Forms.frmPhotoView.lblKey.Text)(0)
+        Assert.Equal({35.6895, 139.6917}, {CDbl(row("緯度数値")), CDbl(row("経度数値"))})
+        Assert.Equal("東京都新宿区西新宿2丁目8-1 東京都", GeoInfo(35.6895, 139.6917))
+    End Sub
+
+    ''' <summary>住所名保存 files the name and prefecture for the shown place; an empty name is refused.</summary>
+    <Fact>
+    Public Sub AddressNameIsSavedForTheShownPlace()
+        mMap.txtAddressName.Text = "皇居外苑"
+        mMap.CmdSaveGEOINFO.PerformClick()
+        Assert.Equal("皇居外苑 東京都", GeoInfo(35.675, 139.755))
+
+        mMap.txtAddressName.Text = ""
+        Assert.Equal("住所名または都道府県名が未設定です.", AnswerDialogs(Sub() mMap.CmdSaveGEOINFO.PerformClick()))
+        Assert.Equal("皇居外苑 東京都", GeoInfo(35.675, 139.755))
+    End Sub
 End Class
