@@ -1,15 +1,49 @@
 ' STAND-IN, not part of talviLor: the browser engine behind Mono's WebBrowser control (the web map
 ' of frmMap), a renderer that is not rebuilt here. With MONO_BROWSER_ENGINE=webkit Mono.WebBrowser's
-' Manager loads the assembly mono-webkit beside the program and creates its Mono.WebKit.WebBrowser
-' (MonoWebKit/WebBrowser.cs), which is this Engine declared as the IWebBrowser: Visual Basic
-' cannot declare the one event of that interface whose delegate returns a value (CreateNewWindow).
+' Manager loads the assembly mono-webkit beside the program and creates its Mono.WebKit.WebBrowser,
+' which is this Engine declared as the IWebBrowser. Visual Basic cannot declare the one event of
+' that interface whose delegate returns a value (CreateNewWindow), so this program's Sub Main,
+' which the build runs, writes mono-webkit.dll with that type (module MonoWebKit below).
 ' The engine keeps the page it is given (Render, Navigation.Go, the document's OuterHTML, which the
 ' control's DocumentText sets) and reports each load, reloads too, as finished at once: LoadStarted,
 ' LoadCommited and LoadFinished, from which the control raises Navigating, Navigated and
 ' DocumentCompleted and leaves IsBusy False and ReadyState Complete. It draws nothing, fetches
 ' nothing and runs no script; members no caller needs do nothing or return Nothing.
+Imports System.Reflection
+Imports System.Reflection.Emit
 Imports Mono.WebBrowser
 Imports Mono.WebBrowser.DOM
+
+''' <summary>
+''' Writes mono-webkit.dll into the folder given: its type Mono.WebKit.WebBrowser is an Engine that
+''' implements IWebBrowser, each member calling Engine's of that name and signature; the add and
+''' remove of CreateNewWindow, which Engine lacks, do nothing (nothing opens new windows).
+''' </summary>
+Public Module MonoWebKit
+    Public Sub Main(args() As String)
+        Dim asm = AppDomain.CurrentDomain.DefineDynamicAssembly(New AssemblyName("mono-webkit"), AssemblyBuilderAccess.Save, args(0))
+        Dim type = asm.DefineDynamicModule("mono-webkit", "mono-webkit.dll").DefineType("Mono.WebKit.WebBrowser",
+            TypeAttributes.Public, GetType(Engine), {GetType(IWebBrowser)})
+        type.DefineDefaultConstructor(MethodAttributes.Public)
+        For Each member In GetType(IWebBrowser).GetMethods()
+            Dim types = member.GetParameters().Select(Function(p) p.ParameterType).ToArray()
+            Dim method = type.DefineMethod("IWebBrowser." & member.Name, MethodAttributes.Private Or MethodAttributes.Virtual Or
+                MethodAttributes.Final Or MethodAttributes.NewSlot Or MethodAttributes.HideBySig, member.ReturnType, types)
+            Dim target = GetType(Engine).GetMethod(member.Name, types)
+            Dim il = method.GetILGenerator()
+            If target IsNot Nothing Then
+                For i = 0 To types.Length
+                    il.Emit(OpCodes.Ldarg, CShort(i))
+                Next
+                il.Emit(OpCodes.Call, target)
+            End If
+            il.Emit(OpCodes.Ret)
+            type.DefineMethodOverride(method, member)
+        Next
+        type.CreateType()
+        asm.Save("mono-webkit.dll")
+    End Sub
+End Module
 
 Public Class Engine
     Implements INavigation
