@@ -1951,7 +1951,7 @@ Module basComm
     Public Sub pOpenTextFile(strFile As String)
         Try
             ' Opens the file through its shell association, so the registered program opens it.
-            System.Diagnostics.Process.Start(strFile)
+            basFile.pStartOpener(strFile)
         Catch ex As Exception
             MsgBox("テキストファイルを開けませんでした." & vbCrLf &
                                            ex.Message & vbCrLf & "のエラーがありました.",

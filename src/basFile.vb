@@ -928,11 +928,24 @@ Module basFile
     pGetApp2RouteExecuteName = pGetFileName2NoExtend(pGetAppExeName)
   End Function
 
+  ''' <summary>
+  ''' ファイル・フォルダ・URLを既定のプログラムで開く. Off Windows Mono's shell execute hands
+  ''' nothing on, so the desktop's opener xdg-open gets the target as its one argument (Mono splits
+  ''' the arguments as a shell does: in double quotes \ and " are escaped).
+  ''' </summary>
+  Sub pStartOpener(ByVal strTarget As String)
+    If Environment.OSVersion.Platform = PlatformID.Win32NT Then
+      System.Diagnostics.Process.Start(strTarget)
+    Else
+      System.Diagnostics.Process.Start("xdg-open", """" & strTarget.Replace("\", "\\").Replace("""", "\""") & """")
+    End If
+  End Sub
+
   ''' <summary>ファイルを起動する</summary>
   Sub pExecuteFile(ByVal stFrile As String)
     If stFrile = "" Then Exit Sub
     Try
-      System.Diagnostics.Process.Start(stFrile)
+      pStartOpener(stFrile)
     Catch ex As Exception
       MsgBox("pExecuteFile.でエラーがありました." & vbNewLine & " " & ex.Message & vbNewLine & "のエラーがありました.", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical)
     End Try
@@ -964,7 +977,7 @@ Module basFile
   Sub pOpenExploer(ByVal strPath As String)
     If strPath = "" Then Exit Sub
     Try
-      System.Diagnostics.Process.Start(strPath)
+      pStartOpener(strPath)
     Catch ex As Exception
       ' If the path cannot be opened, the C: drive root is opened instead (Windows only: Mono
       ' has no C: and would throw out of the caller).

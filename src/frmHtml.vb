@@ -344,9 +344,9 @@ Public Class frmHtml
         CreateHtml = pChk_ShortcutMyApp("写真一覧html")
         Call pCreateFileShoutCut("写真一覧html", strFile, "", "", "")
 
-        ' Process.Start opens the index with the program associated with .html files.
+        ' pExecuteFile opens the index with the program associated with .html files.
         If MessageBox.Show(Me, "htmlを開きますか?", "確認", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
-            Call System.Diagnostics.Process.Start(strFile)
+            Call pExecuteFile(strFile)
         End If
     End Function
 

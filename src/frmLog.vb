@@ -209,10 +209,10 @@ Public Class frmLog
             strBody &= Me.LstLog.Items(i).ToString & vbLf
         Next i
 
-        ' When no mail handler is registered, the failure is ignored.
+        ' pExecuteFile reports an address it cannot hand on itself; the Catch stays silent.
         Try
             '既定のメールソフトでメール作成画面を開く
-            Call Process.Start("mailto:" & strGalratecMail)
+            Call pExecuteFile("mailto:" & strGalratecMail)
         Catch ex As Exception
 
         End Try

@@ -198,9 +198,9 @@ Public Class frmPhotoMDI
 
             strUrl = "http://search.yahoo.co.jp/search?p=" & strEncode & "&aq=-1&oq=&ei=UTF-8&fr=sfp_as&x=wrt"
         End If
-        ' If no browser can be started, the click does nothing and no message is shown.
+        ' pExecuteFile reports a page it cannot hand on itself; the Catch stays silent.
         Try
-            System.Diagnostics.Process.Start(strUrl)
+            pExecuteFile(strUrl)
         Catch ex As Exception
 
         End Try
@@ -215,7 +215,7 @@ Public Class frmPhotoMDI
     End Sub
 
     Private Sub objHelpMenuGalratec_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles objHelpMenuGalratec.Click
-        System.Diagnostics.Process.Start("http://www.photodev.example/")
+        pExecuteFile("http://www.photodev.example/")
     End Sub
 
     Private Sub CmdPutJPG_Click(sender As Object, e As EventArgs) Handles CmdPutJPG.Click
@@ -239,7 +239,7 @@ Public Class frmPhotoMDI
     End Sub
 
     Private Sub objHelpMenuHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles objHelpMenuHelp.Click
-        System.Diagnostics.Process.Start("http://www.photodev.example/files/PHOTOMANUAL.pdf")
+        pExecuteFile("http://www.photodev.example/files/PHOTOMANUAL.pdf")
     End Sub
 
     Private Sub objHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles objHelp.Click

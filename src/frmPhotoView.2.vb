@@ -278,7 +278,7 @@ Partial Public Class frmPhotoView
     Private Sub CmdURL_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdURL.Click
         ' With an empty URL nothing opens; otherwise the text is passed to the shell to open.
         If pIn2String(TxtURL.Text, False, "") = "" Then Exit Sub
-        Process.Start(pIn2String(TxtURL.Text, False, ""))
+        pExecuteFile(pIn2String(TxtURL.Text, False, ""))
     End Sub
 
     Private Sub lblAlbum_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblAlbum.DoubleClick

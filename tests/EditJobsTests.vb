@@ -7,19 +7,6 @@ Imports System.IO
 ''' </summary>
 Public Class EditJobsTests
 
-    ''' <summary>
-    ''' Makes photos IMG_0001.jpg, ... without EXIF in a new folder, one shot at each date, and
-    ''' imports the folder. Returns the folder.
-    ''' </summary>
-    Private Shared Function ImportPhotos(ParamArray dates() As Date) As String
-        Dim strDir As String = NewFolder()
-        For i As Integer = 0 To dates.Length - 1
-            MakeJpeg(Path.Combine(strDir, "IMG_" & (i + 1).ToString("0000") & ".jpg"), dates(i))
-        Next
-        ImportFolder(strDir)
-        Return strDir
-    End Function
-
     ''' <summary>The file key the program gives a photo: its name, "_" and its size.</summary>
     Private Shared Function Key(strDir As String, intNo As Integer) As String
         Dim fi As New FileInfo(Path.Combine(strDir, "IMG_" & intNo.ToString("0000") & ".jpg"))

@@ -74,6 +74,21 @@ Public Module TestEnv
         Return AnswerDialogs(action, Function(f, s) result, fillDialog)
     End Function
 
+    ''' <summary>
+    ''' Runs the action and returns what it handed the desktop's opener: the argument the recording
+    ''' xdg-open of tests/run writes to ~/opened, waited for up to 10 s ("" when none came).
+    ''' </summary>
+    Public Function Opened(action As Action) As String
+        Dim strFile As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "opened")
+        File.Delete(strFile)
+        action()
+        Dim sw As Stopwatch = Stopwatch.StartNew()
+        While Not (File.Exists(strFile) AndAlso New FileInfo(strFile).Length > 0) AndAlso sw.ElapsedMilliseconds < 10000
+            Threading.Thread.Sleep(100)
+        End While
+        Return If(File.Exists(strFile), File.ReadAllText(strFile), "")
+    End Function
+
     ''' <summary>A new empty folder in the temporary folder (its name has capitals).</summary>
     Public Function NewFolder() As String
         Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "Photos" & Guid.NewGuid().ToString("N"))).FullName
@@ -146,6 +161,19 @@ Public Module TestEnv
         End Using
         frm.Close()
     End Sub
+
+    ''' <summary>
+    ''' Makes photos IMG_0001.jpg, ... without EXIF in a new folder, one shot at each date, and
+    ''' imports the folder. Returns the folder.
+    ''' </summary>
+    Public Function ImportPhotos(ParamArray dates() As Date) As String
+        Dim strDir As String = NewFolder()
+        For i As Integer = 0 To dates.Length - 1
+            MakeJpeg(Path.Combine(strDir, "IMG_" & (i + 1).ToString("0000") & ".jpg"), dates(i))
+        Next
+        ImportFolder(strDir)
+        Return strDir
+    End Function
 
     ''' <summary>
     ''' Opens the photo view and the list window and lists the first month of the 年月 tree, as a

@@ -8,9 +8,7 @@ Public Class ViewerTests
     <Fact>
     Public Sub ViewerShowsThePhotoAtTheZoomAndHides()
         FreshDatabase()
-        Dim strDir As String = NewFolder()
-        MakeJpeg(IO.Path.Combine(strDir, "IMG_0001.jpg"), #5/2/2020 10:20:00 AM#)
-        ImportFolder(strDir)
+        ImportPhotos(#5/2/2020 10:20:00 AM#)
         Dim view As frmPhotoView = MyProject.Forms.frmPhotoView
         Dim viewer As frmViewer = MyProject.Forms.frmViewer
         Try
