@@ -2,37 +2,78 @@ Imports System.Collections.Generic
 
 Public Class StartTests
     ''' <summary>
-    ''' The program's own start (My.Application, main form frmPhotoMDI with its child windows) on a
-    ''' fresh database with no photo opens the import dialog; closing the main window ends the run.
+    ''' Runs the program's own start (My.Application, main form frmPhotoMDI with its child windows),
+    ''' every modal window closed with Cancel. Once the import dialog has been closed (or after 30 s)
+    ''' and no modal window is open, a timer hands the main window to atEnd and closes it, which
+    ''' ends the run. Returns the modal windows' names; strTexts gets their texts.
     ''' </summary>
-    <Fact>
-    Public Sub StartOnAnEmptyDatabaseOpensTheImportDialog()
-        FreshDatabase()
+    Private Shared Function StartAndClose(atEnd As Action(Of frmPhotoMDI), Optional ByRef strTexts As String = "") As List(Of String)
         Dim modals As New List(Of String)
-        Dim children As New List(Of String)
         Dim ticks As Integer = 0
-        ' Once the import dialog has been closed (or after 30 s) and no modal window is open, a timer
-        ' notes the main window's children and closes it.
         Using tmr As New Timer With {.Interval = 300}
             AddHandler tmr.Tick, Sub()
                                      If Application.OpenForms.Cast(Of Form).Any(Function(f) f.Modal) Then Exit Sub
                                      ticks += 1
                                      If modals.Contains("frmImport") OrElse ticks > 100 Then
-                                         children.AddRange(talviLor.My.MyProject.Forms.frmPhotoMDI.MdiChildren.Select(Function(c) c.Name))
                                          tmr.Stop()
+                                         atEnd(talviLor.My.MyProject.Forms.frmPhotoMDI)
                                          talviLor.My.MyProject.Forms.frmPhotoMDI.Close()
                                      End If
                                  End Sub
             tmr.Start()
-            AnswerDialogs(Sub() talviLor.My.MyApplication.Main(New String() {}),
-                          Function(f, s)
-                              modals.Add(f.Name)
-                              Return DialogResult.Cancel
-                          End Function)
+            strTexts = AnswerDialogs(Sub() talviLor.My.MyApplication.Main(New String() {}),
+                                     Function(f, s)
+                                         modals.Add(f.Name)
+                                         Return DialogResult.Cancel
+                                     End Function)
         End Using
+        Return modals
+    End Function
+
+    ''' <summary>
+    ''' The start on a fresh database with no photo opens the import dialog; closing the main window
+    ''' ends the run.
+    ''' </summary>
+    <Fact>
+    Public Sub StartOnAnEmptyDatabaseOpensTheImportDialog()
+        FreshDatabase()
+        Dim children As New List(Of String)
+        Dim modals As List(Of String) = StartAndClose(Sub(m) children.AddRange(m.MdiChildren.Select(Function(c) c.Name)))
         Assert.Contains("frmImport", modals)
         Assert.Contains("frmClass", children)
         Assert.Contains("frmPhotoView", children)
         Assert.Contains("frmMap", children)
+    End Sub
+
+    ''' <summary>
+    ''' With no photo database in the settings folder and none shipped beside the exe, the start
+    ''' says so and shows the log in its error mode, its lines naming the missing file; メール hands
+    ''' the report address to the desktop's opener.
+    ''' </summary>
+    <Fact>
+    Public Sub StartWithoutTheDatabaseOpensTheLogToReportIt()
+        FreshDatabase()
+        IO.File.Delete(pGetMDBFile())
+        Dim strShipped As String = IO.Path.Combine(pGetExePath(), pFILE_MDB)
+        IO.File.Move(strShipped, strShipped & ".away")
+        Try
+            Dim strTexts As String = ""
+            Dim bolShown() As Boolean = Nothing
+            Dim strLines As String = ""
+            Dim strMail As String = ""
+            StartAndClose(Sub(m)
+                              Dim lg As frmLog = talviLor.My.MyProject.Forms.frmLog
+                              bolShown = {lg.Visible, lg.CmdSendMail.Visible, lg.CmdSubject.Visible, lg.CmdBody.Visible, lg.CmdClose.Visible}
+                              strLines = String.Join(vbLf, lg.LstLog.Items.Cast(Of Object))
+                              strMail = Opened(Sub() lg.CmdSendMail.PerformClick())
+                          End Sub, strTexts)
+            Assert.Contains("写真情報を格納するファイルが存在しません.", strTexts)
+            Assert.Equal({True, True, True, True, False}, bolShown)
+            Assert.Contains(vbTab & "ERROR" & vbTab & " MotoFile:" & strShipped & vbLf, strLines)
+            Assert.Contains(vbTab & "ERROR" & vbTab & "   Checked:ファイルが存在しない", strLines)
+            Assert.Equal("mailto:bugreport@developer.example", strMail)
+        Finally
+            IO.File.Move(strShipped & ".away", strShipped)
+        End Try
     End Sub
 End Class
