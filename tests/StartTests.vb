@@ -6,9 +6,10 @@ Public Class StartTests
     ''' Runs the program's own start (My.Application, main form frmPhotoMDI with its child windows)
     ''' on a fresh database with no photo, which opens the import dialog; its modal windows are
     ''' closed. Once the import dialog has been closed (or after 30 s) and no modal window is open,
-    ''' a timer hands the main window to atIdle, which ends the run. Returns the modal windows' names.
+    ''' a timer hands the main window to atIdle, which ends the run. Returns the modal windows' names;
+    ''' strTexts gets their texts.
     ''' </summary>
-    Private Shared Function RunTheProgram(atIdle As Action(Of frmPhotoMDI)) As List(Of String)
+    Private Shared Function RunTheProgram(atIdle As Action(Of frmPhotoMDI), Optional ByRef strTexts As String = "") As List(Of String)
         Dim modals As New List(Of String)
         Dim ticks As Integer = 0
         Using tmr As New Timer With {.Interval = 300}
@@ -21,11 +22,11 @@ Public Class StartTests
                                      End If
                                  End Sub
             tmr.Start()
-            AnswerDialogs(Sub() talviLor.My.MyApplication.Main(New String() {}),
-                          Function(f, s)
-                              modals.Add(f.Name)
-                              Return DialogResult.Cancel
-                          End Function)
+            strTexts = AnswerDialogs(Sub() talviLor.My.MyApplication.Main(New String() {}),
+                                     Function(f, s)
+                                         modals.Add(f.Name)
+                                         Return DialogResult.Cancel
+                                     End Function)
         End Using
         Return modals
     End Function
@@ -72,5 +73,38 @@ Public Class StartTests
                           m.Close()
                       End Sub)
         Assert.Equal(rect, restored)
+    End Sub
+
+    ''' <summary>
+    ''' With no photo database in the settings folder and none shipped beside the exe, the start
+    ''' says so and shows the log in its error mode, its lines naming the missing file; メール hands
+    ''' the report address to the desktop's opener.
+    ''' </summary>
+    <Fact>
+    Public Sub StartWithoutTheDatabaseOpensTheLogToReportIt()
+        FreshDatabase()
+        IO.File.Delete(pGetMDBFile())
+        Dim strShipped As String = IO.Path.Combine(pGetExePath(), pFILE_MDB)
+        IO.File.Move(strShipped, strShipped & ".away")
+        Try
+            Dim strTexts As String = ""
+            Dim bolShown() As Boolean = Nothing
+            Dim strLines As String = ""
+            Dim strMail As String = ""
+            RunTheProgram(Sub(m)
+                              Dim lg As frmLog = talviLor.My.MyProject.Forms.frmLog
+                              bolShown = {lg.Visible, lg.CmdSendMail.Visible, lg.CmdSubject.Visible, lg.CmdBody.Visible, lg.CmdClose.Visible}
+                              strLines = String.Join(vbLf, lg.LstLog.Items.Cast(Of Object))
+                              strMail = Opened(Sub() lg.CmdSendMail.PerformClick())
+                              m.Close()
+                          End Sub, strTexts)
+            Assert.Contains("写真情報を格納するファイルが存在しません.", strTexts)
+            Assert.Equal({True, True, True, True, False}, bolShown)
+            Assert.Contains(vbTab & "ERROR" & vbTab & " MotoFile:" & strShipped & vbLf, strLines)
+            Assert.Contains(vbTab & "ERROR" & vbTab & "   Checked:ファイルが存在しない", strLines)
+            Assert.Equal("mailto:bugreport@developer.example", strMail)
+        Finally
+            IO.File.Move(strShipped & ".away", strShipped)
+        End Try
     End Sub
 End Class
