@@ -209,10 +209,10 @@ Public Class frmLog
             strBody &= Me.LstLog.Items(i).ToString & vbLf
         Next i
 
-        ' pExecuteFile reports an address it cannot hand on itself; the Catch stays silent.
+        ' When no mail handler is registered, the failure is ignored.
         Try
             '既定のメールソフトでメール作成画面を開く
-            Call pExecuteFile("mailto:" & strGalratecMail)
+            Call pStartOpener("mailto:" & strGalratecMail)
         Catch ex As Exception
 
         End Try

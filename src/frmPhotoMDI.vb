@@ -198,9 +198,9 @@ Public Class frmPhotoMDI
 
             strUrl = "http://search.yahoo.co.jp/search?p=" & strEncode & "&aq=-1&oq=&ei=UTF-8&fr=sfp_as&x=wrt"
         End If
-        ' pExecuteFile reports a page it cannot hand on itself; the Catch stays silent.
+        ' If no browser can be started, the click does nothing and no message is shown.
         Try
-            pExecuteFile(strUrl)
+            pStartOpener(strUrl)
         Catch ex As Exception
 
         End Try

@@ -41,11 +41,16 @@ Public Module TestEnv
                                   Optional fillDialog As Action(Of Form) = Nothing) As String
         Dim lstTexts As New List(Of String)
         Dim taken As New HashSet(Of Form)
+        Dim answered As New Dictionary(Of Form, DialogResult)
         Using tmr As New Timer With {.Interval = 200}
             AddHandler tmr.Tick,
                 Sub()
                     ' A window closed since may be shown again (a default instance) and is taken again.
                     taken.RemoveWhere(Function(x) x.IsDisposed OrElse Not x.Visible)
+                    ' One answered before its dialog loop began (which clears the result) gets it again.
+                    For Each x As Form In answered.Keys.Where(Function(k) taken.Contains(k))
+                        x.DialogResult = answered(x)
+                    Next
                     Dim f As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal AndAlso Not taken.Contains(x))
                     If f Is Nothing Then Exit Sub
                     taken.Add(f)
@@ -57,6 +62,7 @@ Public Module TestEnv
                     Dim strText As String = If(fld Is Nothing, f.Text, CStr(fld.GetValue(f)))
                     lstTexts.Add(strText)
                     f.DialogResult = answer(f, strText)
+                    answered(f) = f.DialogResult
                 End Sub
             tmr.Start()
             Try
