@@ -588,12 +588,12 @@ Partial Module basprineRia
             objRead = objCmd.ExecuteReader()
             If objRead.HasRows Then
                 Do While objRead.Read
-                    ' Rows already flagged (non-zero) are never collected again, even when
-                    ' bolCheckAll reads them.
+                    ' Rows already flagged (non-zero) are collected again only when bolCheckAll
+                    ' reads them, since that check clears every flag below.
                     intChk = CInt(pIn2Number(objRead("ファイル削除フラグ")))
                     pRetVal = pChk_File(pAdd_PathFile(pIn2String(objRead("パス名")), pIn2String(objRead("ファイル名"))))
                     If pRetVal = eRetCode.failed Then
-                        If intChk = 0 Then
+                        If intChk = 0 OrElse bolCheckAll Then
                             intStrKey += 1
                             ' Keys are gathered first and updated after the reader is closed,
                             ' because the same connection cannot run an update while a data reader
@@ -606,9 +606,9 @@ Partial Module basprineRia
             End If
             objRead.Close()
 
-            If intStrKey > -1 Then
+            If intStrKey > -1 OrElse bolCheckAll Then
                 ' With bolCheckAll, every row's deleted flag is cleared before the collected keys
-                ' are flagged again. This runs only when at least one key was collected.
+                ' are flagged again, even when no key was collected.
                 If bolCheckAll Then
                     strSQL = "UpDate T_JPGINFO"
                     strSQL &= " Set "

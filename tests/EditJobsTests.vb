@@ -129,6 +129,37 @@ Public Class EditJobsTests
     End Sub
 
     ''' <summary>
+    ''' The import dialog's 写真のチェック flags every photo whose file is gone: two moved away in turn
+    ''' both end flagged; once they are back, the next check clears them.
+    ''' </summary>
+    <Fact>
+    Public Sub PhotoCheckFlagsEveryMissingPhoto()
+        FreshDatabase()
+        Dim strDir As String = ImportPhotos(#2021/04/01 10:00#, #2021/04/02 10:00#, #2021/04/03 10:00#)
+        Dim strAway As String = NewFolder()
+        Dim Move = Sub(strName As String, strFrom As String, strTo As String) File.Move(Path.Combine(strFrom, strName), Path.Combine(strTo, strName))
+        Dim Missing = Function() String.Join(" ", Query("SELECT ファイル名 FROM T_JPGINFO WHERE ファイル削除フラグ = 1 ORDER BY ファイル名").Select(Function(r) r("ファイル名")))
+        Dim frm As frmImport = Forms.frmImport
+        frm.Show()
+        Dim Check = Function() AnswerDialogs(Sub() frm.CmdChkJPGFile.PerformClick(), DialogResult.Yes)
+        Try
+            Move("IMG_0001.jpg", strDir, strAway)
+            Assert.EndsWith("写真の不整合を1件、処理しました.", Check())
+            Move("IMG_0002.jpg", strDir, strAway)
+            Assert.EndsWith("写真の不整合を2件、処理しました.", Check())
+            Assert.Equal("IMG_0001.jpg IMG_0002.jpg", Missing())
+            Move("IMG_0001.jpg", strAway, strDir)
+            Move("IMG_0002.jpg", strAway, strDir)
+            Assert.EndsWith("写真の不整合を0件、処理しました.", Check())
+            Assert.Equal("", Missing())
+        Finally
+            frm.Close()
+            Directory.Delete(strDir, True)
+            Directory.Delete(strAway, True)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The bulk editor takes in the listed photos; typed cells and a double-click on いいね mark their
     ''' rows 変更, and 保存 writes those rows only.
     ''' </summary>
