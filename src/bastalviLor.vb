@@ -8,7 +8,7 @@ Friend Module bastalviLor
     Public Const pAPP_EXEC_NAME As String = "prineRia"  '@@001
 
 
-    Public plstFileList As IList(Of pinfLine)   '@@001
+    Public plstFileList As IList(Of pinfLine) = New List(Of pinfLine)   '@@001
     Public pMsgBoxResult As MsgBoxResult = MsgBoxResult.No
     Public pStop As Boolean = False      '@@003
     ''' <summary>

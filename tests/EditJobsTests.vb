@@ -203,6 +203,32 @@ Public Class EditJobsTests
     End Sub
 
     ''' <summary>
+    ''' On a new catalogue, before the list window has listed a month, 一括編集's 検索 finds no photo
+    ''' to take in; once a month is listed it takes in that month's photos.
+    ''' </summary>
+    <Fact>
+    Public Sub BulkEditorSearchesBeforeAndAfterAMonthIsListed()
+        FreshDatabase()
+        Dim strDir As String = ImportPhotos(#2021/05/01 10:00#, #2021/05/02 10:00#)
+        ' The program's module state as at its start (its fields zeroed, then their initial values).
+        plstFileList = Nothing
+        GetType(bastalviLor).TypeInitializer.Invoke(Nothing, Nothing)
+        Forms.frmPhotoMDI.objMenuToolsEditPhotoInfo.PerformClick()
+        Dim frm As frmEditPhotoInfo = Forms.frmEditPhotoInfo
+        Try
+            frm.CmdSerch.PerformClick()
+            Assert.Equal(0, frm.objGrid.RowCount)
+            ListFirstMonth()
+            frm.CmdSerch.PerformClick()
+            Assert.Equal(2, frm.objGrid.RowCount)
+        Finally
+            frm.CmdClose.PerformClick()
+            CloseList()
+            Directory.Delete(strDir, True)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' A double-click on the photo view's shooting date opens 写真日付の変更 with the saved date; it
     ''' refuses a day the month does not have and saves a good date to every selected photo.
     ''' </summary>
