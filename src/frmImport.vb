@@ -163,7 +163,7 @@ Public Class frmImport
         Dim iFileReadCont As Integer = 0
 
         FileName = CType(e.Data.GetData(System.Windows.Forms.DataFormats.FileDrop), String())
-        iVal = System.IO.File.GetAttributes("C:\")
+        If Environment.OSVersion.Platform = PlatformID.Win32NT Then iVal = System.IO.File.GetAttributes("C:\")
         System.Windows.Forms.Application.DoEvents()
         '---------------------------------------------------------------
         LstFolder.BeginUpdate()
