@@ -328,14 +328,15 @@ Friend Module basWinAPI
             ' Graphics is disposed.
             PrintWindow(objCtrl.Handle, hDC, 0)
             '
-            g.ReleaseHdc(hDC)
-            g.Dispose()
             pCaptureControlAPI = bmp
             '
         Catch ex As Exception
             '
             pCaptureControlAPI = bmp
             '
+        Finally
+            g.ReleaseHdc(hDC)
+            g.Dispose()
         End Try
 
     End Function

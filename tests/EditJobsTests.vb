@@ -359,6 +359,40 @@ Public Class EditJobsTests
     End Sub
 
     ''' <summary>
+    ''' 地図保存, on the map of the main window, writes the map of the photo shown as
+    ''' map_<photo><minute stamp>.jpg on the desktop. The Graphics it drew with is released: one
+    ''' finalized with its HDC still held ends the process.
+    ''' </summary>
+    <Fact>
+    Public Sub MapIsSavedOnTheDesktop()
+        FreshDatabase()
+        Dim strDir As String = ImportPhotos(#2021/08/01 10:00#)
+        ' The desktop is there, as on the users' machines.
+        Dim strDesktop As String = Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)).FullName
+        Dim onError As Threading.ThreadExceptionEventHandler = Sub(o, ev) Return
+        AddHandler Application.ThreadException, onError
+        Try
+            ' The main window shows the list, the photo view and the map; its start question is closed.
+            AnswerDialogs(Sub() Forms.frmPhotoMDI.Show())
+            ListFirstMonth()
+            Forms.frmMap.CmdSaveMap.PerformClick()
+            Dim strFile As String = Directory.GetFiles(strDesktop, "map_*.jpg").Single()
+            Assert.Matches("map_IMG_0001\d{12}\.jpg$", strFile)
+            Using bmp As New Bitmap(strFile)
+                Assert.Equal(Forms.frmMap.objWeb.Size, bmp.Size)
+            End Using
+            File.Delete(strFile)
+            ' The finalizers run now: a Graphics still holding its HDC throws there and ends the run.
+            GC.Collect()
+            GC.WaitForPendingFinalizers()
+        Finally
+            Forms.frmPhotoMDI.Close()
+            RemoveHandler Application.ThreadException, onError
+            Directory.Delete(strDir, True)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' 住所のメンテ lists the stored positions with their photo counts; 空白住所名の取得 fills a blank
     ''' address from the reverse geocoder, an edited cell marks its row, and 保存 writes both rows;
     ''' 選択削除 deletes only a position no photo uses; a prefecture narrows the search.
