@@ -138,6 +138,37 @@ Public Class EditJobsTests
     End Sub
 
     ''' <summary>
+    ''' The import dialog's 写真のチェック flags every photo whose file is gone: two moved away in turn
+    ''' both end flagged; once they are back, the next check clears them.
+    ''' </summary>
+    <Fact>
+    Public Sub PhotoCheckFlagsEveryMissingPhoto()
+        FreshDatabase()
+        Dim strDir As String = ImportPhotos(#2021/04/01 10:00#, #2021/04/02 10:00#, #2021/04/03 10:00#)
+        Dim strAway As String = NewFolder()
+        Dim Move = Sub(strName As String, strFrom As String, strTo As String) File.Move(Path.Combine(strFrom, strName), Path.Combine(strTo, strName))
+        Dim Missing = Function() String.Join(" ", Query("SELECT ファイル名 FROM T_JPGINFO WHERE ファイル削除フラグ = 1 ORDER BY ファイル名").Select(Function(r) r("ファイル名")))
+        Dim frm As frmImport = Forms.frmImport
+        frm.Show()
+        Dim Check = Function() AnswerDialogs(Sub() frm.CmdChkJPGFile.PerformClick(), DialogResult.Yes)
+        Try
+            Move("IMG_0001.jpg", strDir, strAway)
+            Assert.EndsWith("写真の不整合を1件、処理しました.", Check())
+            Move("IMG_0002.jpg", strDir, strAway)
+            Assert.EndsWith("写真の不整合を2件、処理しました.", Check())
+            Assert.Equal("IMG_0001.jpg IMG_0002.jpg", Missing())
+            Move("IMG_0001.jpg", strAway, strDir)
+            Move("IMG_0002.jpg", strAway, strDir)
+            Assert.EndsWith("写真の不整合を0件、処理しました.", Check())
+            Assert.Equal("", Missing())
+        Finally
+            frm.Close()
+            Directory.Delete(strDir, True)
+            Directory.Delete(strAway, True)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The bulk editor takes in the listed photos; typed cells and a double-click on いいね mark their
     ''' rows 変更, and 保存 writes those rows only.
     ''' </summary>
@@ -217,6 +248,32 @@ Public Class EditJobsTests
             Assert.Equal(strValues, boxes.Select(Function(c) c.Text))
             Assert.Equal("800 True True", v.TxtPrice.Text & " " & v.ChkGood.Checked & " " & v.ChkEditDetail.Checked)
         Finally
+            CloseList()
+            Directory.Delete(strDir, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' On a new catalogue, before the list window has listed a month, 一括編集's 検索 finds no photo
+    ''' to take in; once a month is listed it takes in that month's photos.
+    ''' </summary>
+    <Fact>
+    Public Sub BulkEditorSearchesBeforeAndAfterAMonthIsListed()
+        FreshDatabase()
+        Dim strDir As String = ImportPhotos(#2021/05/01 10:00#, #2021/05/02 10:00#)
+        ' The program's module state as at its start (its fields zeroed, then their initial values).
+        plstFileList = Nothing
+        GetType(bastalviLor).TypeInitializer.Invoke(Nothing, Nothing)
+        Forms.frmPhotoMDI.objMenuToolsEditPhotoInfo.PerformClick()
+        Dim frm As frmEditPhotoInfo = Forms.frmEditPhotoInfo
+        Try
+            frm.CmdSerch.PerformClick()
+            Assert.Equal(0, frm.objGrid.RowCount)
+            ListFirstMonth()
+            frm.CmdSerch.PerformClick()
+            Assert.Equal(2, frm.objGrid.RowCount)
+        Finally
+            frm.CmdClose.PerformClick()
             CloseList()
             Directory.Delete(strDir, True)
         End Try
@@ -349,6 +406,40 @@ Public Class EditJobsTests
         Finally
             frmM.Close()
             RemoveHandler Application.ThreadException, onError
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' 地図保存, on the map of the main window, writes the map of the photo shown as
+    ''' map_<photo><minute stamp>.jpg on the desktop. The Graphics it drew with is released: one
+    ''' finalized with its HDC still held ends the process.
+    ''' </summary>
+    <Fact>
+    Public Sub MapIsSavedOnTheDesktop()
+        FreshDatabase()
+        Dim strDir As String = ImportPhotos(#2021/08/01 10:00#)
+        ' The desktop is there, as on the users' machines.
+        Dim strDesktop As String = Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)).FullName
+        Dim onError As Threading.ThreadExceptionEventHandler = Sub(o, ev) Return
+        AddHandler Application.ThreadException, onError
+        Try
+            ' The main window shows the list, the photo view and the map; its start question is closed.
+            AnswerDialogs(Sub() Forms.frmPhotoMDI.Show())
+            ListFirstMonth()
+            Forms.frmMap.CmdSaveMap.PerformClick()
+            Dim strFile As String = Directory.GetFiles(strDesktop, "map_*.jpg").Single()
+            Assert.Matches("map_IMG_0001\d{12}\.jpg$", strFile)
+            Using bmp As New Bitmap(strFile)
+                Assert.Equal(Forms.frmMap.objWeb.Size, bmp.Size)
+            End Using
+            File.Delete(strFile)
+            ' The finalizers run now: a Graphics still holding its HDC throws there and ends the run.
+            GC.Collect()
+            GC.WaitForPendingFinalizers()
+        Finally
+            Forms.frmPhotoMDI.Close()
+            RemoveHandler Application.ThreadException, onError
+            Directory.Delete(strDir, True)
         End Try
     End Sub
 
