@@ -14,11 +14,6 @@ Public Class EditJobsTests
         Return fi.Name & "_" & fi.Length
     End Function
 
-    Private Shared Sub CloseList()
-        Forms.frmClass.Close()
-        Forms.frmPhotoView.Close()
-    End Sub
-
     ''' <summary>Selects one photo of the list, as a click on it does.</summary>
     Private Shared Sub SelectPhoto(intIndex As Integer)
         Forms.frmClass.LstFile.ClearSelected()

@@ -29,8 +29,7 @@ Public Class OpenerTests
             ListFirstMonth()
             Assert.Equal("https://shop.example/menu?item=海辺 の店&size=""L""", Opened(Sub() Forms.frmPhotoView.CmdURL.PerformClick()))
         Finally
-            Forms.frmClass.Close()
-            Forms.frmPhotoView.Close()
+            CloseList()
         End Try
     End Sub
 End Class

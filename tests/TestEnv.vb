@@ -201,6 +201,16 @@ Public Module TestEnv
     End Sub
 
     ''' <summary>
+    ''' Closes what ListFirstMonth opened, and the map the shown photo loaded, never shown: a later
+    ''' main window then starts with a new map whose history is empty, as at the program's start.
+    ''' </summary>
+    Public Sub CloseList()
+        Forms.frmClass.Close()
+        Forms.frmPhotoView.Close()
+        Forms.frmMap.Close()
+    End Sub
+
+    ''' <summary>
     ''' Runs SQL on the program's database through its connection pOLEDB, the values filling its ?
     ''' marks. A SELECT returns its rows, each read by the column names listed between SELECT and
     ''' FROM; other SQL (to set up rows) returns no rows. The OleDb types are named only by

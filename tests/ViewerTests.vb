@@ -30,8 +30,7 @@ Public Class ViewerTests
             Assert.False(viewer.Visible)
             Assert.Same(viewer, MyProject.Forms.frmViewer)
         Finally
-            MyProject.Forms.frmClass.Close()
-            view.Close()
+            CloseList()
             viewer.Close()
             pbolLoadFormViewer = False
         End Try
