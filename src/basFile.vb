@@ -931,12 +931,14 @@ Module basFile
   ''' <summary>
   ''' ファイル・フォルダ・URLを既定のプログラムで開く. Off Windows Mono's shell execute hands
   ''' nothing on, so the desktop's opener xdg-open gets the target as its one argument (Mono splits
-  ''' the arguments as a shell does: in double quotes \ and " are escaped).
+  ''' the arguments as a shell does: in double quotes \ and " are escaped). A local file or folder
+  ''' (found through MONO_IOMAP) gets / for the code's \ separators.
   ''' </summary>
   Sub pStartOpener(ByVal strTarget As String)
     If Environment.OSVersion.Platform = PlatformID.Win32NT Then
       System.Diagnostics.Process.Start(strTarget)
     Else
+      If System.IO.File.Exists(strTarget) OrElse System.IO.Directory.Exists(strTarget) Then strTarget = strTarget.Replace("\", "/")
       System.Diagnostics.Process.Start("xdg-open", """" & strTarget.Replace("\", "\\").Replace("""", "\""") & """")
     End If
   End Sub

@@ -349,10 +349,11 @@ Friend Module basWinAPI
         Dim g As Graphics = Graphics.FromImage(bmp)
         Dim hDC As IntPtr = g.GetHdc()
 
-        ' This adds a COM reference, and the Finally block releases it.
-        Dim pUnk As IntPtr = System.Runtime.InteropServices.Marshal.GetIUnknownForObject(objCtrl.ActiveXInstance)
+        Dim pUnk As IntPtr = IntPtr.Zero
         Dim rcBounds As New Rectangle(0, 0, bmp.Width, bmp.Height)
         Try
+            ' This adds a COM reference, and the Finally block releases it.
+            pUnk = System.Runtime.InteropServices.Marshal.GetIUnknownForObject(objCtrl.ActiveXInstance)
             ' すべてのデータを取得
 
             OleDraw(pUnk, DVASPECT_CONTENT, hDC, rcBounds)
@@ -365,7 +366,8 @@ Friend Module basWinAPI
             '
         Finally
             ' 解放
-            System.Runtime.InteropServices.Marshal.Release(pUnk)
+            If pUnk <> IntPtr.Zero Then System.Runtime.InteropServices.Marshal.Release(pUnk)
+            g.ReleaseHdc(hDC)
             g.Dispose()
         End Try
 

@@ -1005,9 +1005,7 @@ END_PROC:
                     End If
                 End If
 
-                ' Maps are captured from Internet Explorer's control (ActiveXInstance, OleDraw), so on
-                ' Windows only: Mono's WebBrowser has no engine and stays busy in the waits below.
-                If ChkPutMap.Checked AndAlso Environment.OSVersion.Platform = PlatformID.Win32NT Then
+                If ChkPutMap.Checked Then
                     dblIdo = basComm.pIn2Number(frmPhotoView.objGrid(1, 6).Value)
                     dblKeido = basComm.pIn2Number(frmPhotoView.objGrid(1, 7).Value)
 

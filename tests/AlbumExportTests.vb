@@ -42,12 +42,14 @@ Public Class AlbumExportTests
     ''' <summary>
     ''' On a fresh database, makes two 800x600 photos without red in a new folder, shot on
     ''' 2020/05/02 10:20 and, with a position and the camera held upright (EXIF), on 2020/05/20
-    ''' 08:00, imports them and opens the main window on them. mstrPhotos is the folder.
+    ''' 08:00, imports them and opens the main window on them. mstrPhotos is the folder. With
+    ''' bolInOsaka the first one has EXIF too, taken upright in Osaka.
     ''' </summary>
-    Private Shared Function ImportTwoPhotosAndStart() As frmPhotoMDI
+    Private Shared Function ImportTwoPhotosAndStart(Optional bolInOsaka As Boolean = False) As frmPhotoMDI
         FreshDatabase()
         mstrPhotos = NewFolder()
-        MakeJpeg(Path.Combine(mstrPhotos, "IMG_0001.JPG"), #2020/05/02 10:20:30#, colUpper:=Color.SkyBlue)
+        MakeJpeg(Path.Combine(mstrPhotos, "IMG_0001.JPG"), #2020/05/02 10:20:30#, bolInOsaka,
+                 If(bolInOsaka, {34, 1, 41, 1, 1067, 100, 135, 1, 31, 1, 1200, 100}, Nothing), Color.SkyBlue)
         MakeJpeg(Path.Combine(mstrPhotos, "IMG_0002.JPG"), #2020/05/20 08:00:00#, True, colUpper:=Color.SkyBlue)
         ImportFolder(mstrPhotos)
         Dim intCount As Integer
@@ -64,8 +66,8 @@ Public Class AlbumExportTests
     End Function
 
     ''' <summary>
-    ''' ツール → Html with each grouping of strSelects in turn, its question answered Yes and the
-    ''' album not opened; after each, check (if given) is run with the grouping, since the next album
+    ''' ツール → Html with each grouping of strSelects in turn, its questions answered Yes, so the
+    ''' album is opened; after each, check (if given) is run with the grouping, since the next album
     ''' replaces the folder's pages. Closes the main window.
     ''' </summary>
     Private Shared Sub MakeHtmlAlbums(m As frmPhotoMDI, check As Action(Of String), ParamArray strSelects() As String)
@@ -73,7 +75,7 @@ Public Class AlbumExportTests
             For Each strSelect As String In strSelects
                 Assert.Equal("Htmlを出力します. / htmlを開きますか?",
                              AnswerDialogs(Sub() m.objMenuToolsHtml.PerformClick(),
-                                           Function(f, s) If(s.Contains("開きますか"), DialogResult.No, DialogResult.Yes),
+                                           DialogResult.Yes,
                                            Sub(f)
                                                Dim h As frmHtml = CType(f, frmHtml)
                                                h.CmbBunrui.Text = strSelect
@@ -135,16 +137,16 @@ Public Class AlbumExportTests
     ''' <summary>
     ''' 分類一覧 album, both photos in the 分類 旅行 with a comment and IMG_0002 moved to 2020/06:
     ''' each month link of the year's page points at a written page that shows that month's photo
-    ''' alone, with its shooting date and comment.
+    ''' alone, with its shooting date and comment. The desktop's opener gets the album's index with
+    ''' / separators.
     ''' </summary>
     <Fact>
     Public Sub HtmlAlbumOfTheClassListWritesItsMonthPages()
         Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
         Query("UPDATE T_JPGINFO SET 分類名 = ?, コメント = ?", "旅行", "海辺にて")
         Query("UPDATE T_JPGINFO SET 撮影日 = ?, 撮影日DB = ? WHERE ファイル名 = ?", #2020/06/20 08:00:00#, #2020/06/20 08:00:00#, "IMG_0002.JPG")
-        MakeHtmlAlbums(m, Nothing, "分類一覧")
-
-        Dim strOut As String = Path.Combine(pGetPath2AppDataRoamingGalratecAppExeRoute(), "html")
+        Dim strOut As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Galratec", "talviLor", "html")
+        Assert.Equal(Path.Combine(strOut, "index_分類一覧.html"), Opened(Sub() MakeHtmlAlbums(m, Nothing, "分類一覧")))
         Dim sjis As Text.Encoding = Text.Encoding.GetEncoding("Shift-JIS")
         Dim strYear As String = File.ReadAllText(Path.Combine(strOut, "旅行-2020.html"), sjis)
         For Each p In {("05", "IMG_0001.JPG", "2020/05/02 10:20", "IMG_0002.JPG"), ("06", "IMG_0002.JPG", "2020/06/20 08:00", "IMG_0001.JPG")}
@@ -162,7 +164,7 @@ Public Class AlbumExportTests
     ''' 文字の出力設定 (red, 大, no address), then 写真出力 of the month's two photos, shrunk to 400,
     ''' the map output on for the one with a position: each is written as 撮影日時 + ファイル名 with
     ''' its date in red at the top left and the shooting time, the one taken upright turned
-    ''' upright; no map under Mono.
+    ''' upright; the one with a position gets its map.
     ''' </summary>
     <Fact>
     Public Sub ExportWritesCaptionedShrunkCopies()
@@ -186,7 +188,7 @@ Public Class AlbumExportTests
                                               End Sub)
         Assert.Equal("ファイルを出力します." & vbCrLf & "よろしいですか / 終了しました." & vbCrLf & "出力先フォルダを開きます.", strMsg)
 
-        Assert.Equal({"20200502_1020_IMG_0001.jpg", "20200520_0800_IMG_0002.jpg"},
+        Assert.Equal({"20200502_1020_IMG_0001.jpg", "20200520_0800_IMG_0002.jpg", "20200520_0800_IMG_0002_map.jpg"},
                      Directory.GetFiles(strOut).Select(Function(x) Path.GetFileName(x)).OrderBy(Function(x) x))
         Dim strFile As String = Path.Combine(strOut, "20200502_1020_IMG_0001.jpg")
         Assert.Equal(#2020/05/02 10:20:30#, File.GetLastWriteTime(strFile))
@@ -211,6 +213,24 @@ Public Class AlbumExportTests
     End Sub
 
     ''' <summary>
+    ''' 写真出力 with 地図出力 (on by default) of two photos far apart: each gets its own map beside
+    ''' its copy, a JPEG dated with the photo's date.
+    ''' </summary>
+    <Fact>
+    Public Sub ExportWritesAMapForEachPlace()
+        Dim m As frmPhotoMDI = ImportTwoPhotosAndStart(True)
+        Dim strOut As String = NewFolder()
+        ExportTheMonth(m, strOut, DialogResult.Yes)
+        For Each strName As String In {"20200502_1020_IMG_0001", "20200520_0800_IMG_0002"}
+            Dim strMap As String = Path.Combine(strOut, strName & "_map.jpg")
+            Assert.Equal(File.GetLastWriteTime(Path.Combine(strOut, strName & ".jpg")), File.GetLastWriteTime(strMap))
+            Using b As New Bitmap(strMap)
+                Assert.Equal(Imaging.ImageFormat.Jpeg.Guid, b.RawFormat.Guid)
+            End Using
+        Next
+    End Sub
+
+    ''' <summary>
     ''' The photos' own folder (its name has capitals) is refused as the output folder, and nothing
     ''' is written into it.
     ''' </summary>
@@ -223,7 +243,8 @@ Public Class AlbumExportTests
     End Sub
 
     ''' <summary>
-    ''' With 「いいね」のみ, only the liked photo of the two is written, and the question says so.
+    ''' With 「いいね」のみ, only the liked photo of the two is written, with its map, and the question
+    ''' says so.
     ''' </summary>
     <Fact>
     Public Sub ExportOfTheLikedOnly()
@@ -232,7 +253,7 @@ Public Class AlbumExportTests
         Dim strOut As String = NewFolder()
         Dim strMsg As String = ExportTheMonth(m, strOut, DialogResult.Yes, Sub(p) p.ChkGood.Checked = True)
         Assert.StartsWith("ファイルを出力します." & vbCrLf & "「いいね」のみ出力となっています.", strMsg)
-        Assert.Equal({"20200520_0800_IMG_0002.jpg"}, Directory.GetFiles(strOut).Select(Function(x) Path.GetFileName(x)))
+        Assert.Equal({"20200520_0800_IMG_0002.jpg", "20200520_0800_IMG_0002_map.jpg"}, Directory.GetFiles(strOut).Select(Function(x) Path.GetFileName(x)).OrderBy(Function(x) x))
     End Sub
 
     ''' <summary>
