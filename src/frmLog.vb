@@ -21,6 +21,8 @@ Public Class frmLog
     Sub frmLog_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If Not mfrmClosing Then
             mfrmClosing = True
+            pSaveLog()
+            DelLogFile()
         End If
     End Sub
 

@@ -33,6 +33,7 @@ Public Class frmPhotoMDI
         pGetSaveFormSetting(eGetSave.eGet, Me, True, False, True, False, False, True, False)
         '該当フォームの設定取り込み
         Call GetSaveFormSetting(eGetSave.eGet)
+        frmLog.pGetLog()
         pChkMDBFiles()
         'アプリケーションの初期設定
         Call AppIni()

@@ -78,24 +78,30 @@ Public Class StartTests
     ''' <summary>
     ''' With no photo database in the settings folder and none shipped beside the exe, the start
     ''' says so and shows the log in its error mode, its lines naming the missing file; メール hands
-    ''' the report address to the desktop's opener.
+    ''' the report address to the desktop's opener, ログフォルダ the log folder. The close saves
+    ''' the log as today's file, which the next start reads back ahead of its own lines.
     ''' </summary>
     <Fact>
     Public Sub StartWithoutTheDatabaseOpensTheLogToReportIt()
         FreshDatabase()
         IO.File.Delete(pGetMDBFile())
         Dim strShipped As String = IO.Path.Combine(pGetExePath(), pFILE_MDB)
+        Dim strLogDir As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Galratec", "talviLor", "log")
+        Dim strLogFile As String = Path.Combine(strLogDir, Format(Now, "yyyyMMdd") & ".log")
+        File.Delete(strLogFile)
         IO.File.Move(strShipped, strShipped & ".away")
         Try
             Dim strTexts As String = ""
             Dim bolShown() As Boolean = Nothing
             Dim strLines As String = ""
             Dim strMail As String = ""
+            Dim strFolder As String = ""
             RunTheProgram(Sub(m)
                               Dim lg As frmLog = talviLor.My.MyProject.Forms.frmLog
                               bolShown = {lg.Visible, lg.CmdSendMail.Visible, lg.CmdSubject.Visible, lg.CmdBody.Visible, lg.CmdClose.Visible}
                               strLines = String.Join(vbLf, lg.LstLog.Items.Cast(Of Object))
                               strMail = Opened(Sub() lg.CmdSendMail.PerformClick())
+                              strFolder = Opened(Sub() lg.CmdLogFolder.PerformClick())
                               m.Close()
                           End Sub, strTexts)
             Assert.Contains("写真情報を格納するファイルが存在しません.", strTexts)
@@ -103,6 +109,16 @@ Public Class StartTests
             Assert.Contains(vbTab & "ERROR" & vbTab & " MotoFile:" & strShipped & vbLf, strLines)
             Assert.Contains(vbTab & "ERROR" & vbTab & "   Checked:ファイルが存在しない", strLines)
             Assert.Equal("mailto:bugreport@developer.example", strMail)
+            Assert.Equal(strLogDir, strFolder)
+            Dim strSaved As String = File.ReadAllText(strLogFile, Text.Encoding.GetEncoding("Shift-JIS"))
+            Assert.Equal(strLines & vbLf & "#####End log" & vbLf, strSaved.Replace(vbCrLf, vbLf))
+            Dim strNext As String = ""
+            RunTheProgram(Sub(m)
+                              strNext = String.Join(vbLf, talviLor.My.MyProject.Forms.frmLog.LstLog.Items.Cast(Of Object))
+                              m.Close()
+                          End Sub)
+            Assert.StartsWith(strLines & vbLf & "#####End log" & vbLf, strNext)
+            Assert.Contains(vbTab & "ERROR" & vbTab & "   Checked:ファイルが存在しない", strNext.Substring(strLines.Length))
         Finally
             IO.File.Move(strShipped & ".away", strShipped)
         End Try
