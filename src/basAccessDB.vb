@@ -138,6 +138,7 @@ Module basAccessDB
         Try
             objADOX = New ADOX.Catalog
             objADOX.Create(strSectionMDB)
+            If objADOX.ActiveConnection IsNot Nothing Then objADOX.ActiveConnection.Close()
 
             Return eRetCode.ok
         Catch ex As Exception
