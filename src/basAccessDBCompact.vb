@@ -28,6 +28,9 @@ Module basAccessDBCompact
         End If
 
         Try
+            If System.IO.File.Exists(strFileNameTemp) Then
+                System.IO.File.Delete(strFileNameTemp)
+            End If
             objJRO.CompactDatabase("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strFileMDB, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strFileNameTemp)
 
             pRetVal = pChk_File(strFileNameTemp)
@@ -53,7 +56,9 @@ Module basAccessDBCompact
             Catch ex As Exception
                 MsgBox("ファイル最適化に失敗しました." & vbCrLf & " " & ex.Message & vbCrLf & "のエラーがありました.", MsgBoxStyle.Critical, "確認")
             Finally
-                rsSub.Dispose()
+                If rsSub IsNot Nothing Then
+                    rsSub.Dispose()
+                End If
 
             End Try
 
