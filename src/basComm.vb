@@ -367,7 +367,7 @@ Module basComm
                     strWork = strWork & afterMoji
 
                     '改めて検索位置を調整
-                    intNextKensaku = InStr(intSt + intLenBeforeMoji + 1, inMoji, beforeMoji)
+                    intNextKensaku = InStr(intSt + intLenBeforeMoji, inMoji, beforeMoji)
                     '次の検索対象が見当たらない場合
 
                     If intNextKensaku = 0 Then
@@ -734,7 +734,7 @@ Module basComm
 
         If bulPutAll = False Then
             If spArray.Length = 0 Then Return ver
-            If spArray.Length < 2 Then Return ver
+            If spArray.Length < 3 Then Return ver
 
             pGetAppVersion = spArray(0) & "." & spArray(1) & "." & spArray(2)
         Else
@@ -996,7 +996,7 @@ Module basComm
 
     End Function
 
-    Public Function pIn2Date(varIn As Object, Optional strFormat As String = "yyyy/mm/dd") As String
+    Public Function pIn2Date(varIn As Object, Optional strFormat As String = "yyyy/MM/dd") As String
 
         If IsNull(varIn) = True Then
             pIn2Date = ""
@@ -1071,6 +1071,7 @@ Module basComm
         rPass = ""
         rConn = ""
         rMsg = ""
+        pInCommand2UserPassConnA = eRetCode.failed
 
         '実行ファイル ユーザー/パスワード@接続先
         'の書式に限定
@@ -1132,12 +1133,13 @@ Module basComm
         pGetSyetemUpTime = ""
 
         Try
-            Dim p As New Diagnostics.PerformanceCounter("System", "System Up Time")
-            ' The first NextValue of this counter returns 0; only the second read gives the uptime
-            ' in seconds.
-            p.NextValue()
-            Dim st As TimeSpan = TimeSpan.FromSeconds(p.NextValue().ToString())
-            pGetSyetemUpTime = Format(st.Days, "00") & "-" & Format(st.Hours, "00") & ":" & Format(st.Minutes, "00")
+            Using p As New Diagnostics.PerformanceCounter("System", "System Up Time")
+                ' The first NextValue of this counter returns 0; only the second read gives the uptime
+                ' in seconds.
+                p.NextValue()
+                Dim st As TimeSpan = TimeSpan.FromSeconds(p.NextValue().ToString())
+                pGetSyetemUpTime = Format(st.Days, "00") & "-" & Format(st.Hours, "00") & ":" & Format(st.Minutes, "00")
+            End Using
         Catch ex As Exception
 
         End Try
@@ -1156,15 +1158,17 @@ Module basComm
         pGetSyetemUpMinutes = 0
 
         Try
-            Dim p As New Diagnostics.PerformanceCounter("System", "System Up Time")
-            ' As above, the first read only primes the counter.
-            p.NextValue()
-            Dim st As TimeSpan = TimeSpan.FromSeconds(p.NextValue().ToString())
+            Dim st As TimeSpan
+            Using p As New Diagnostics.PerformanceCounter("System", "System Up Time")
+                ' As above, the first read only primes the counter.
+                p.NextValue()
+                st = TimeSpan.FromSeconds(p.NextValue().ToString())
+            End Using
             intDay = st.Days
             intHour = st.Hours
-            intMin = st.Minutes + st.Hours * 60
-            ' Uptime of two days or more reports 1440. Below that the day part is ignored, so 1
-            ' day 3 hours 10 minutes gives 190.
+            intMin = st.Minutes + st.Hours * 60 + intDay * 1440
+            ' Uptime of two days or more reports 1440. Below that the day part is counted, so 1
+            ' day 3 hours 10 minutes gives 1630.
             If intDay > 1 Then
                 intMin = 1440
             End If
@@ -1740,7 +1744,7 @@ Module basComm
                 strWk = Replace(strWk, """", StrConv("""", VbStrConv.Wide))
                 strWk = Replace(strWk, "<", StrConv("<", VbStrConv.Wide))
                 strWk = Replace(strWk, ">", StrConv(">", VbStrConv.Wide))
-                strWk = Replace(strWk, ".", StrConv(".", VbStrConv.Wide))
+                strWk = Replace(strWk, "|", StrConv("|", VbStrConv.Wide))
             Else
                 ' Each reserved file-name character becomes strConvM, e.g. "a/b:c" gives "a.b.c".
                 strWk = Replace(strWk, "\", strConvM)
@@ -2181,12 +2185,13 @@ Module basComm
                 proc.WaitForExit(lngWaitTime) 'ミリ秒指示
             End If
             rExitCode = proc.ExitCode
-            proc.Dispose()
 
             Return eRetCode.ok
         Catch ex As Exception
             rExitCode = -1
             Return eRetCode.failed
+        Finally
+            If proc IsNot Nothing Then proc.Dispose()
         End Try
 
     End Function
@@ -2374,7 +2379,9 @@ Module basComm
         Dim strUrl2 As String
 
         ' strWk is the scheme and host, up to the first "/" after "//".
-        strWk = Mid(strURL, 1, InStr(InStr(strURL, "//") + 2, strURL, "/") - 1)
+        Dim intHostEnd As Integer = InStr(InStr(strURL, "//") + 2, strURL, "/")
+        If intHostEnd = 0 Then Return strURL
+        strWk = Mid(strURL, 1, intHostEnd - 1)
         Dim strUrlWk As String = strURL
 
         Dim i As Integer = Len(strWk) + 1
@@ -2604,12 +2611,12 @@ Module basComm
         result = New TimeSpan
         result = objSW.Elapsed
 
-        ' Days are dropped, and milliseconds are divided by 10 and rounded, so 995 ms shows as
-        ' "100".
+        ' Days are dropped, and milliseconds are divided by 10 and cut down, so 995 ms shows as
+        ' "99".
         Try
             '表示 -> 00:00:00.00
             Return _
-                String.Format("{0:00}:{1:00}:{2:00}.{3:00}", result.Hours, result.Minutes, result.Seconds, result.Milliseconds / 10)
+                String.Format("{0:00}:{1:00}:{2:00}.{3:00}", result.Hours, result.Minutes, result.Seconds, result.Milliseconds \ 10)
         Catch ex As Exception
             Return ""
         End Try
@@ -2675,6 +2682,8 @@ Module basComm
 
         Catch ex As Exception
 
+        Finally
+            udpc.Close()
         End Try
 
         ' If sending or receiving throws, the starting value is returned without the 9-hour
