@@ -5,7 +5,7 @@ Module basCommForm
         Dim x As Integer
         Dim y As Integer
     End Structure
-    Private Declare Function GetCursorPos Lib "user32" (ByVal lpPoint As pinfPOINTAPI) As Integer
+    Private Declare Function GetCursorPos Lib "user32" (ByRef lpPoint As pinfPOINTAPI) As Integer
     Private Const WM_SETREDRAW = &HB
     Private Declare Function SetWindowsHookEx Lib "user32.dll" Alias "SetWindowsHookExA" (ByVal idHook As Integer, ByVal lpfn As Integer, ByVal hMod As Integer, ByVal dwThreadId As Integer) As Integer
     Private Declare Function SetWindowPos Lib "user32.dll" (ByVal hWnd As Integer, ByVal hWndInsertAfter As Integer, ByVal x As Integer, ByVal y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal wFlags As Integer) As Integer
@@ -77,7 +77,7 @@ Module basCommForm
     End Function
     Public Function pGetScrollBarWH() As pinfWH
         pGetScrollBarWH.h = SystemInformation.HorizontalScrollBarHeight
-        pGetScrollBarWH.w = SystemInformation.HorizontalScrollBarThumbWidth
+        pGetScrollBarWH.w = SystemInformation.VerticalScrollBarWidth
     End Function
 #End Region
     ''' <summary>
@@ -92,7 +92,7 @@ Module basCommForm
         If w_strText.Length = 0 Then Return basComm.eRetCode.failed
         If bolUpper Then w_strItem = UCase(w_strText) Else w_strItem = w_strText
         For w_intC = 0 To objCmb.Items.Count - 1
-            If w_strItem = UCase(objCmb.Items(w_intC)) Then w_bol = True : Exit For
+            If w_strItem = If(bolUpper, UCase(objCmb.Items(w_intC)), CStr(objCmb.Items(w_intC))) Then w_bol = True : Exit For
         Next
         If w_bol Then Return basComm.eRetCode.ok Else Return basComm.eRetCode.failed
     End Function
@@ -433,8 +433,8 @@ Step1:
                     End Try
                     w_ret = basComm.eRetCode.failed
                 Else
+                    Dim w_objReader As System.IO.StreamReader = Nothing
                     Try
-                        Dim w_objReader As System.IO.StreamReader
                         ' Only widths are summed, so this bound covers horizontal extent only. The
                         ' top value is clamped at zero below and has no upper limit.
                         For Each w_objScreen In Screen.AllScreens
@@ -496,6 +496,8 @@ Step1:
                         w_objReader.Close()
                     Catch ex As Exception
                         w_strErr = "ファイルからのデータ取得エラー"
+                    Finally
+                        If w_objReader IsNot Nothing Then w_objReader.Close()
                     End Try
                     ' This returns ok even when reading threw part-way. That failure surfaces only
                     ' as the message box at the end, and any values already applied stay on the
@@ -505,7 +507,7 @@ Step1:
             Else
                 If System.IO.File.Exists(w_strFile) Then
                     System.IO.File.Delete(w_strFile)
-                    If System.IO.File.Exists(w_strFile) Then Return basComm.eRetCode.ok
+                    If System.IO.File.Exists(w_strFile) Then Return basComm.eRetCode.failed
                 End If
                 ' A minimized form writes no file. Because any old file was already deleted above,
                 ' the next restore falls back to the defaults.
@@ -523,6 +525,8 @@ Step1:
                         w_strErr = ex.Message
                     Catch ex As Exception
                         w_strErr = ex.Message
+                    Finally
+                        w_objWriter.Close()
                     End Try
                 End If
                 w_ret = basComm.eRetCode.ok
@@ -557,6 +561,9 @@ Step1:
                     Loop Until w_strLine Is Nothing
                     w_objReader.Close()
                 Catch ex As Exception
+                    Return basComm.eRetCode.failed
+                Finally
+                    w_objReader.Close()
                 End Try
             End If
             If objListBox.Items.Count > 0 Then objListBox.SelectedIndex = 0
@@ -578,6 +585,9 @@ Step1:
                 Next
                 w_objWriter.Close()
             Catch ex As Exception
+                Return basComm.eRetCode.failed
+            Finally
+                w_objWriter.Close()
             End Try
         End If
         Return basComm.eRetCode.ok
