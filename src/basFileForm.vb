@@ -46,6 +46,7 @@ Module basFileForm
         If pOfd.ShowDialog() = DialogResult.OK Then
             strRet = pOfd.FileName
         End If
+        pOfd.Dispose()
 
         Return strRet
     End Function
