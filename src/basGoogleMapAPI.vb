@@ -17,7 +17,9 @@ Module basGoogleMapAPI
 
         Dim enmRetC As eRetCode = eRetCode.failed
         Dim bolClose As Boolean = False
+        Dim r1 As System.Net.WebResponse = Nothing
         Dim st As System.IO.Stream = Nothing
+        Dim sr1 As System.IO.StreamReader = Nothing
         Dim xd As System.Xml.XmlDocument = Nothing
 
         Dim strRes As String = ""
@@ -53,9 +55,9 @@ Module basGoogleMapAPI
         strURL &= "&sensor=true"
         Try
             Dim req1 As System.Net.HttpWebRequest = System.Net.HttpWebRequest.Create(strURL)
-            Dim r1 As System.Net.WebResponse = req1.GetResponse
+            r1 = req1.GetResponse
             st = r1.GetResponseStream
-            Dim sr1 As New System.IO.StreamReader(st)
+            sr1 = New System.IO.StreamReader(st)
             strRes = sr1.ReadToEnd
             xd = New System.Xml.XmlDocument
             ' Both the error and ZERO_RESULTS cases set the coordinates to 0, which the checks
@@ -91,7 +93,7 @@ Module basGoogleMapAPI
 
             ' This overrides the code from the cache write, so a failed write still reports OK
             ' when coordinates were found.
-            If rIdo <> 0 And rKeido <> 0 Then enmRetC = eRetCode.OK
+            If rIdo <> 0 And rKeido <> 0 Then enmRetC = eRetCode.OK Else enmRetC = eRetCode.failed
             pGoogleAddressName2IdoKeido = enmRetC
 
         Catch ex As Exception
@@ -99,6 +101,10 @@ Module basGoogleMapAPI
             MsgBox("pAddressName2IdoKeidoでエラーがありました." & vbCrLf & " " & ex.Message &
                    vbCrLf & "のエラーがありました.", MsgBoxStyle.Critical, "確認")
             pGoogleAddressName2IdoKeido = eRetCode.failed
+        Finally
+            If sr1 IsNot Nothing Then sr1.Close()
+            If st IsNot Nothing Then st.Close()
+            If r1 IsNot Nothing Then r1.Close()
         End Try
 
         If bolClose Then
@@ -250,6 +256,10 @@ Module basGoogleMapAPI
             MsgBox("pGoogleIdoKeido2AddressNameでエラーがありました." & vbCrLf & " " & ex.Message &
                    vbCrLf & "のエラーがありました.", MsgBoxStyle.Critical, "確認")
             pGoogleIdoKeido2AddressName = eRetCode.failed
+        Finally
+            If ss IsNot Nothing Then ss.Close()
+            If st IsNot Nothing Then st.Close()
+            If r1 IsNot Nothing Then r1.Close()
         End Try
 
         If bolClose Then
@@ -287,6 +297,7 @@ Module basGoogleMapAPI
         ' giving 111.32 km.
         Dim X As Double = Math.Sin(latFrom) * Math.Sin(latTo) +
             Math.Cos(latFrom) * Math.Cos(latTo) * Math.Cos(lonTo - lonFrom)
+        If X > 1 Then X = 1
         ' For identical points X = 1, so -X/0 gives -Infinity, Atan gives -π/2, and the distance
         ' is 0.
         Dim d As Double = 6378137.0 * (Math.Atan(-X / Math.Sqrt(-X * X + 1)) + PI / 2)
