@@ -158,6 +158,9 @@ Pass0:
 			End If
 
 		Catch e As Exception
+			If objStreamReader IsNot Nothing Then objStreamReader.Close()
+			If objStream IsNot Nothing Then objStream.Close()
+			If objWebRES IsNot Nothing Then objWebRES.Close()
 			MsgBox("pYahooAddressName2IdoKeidoでエラーがありました." & vbCrLf & " " & e.Message & vbCrLf & _
 			"のエラーがありました.", _
 				MsgBoxStyle.Critical, "確認")
@@ -358,6 +361,9 @@ Pass0:
 			End If
 
 		Catch e As Exception
+			If objStreamReader IsNot Nothing Then objStreamReader.Close()
+			If objStream IsNot Nothing Then objStream.Close()
+			If objWebRES IsNot Nothing Then objWebRES.Close()
 			MsgBox("pYahooContentsName2IdoKeido." & _
 				"でエラーがありました." & vbCrLf & " " & e.Message & vbCrLf & _
 				"のエラーがありました.", _
@@ -397,6 +403,8 @@ Pass0:
         Dim bolCloseDb As Boolean = False
 
         Dim objStream As Stream = Nothing
+        Dim webReader As WebResponse = Nothing
+        Dim objReader As StreamReader = Nothing
         Dim xmlDoc As XmlDocument = Nothing
         Dim xmlStr As String = ""
 
@@ -434,9 +442,9 @@ Pass0:
         strUrl += "&appid=" & mAPP_ID
 
         Try
-            Dim webReader As WebResponse = DirectCast(WebRequest.Create(strUrl), HttpWebRequest).GetResponse()
+            webReader = DirectCast(WebRequest.Create(strUrl), HttpWebRequest).GetResponse()
             objStream = webReader.GetResponseStream()
-            Dim objReader As StreamReader = New StreamReader(objStream)
+            objReader = New StreamReader(objStream)
             xmlStr = objReader.ReadToEnd()
             If xmlStr.ToLower.IndexOf("error") > -1 Then
                 ' On an "error" response or a zero Count, rName is set to the
@@ -487,6 +495,9 @@ Pass0:
             ' After an exception the result is always failed, even if parsing had already
             ' succeeded.
             lngRtn = eRetCode.failed
+            If objReader IsNot Nothing Then objReader.Close()
+            If objStream IsNot Nothing Then objStream.Close()
+            If webReader IsNot Nothing Then webReader.Close()
         End Try
 
         '閉じる
