@@ -287,6 +287,7 @@ Partial Module basprineRia
             MsgBox(procName & "でエラーがありました." & " " & ex.Message &
                    "のエラーがありました.", vbCritical, "確認")
         Finally
+            If rs IsNot Nothing Then rs.Close()
             cmd.Dispose()
         End Try
 
@@ -310,6 +311,7 @@ Partial Module basprineRia
         pRetVal = pConnectPhotoInfoMDB(pOLEDB)
         If pRetVal = eRetCode.failed Then
             MsgBox("データベース接続に失敗しました.", vbCritical, "確認")
+            objLst.Items.Clear()
         Else
 
             pShowMessageLabel(frmPhotoMDI, frmPhotoMDI.lblMessage, True, "フォルダリストを作成中です...", 3)
