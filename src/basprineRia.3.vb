@@ -494,7 +494,11 @@ Partial Module basprineRia
                 ' the only bound value.
                 pCmd.CommandText = pSQL
                 pCmd.Parameters.AddWithValue("@都道府県名", If(rPrif, ""))
-                pCmd.ExecuteNonQuery()
+                Try
+                    pCmd.ExecuteNonQuery()
+                Catch ex2 As Exception
+                    MsgBox("pOLEDBGetIdoKeido2AddressNameで処理エラーがありました." & vbCrLf & " " & ex2.Message & vbCrLf & "のエラーがありました.", vbCritical, "確認")
+                End Try
             End If
             pCmd.Dispose()
         End Try
@@ -581,7 +585,7 @@ Partial Module basprineRia
         If pbolOLEDBConnect = False Then
             pRetVal = pConnectPhotoInfoMDB(pOLEDB)
             If pRetVal = eRetCode.failed Then
-                pOLEDBGetIdoKeido2File = eRetCode.failed
+                pOLEDBGetIdoKeido2File = ""
                 Exit Function
             End If
             bolConnected = True
@@ -608,6 +612,7 @@ Partial Module basprineRia
                     If pChk_File(pOLEDBGetIdoKeido2File) = 0 Then
                         Exit Do
                     End If
+                    pOLEDBGetIdoKeido2File = ""
                 Loop
             End If
 
