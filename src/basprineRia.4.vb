@@ -206,7 +206,7 @@ Partial Module basprineRia
         Catch ex As Exception
             MsgBox("pOLEDBGetMPREFECTURE2ListBosで処理エラーがありました." & vbCrLf & " " & ex.Message & vbCrLf & "のエラーがありました.", MsgBoxStyle.Critical, "確認")
         Finally
-            mRs.Close()
+            If mRs IsNot Nothing Then mRs.Close()
             mcmd.Dispose()
         End Try
         If mbolDBConnect = True Then Call pOLEDBDisConnectDB(pOLEDB)
@@ -652,7 +652,7 @@ Partial Module basprineRia
             mSQL = mSQL & " Where 住所名 = ? "
             mcmd.CommandText = mSQL
             mcmd.Parameters.Clear()
-            mcmd.Parameters.AddWithValue("@住所名", If(strName, ""))
+            mcmd.Parameters.AddWithValue("@住所名", If(DeleteAddressNameKeyWord(strName), ""))
             mRs = mcmd.ExecuteReader
 
             If mRs.HasRows = True Then
@@ -664,7 +664,7 @@ Partial Module basprineRia
         Catch ex As Exception
 
         Finally
-            mRs.Close()
+            If mRs IsNot Nothing Then mRs.Close()
             mcmd.Dispose()
         End Try
         mcmd.Connection = pOLEDB
@@ -672,9 +672,8 @@ Partial Module basprineRia
             ' Removes the lookup's parameter so the single ? below binds to the right value.
             mcmd.Parameters.Clear()
             If mbolread = True Then
-                ' The insert stores the name after DeleteAddressNameKeyWord, while the lookup and
-                ' the update match strName as given, so the stored name and the matched name can
-                ' differ.
+                ' The insert stores the name after DeleteAddressNameKeyWord, and the lookup and
+                ' the update match that same name.
                 mSQL = " InSert Into M_ADDRESS ( "
                 mSQL = mSQL & " 緯度数値 "
                 mSQL = mSQL & " ,経度数値 "
@@ -694,7 +693,7 @@ Partial Module basprineRia
                 ' Access SQL needs # around a date literal. The insert branch does not set 更新日.
                 mSQL = mSQL & " ,更新日 = #" & Format(Now, "yyyy/MM/dd HH:mm:ss") & "#"
                 mSQL = mSQL & " Where 住所名 = ?"
-                mcmd.Parameters.AddWithValue("@住所名", If(strName, ""))
+                mcmd.Parameters.AddWithValue("@住所名", If(DeleteAddressNameKeyWord(strName), ""))
             End If
             mcmd.CommandText = mSQL
             mcmd.ExecuteNonQuery()
