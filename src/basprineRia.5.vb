@@ -171,9 +171,13 @@ Partial Module basprineRia
                 Loop
             End If
             pRs.Close()
+            pOLEDBUpdateMGEOINFOAddressName = eRetCode.ok
         Catch ex As Exception
-
+            MsgBox("pOLEDBUpdateMGEOINFOAddressNameで処理エラーがありました." & vbCrLf _
+                   & " " & ex.Message & vbCrLf _
+                   & "のエラーがありました.", MsgBoxStyle.Critical, "確認")
         Finally
+            If pRs IsNot Nothing Then pRs.Close()
             pCmdRead.Dispose()
             pCmdWrite.Dispose()
         End Try
@@ -185,7 +189,7 @@ Partial Module basprineRia
 
         ' Removes the first route designation found, trying 国道, then 県道, then 市道. Returns the
         ' input unchanged when no keyword is followed by 号線. The cut runs from the keyword to the
-        ' end of the first 号線 in the string, and Replace drops every copy of that text.
+        ' end of the first 号線 after it, and Replace drops every copy of that text.
         DeleteAddressNameKeyWord = strIn
 
         Dim intFrom As Integer = 0
@@ -206,7 +210,7 @@ Partial Module basprineRia
             End Select
             intFrom = strIn.IndexOf(strKeyword)
             If intFrom <> -1 Then
-                intTo = strIn.IndexOf("号線")
+                intTo = strIn.IndexOf("号線", intFrom)
                 If intTo <> -1 Then
                     ' For "港区国道15号線付近": intFrom = 2, intTo = 6, length = 6 + 2 - 2 = 6, so
                     ' "国道15号線" is cut and "港区付近" is returned.
@@ -311,7 +315,7 @@ Partial Module basprineRia
                 strSQL = strSQL & " ) "
                 ' Only the insert path strips route wording; the update path stores strAddressName
                 ' as given. An insert leaves 更新日 unset.
-                pCmd.Parameters.AddWithValue("@住所名", DeleteAddressNameKeyWord(strAddressName))
+                pCmd.Parameters.AddWithValue("@住所名", DeleteAddressNameKeyWord(If(strAddressName, "")))
                 pCmd.Parameters.AddWithValue("@都道府県名", If(strPrif, ""))
                 pCmd.Parameters.AddWithValue("@お気に入り", If(strBookMark, ""))
             Else
@@ -539,7 +543,7 @@ Partial Module basprineRia
         Catch ex As Exception
 
         Finally
-            pRs.Close()
+            If pRs IsNot Nothing Then pRs.Close()
             pCmd.Dispose()
         End Try
         ' A prefecture is detected from strName only when the caller passes none.
@@ -551,7 +555,7 @@ Partial Module basprineRia
                 ' The first list entry contained in strName wins, so list order decides when
                 ' several entries match.
                 For intI = 0 To mintstrPrif
-                    If strName.IndexOf(mstrPrif(intI)) > -1 Then
+                    If strName IsNot Nothing AndAlso strName.IndexOf(mstrPrif(intI)) > -1 Then
                         strPrif = mstrPrif(intI)
                         rPrif = mstrPrif(intI)
                         Exit For
@@ -741,6 +745,7 @@ Partial Module basprineRia
         Dim strSQL As String = ""
         Dim pCmd As New OleDb.OleDbCommand
         Dim intCount As Integer = 0
+        Dim intAdded As Integer = 0
 
         If pbolOLEDBConnect = False Then
             pRetVal = pConnectPhotoInfoMDB(pOLEDB)
@@ -783,6 +788,7 @@ Partial Module basprineRia
                 strSQL = strSQL & " FROM WK_M_GEOINFO AS t"
                 pCmd.CommandText = strSQL
                 intCount = pCmd.ExecuteNonQuery()
+                intAdded = intAdded + intCount
             End If
 
             ' The second pass runs after the first has inserted, so a pair already added from the
@@ -814,6 +820,7 @@ Partial Module basprineRia
                 strSQL = strSQL & " FROM WK_M_GEOINFO AS t"
                 pCmd.CommandText = strSQL
                 intCount = pCmd.ExecuteNonQuery()
+                intAdded = intAdded + intCount
             End If
             pOLEDBAddTJPGINFO2MGEOINFO = eRetCode.ok
         Catch ex As Exception
@@ -823,9 +830,9 @@ Partial Module basprineRia
         Finally
             pCmd.Dispose()
         End Try
-        ' intCount holds the count of the last statement run, which is the second pass when no
-        ' error occurred. The result of pOLEDBSetMGEOINFO2住所名 replaces ok.
-        If intCount > 0 Then
+        ' intAdded holds the number of rows inserted into M_GEOINFO by both passes. The result of
+        ' pOLEDBSetMGEOINFO2住所名 replaces ok.
+        If intAdded > 0 Then
             pOLEDBAddTJPGINFO2MGEOINFO = pOLEDBSetMGEOINFO2住所名()
         End If
         If bolNeedClose = True Then
