@@ -67,7 +67,11 @@ Partial Module basprineRia
             ' the day, while the update functions below also store the time.
             strSQL = strSQL + " ,#" & Format(Now, "yyyy/MM/dd") & "#"    ' 作成日
             strSQL = strSQL + " ,#" & Format(Now, "yyyy/MM/dd") & "#"    ' 更新日
-            strSQL = strSQL + " ,#" & Format(CDate(strDate), "yyyy/MM/dd") & "# "    ' 写真日付
+            If strDate Is Nothing Then
+                strSQL = strSQL + " ,Null "    ' 写真日付
+            Else
+                strSQL = strSQL + " ,#" & Format(CDate(strDate), "yyyy/MM/dd") & "# "    ' 写真日付
+            End If
             strSQL = strSQL + " ) "
 
             dbCommand.Parameters.AddWithValue("@出力名", strName & "")
@@ -159,24 +163,28 @@ Partial Module basprineRia
                     strSQL = strSQL + " ,更新日 = #" + Format(Now, "yyyy/MM/dd HH:mm:ss") & "#"
                     ' Rows are matched on the exact coordinate values, so every row with the same
                     ' pair is updated in one statement.
-                    strSQL = strSQL + " Where 緯度数値 = " & db緯度数値.ToString
-                    strSQL = strSQL + " And 経度数値 = " & db経度数値.ToString
+                    strSQL = strSQL + " Where 緯度数値 = ?"
+                    strSQL = strSQL + " And 経度数値 = ?"
                     ' The command is reused for every row. Without Clear, parameters from earlier
                     ' rows would pile up and shift the positional binding.
                     dbCommand2.Parameters.Clear()
                     ' Appending "" turns a Nothing result into an empty string before it is
                     ' stored.
                     dbCommand2.Parameters.AddWithValue("@住所名", DeleteAddressNameKeyWord(str住所名) & "")
+                    dbCommand2.Parameters.AddWithValue("@緯度数値", db緯度数値)
+                    dbCommand2.Parameters.AddWithValue("@経度数値", db経度数値)
                     dbCommand2.CommandText = strSQL
                     intUpdateCount = intUpdateCount + dbCommand2.ExecuteNonQuery
                 Loop
             End If
+            eReturn = eRetCode.ok
 
         Catch ex As Exception
             MsgBox("pOLEDBAddTJPGINFO2MGEOINFOでエラーがありました." _
            & vbCrLf & " " & ex.Message & vbCrLf _
            & "のエラーがありました.", MsgBoxStyle.Critical, "確認")
         Finally
+            If dbReader IsNot Nothing Then dbReader.Close()
             dbCommand.Dispose()
             dbCommand2.Dispose()
         End Try
@@ -245,12 +253,13 @@ Partial Module basprineRia
                     strPREFECTURE(X) = pIn2String(dbReader("都道府県名"), False, "")
                 Loop
             End If
+            eReturn = eRetCode.ok
         Catch ex As Exception
             MsgBox("pOLEDBSetMGEOINFO2都道府県名でエラーがありました." _
            & vbCrLf & " " & ex.Message & vbCrLf _
            & "のエラーがありました.", MsgBoxStyle.Critical, "確認")
         Finally
-            dbReader.Close()
+            If dbReader IsNot Nothing Then dbReader.Close()
             dbCommand.Dispose()
             dbCommand2.Dispose()
         End Try
@@ -291,6 +300,7 @@ Partial Module basprineRia
                         Loop
                     End If
                 Catch ex As Exception
+                    eReturn = eRetCode.failed
                     MsgBox("pOLEDBSetMGEOINFO2都道府県名でエラーがありました." _
                     & vbCrLf & " " & ex.Message & vbCrLf _
                     & "のエラーがありました.", MsgBoxStyle.Critical, "確認")
@@ -698,12 +708,14 @@ Partial Module basprineRia
                     End If
                 Loop
             End If
+            eReturn = eRetCode.ok
         Catch ex As Exception
             MsgBox("pOLEDBTJPGINFOIdoKeidoToInSertMGEOINFOで処理エラーがありました." _
            & vbCrLf & " " & ex.Message & vbCrLf _
            & "のエラーがありました.", MsgBoxStyle.Critical, "確認")
 
         End Try
+        If dbReader IsNot Nothing Then dbReader.Close()
         If bolDBConnect = True Then pOLEDBDisConnectDB(pOLEDB)
         ' The bar is hidden after an error too, because the Catch does not rethrow.
         If flgProgressBar = True Then
