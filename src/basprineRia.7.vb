@@ -137,9 +137,8 @@ Partial Module basprineRia
         ' strAddrName must not be Nothing, because IndexOf is called on it directly.
         w文字は = strAddrName.IndexOf("〒")
         w空白は = strAddrName.IndexOf(" ")
-        If w空白は = -1 Then
-            ' A half-width space wins over a full-width one. The full-width space is only searched
-            ' for when there is no half-width space anywhere in the string.
+        If w空白は = -1 OrElse (strAddrName.IndexOf("　") >= 0 AndAlso strAddrName.IndexOf("　") < w空白は) Then
+            ' Whichever space comes first, half-width or full-width, is used as the separator.
             w空白は = strAddrName.IndexOf("　")
         End If
         '〒 文字ではじまっていればそれを除く
@@ -170,6 +169,18 @@ Partial Module basprineRia
             w輝度 = ((intBrightness - 5) \ 10) * 10
         End If
         pBrightness10 = w輝度
+    End Function
+    Private Function mJsString(strValue As String) As String
+        ' スクリプト文字列リテラル内に置ける形へ変換
+        Dim sb As New System.Text.StringBuilder()
+        For Each c As Char In If(strValue, "")
+            If AscW(c) < 32 OrElse "\""'<>&".IndexOf(c) >= 0 OrElse c = ChrW(&H2028) OrElse c = ChrW(&H2029) Then
+                sb.Append("\u" & AscW(c).ToString("x4"))
+            Else
+                sb.Append(c)
+            End If
+        Next
+        Return sb.ToString()
     End Function
     Public Function pGoogleMapURL(ByRef lat As Double, ByRef lng As Double, ByRef intZoom As Integer, ByRef strTitle As String _
                                                     , ByRef strMapType As String, ByRef bolChkMarkNasuby As Boolean _
@@ -225,8 +236,8 @@ Partial Module basprineRia
         End If
         strHTML &= "       var objMarker = new google.maps.Marker({" & vbNewLine
         strHTML &= "           position: latlng " & vbNewLine
-        strHTML &= "           ,title: """ & strTitle & """" & vbNewLine
-        strHTML &= "           ,content: """ & strTitle & """" & vbNewLine
+        strHTML &= "           ,title: """ & mJsString(strTitle) & """" & vbNewLine
+        strHTML &= "           ,content: """ & mJsString(strTitle) & """" & vbNewLine
 
         If bolChkMarkNasuby Then
             strHTML &= "           ,icon: makerImg "
@@ -238,7 +249,7 @@ Partial Module basprineRia
         strHTML &= "       });" & vbNewLine
 
         strHTML &= "       var objInfoWindow = new google.maps.InfoWindow({"
-        strHTML &= "           content:'" & strTitle & "'"
+        strHTML &= "           content:'" & mJsString(System.Net.WebUtility.HtmlEncode(If(strTitle, ""))) & "'"
         strHTML &= "       });"
 
 
@@ -387,10 +398,12 @@ Partial Module basprineRia
 
     End Function
     Private Sub SetBrowserFratureControlKey(ByVal feature As String, ByVal appName As String, ByVal value As Integer)
-        Dim regPath As String = "Software\Wow6432Node\Microsoft\Internet Explorer\Main\FeatureControl\"
+        Dim regPath As String = "Software\Microsoft\Internet Explorer\Main\FeatureControl\"
         ' CreateSubKey opens the key if it already exists, so repeated calls overwrite the value
         ' for this executable name.
-        Microsoft.Win32.Registry.CurrentUser.CreateSubKey(regPath & feature).SetValue(appName, value, Microsoft.Win32.RegistryValueKind.DWord)
+        Using regKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(regPath & feature)
+            regKey.SetValue(appName, value, Microsoft.Win32.RegistryValueKind.DWord)
+        End Using
     End Sub
     Private Sub SetBrowserFeatureControl()
         ' FeatureControlを設定するブラウザ起動モジュール名(プログラム名)を取得
@@ -409,7 +422,7 @@ Partial Module basprineRia
         strHTML &= "<html>" & vbNewLine
         strHTML &= "<head>" & vbNewLine
         strHTML &= "<meta charset=""utf-8"" />" & vbNewLine
-        strHTML &= "<title>" & strTitle & "</title>" & vbNewLine
+        strHTML &= "<title>" & System.Net.WebUtility.HtmlEncode(If(strTitle, "")) & "</title>" & vbNewLine
 
         strHTML &= "<script type='text/javascript'" & vbNewLine
         ' The control loads asynchronously and then calls GetMap, so GetMap must exist as a global
