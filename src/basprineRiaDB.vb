@@ -100,6 +100,7 @@ Module basprineRiaDB
             objCat = Nothing
 
             Call objCnn.Close()
+            rc = eRetCode.ok
         Catch ex As Exception
             ' Errors are reported in a message box and not rethrown, so startup continues. The
             ' database may then be left partly upgraded.
@@ -193,7 +194,7 @@ Module basprineRiaDB
             ' its columns and Pkey index.
             objCat.Tables.Append(objT)
 
-            rc = eRetCode.failed
+            rc = eRetCode.ok
 
         Catch ex As Exception
             Call MsgBox("エラーがありました." & ex.Message)
@@ -276,7 +277,7 @@ Module basprineRiaDB
             ' throws, nothing is created.
             objCat.Tables.Append(objT)
 
-            rc = eRetCode.failed
+            rc = eRetCode.ok
 
         Catch ex As Exception
             Call MsgBox("エラーがありました." & ex.Message)
@@ -353,7 +354,7 @@ Module basprineRiaDB
 
             objCat.Tables.Append(objT)
 
-            rc = eRetCode.failed
+            rc = eRetCode.ok
 
         Catch ex As Exception
             Call MsgBox("エラーがありました." & ex.Message)
