@@ -170,7 +170,7 @@ Public Class frmClass
         TxtNodeTop.Text = ""
         LstFile.Items.Clear()
         SetClass2ClassList(lblClassName.Text)
-        objTree.Nodes(0).EnsureVisible()
+        If objTree.Nodes.Count > 0 Then objTree.Nodes(0).EnsureVisible()
         objTree.Focus()
     End Sub
 
@@ -314,6 +314,7 @@ Public Class frmClass
                                     e.Font, ForeBrush, New RectangleF( _
                                     CType(e.Bounds.X, Single), CType(e.Bounds.Y, Single), _
                                     e.Bounds.Width, CType(e.Bounds.Height, Single)))
+                If ForeBrush IsNot Brushes.Maroon AndAlso ForeBrush IsNot Brushes.Red Then ForeBrush.Dispose()
             End If
             'フォーカスを示す四角を描画
             e.DrawFocusRectangle()
@@ -1149,6 +1150,7 @@ Public Class frmClass
                 & " " & exException.Message & vbCrLf _
                 & "のエラーがありました.", MsgBoxStyle.Critical, "確認")
         Finally
+            If dataReader IsNot Nothing Then dataReader.Close()
             cmd.Dispose()
         End Try
 
@@ -1813,8 +1815,7 @@ Public Class frmClass
         If mbolChkCharacter = True Then
             LstFile.Items.Add(strLine)
         Else
-            ' If the file cannot be read, objPic.Image still holds the previous thumbnail, or
-            ' Nothing for the first item, and that image is added.
+            ' If the file cannot be read, a blank image of the row height is added.
             Call SetBmp(strFileFull)
             LstFile.Items.Add(objPic.Image)
         End If
@@ -1921,6 +1922,7 @@ Public Class frmClass
                 & " " & exException.Message & vbCrLf _
                 & "のエラーがありました.", MsgBoxStyle.Critical, "確認")
         Finally
+            If dataReaderJPG IsNot Nothing Then dataReaderJPG.Close()
             cmd.Dispose()
         End Try
 
@@ -2045,7 +2047,7 @@ Public Class frmClass
                 If bolDustBox = False Then
                     strSQL &= " And   t.ごみ箱フラグ <> 1 "
                 End If
-                strSQL &= " And 　t.作成日 > #" & datNewDate & "# "
+                strSQL &= " And   t.作成日 > #" & datNewDate & "# "
                 strSQL &= " Order by t.撮影日DB,t.ファイル名"
             End If
 
@@ -2084,6 +2086,7 @@ Public Class frmClass
                 & " " & exException.Message & vbCrLf _
                 & "のエラーがありました.", MsgBoxStyle.Critical, "確認")
         Finally
+            If dataReaderJPG IsNot Nothing Then dataReaderJPG.Close()
             cmd.Dispose()
         End Try
 
@@ -2200,6 +2203,7 @@ Public Class frmClass
                 & " " & exException.Message & vbCrLf _
                 & "のエラーがありました.", MsgBoxStyle.Critical, "確認")
         Finally
+            If dataReaderJPG IsNot Nothing Then dataReaderJPG.Close()
             cmd.Dispose()
         End Try
 
@@ -2315,6 +2319,7 @@ Public Class frmClass
                 & " " & exException.Message & vbCrLf _
                 & "のエラーがありました.", MsgBoxStyle.Critical, "確認")
         Finally
+            If dataReaderJPG IsNot Nothing Then dataReaderJPG.Close()
             cmd.Dispose()
         End Try
 
@@ -2481,6 +2486,7 @@ Public Class frmClass
                 & " " & exException.Message & vbCrLf _
                 & "のエラーがありました.", MsgBoxStyle.Critical, "確認")
         Finally
+            If dataReaderJPG IsNot Nothing Then dataReaderJPG.Close()
             cmd.Dispose()
         End Try
 
@@ -2737,8 +2743,9 @@ Public Class frmClass
         Dim intHight As Integer = LstFile.ItemHeight
 
         'Imageオブジェクトの作成
+        Dim bmpPic As Bitmap = Nothing
         Try
-            Dim bmpPic As Bitmap = New Bitmap(strFile)
+            bmpPic = New Bitmap(strFile)
             intBmpWidth = bmpPic.Width
             intBmpHight = bmpPic.Height
 
@@ -2772,9 +2779,11 @@ Public Class frmClass
 
             SetBmp = eRetCode.ok
         Catch exException As Exception
-            ' Both paths return ok, so a caller cannot tell from the result whether a thumbnail
-            ' was made.
-            SetBmp = eRetCode.ok
+            ' An unreadable file gets a blank image of the row height, so each entry keeps its
+            ' own image.
+            If bmpPic IsNot Nothing Then bmpPic.Dispose()
+            objPic.Image = New Bitmap(intHight, intHight)
+            SetBmp = eRetCode.failed
         End Try
     End Function
 
@@ -2862,7 +2871,7 @@ Public Class frmClass
                 ' example, 03日前 keeps photos with 作成日 later than four days before now.
                 datWhere = DateAdd(DateInterval.Day, -1, Now)
             Case mMSG_昨日
-                datWhere = DateAdd(DateInterval.Day, -3, Now)
+                datWhere = DateAdd(DateInterval.Day, -2, Now)
             Case mMSG_03日
                 datWhere = DateAdd(DateInterval.Day, -4, Now)
             Case mMSG_07日
