@@ -255,7 +255,7 @@ Public Class frmEditAddress
     End Sub
 
     Private Sub objGetAddrName_Click(sender As Object, e As EventArgs) Handles objGetAddrName.Click
-        If pbolEvents Then Exit Sub
+        If pbolEvents OrElse objGrid.CurrentCell Is Nothing Then Exit Sub
 
         pbolEvents = True
         Dim strAddrName As String = ""
@@ -515,7 +515,10 @@ Public Class frmEditAddress
 
         ' Re-entrant calls return at once. The flag also keeps the cell-change handler quiet while
         ' columns and rows are rebuilt.
-        If mbolGridEventsOn Then Exit Sub
+        If mbolGridEventsOn Then
+            g.Dispose()
+            Exit Sub
+        End If
 
         mbolGridEventsOn = True
         Application.DoEvents()
@@ -631,6 +634,7 @@ Public Class frmEditAddress
             .Columns(COL_経度).Frozen = True
 
         End With
+        g.Dispose()
 
         System.Windows.Forms.Application.DoEvents()
         mbolGridEventsOn = False
