@@ -498,13 +498,14 @@ Public Class frmEditDustBox
         colCell.DisplayMember = "Display"
         colCell.DisplayStyleForCurrentCellOnly = True
 
-        g = Me.CreateGraphics()
         ' Returns without rebuilding if the flag is already set, so callers must clear it first.
         If mbolGridEventsOn Then Exit Sub
+        g = Me.CreateGraphics()
         mbolGridEventsOn = True
         Application.DoEvents()
 
         objGrid.AllowUserToAddRows = False
+        DisposeGridImages()
         objGrid.Rows.Clear()
         objGrid.Columns.Clear()
 
@@ -631,11 +632,25 @@ Public Class frmEditDustBox
         ' Freezing a column also freezes every column to its left, so the markers, key, thumbnail
         ' and date stay in view during horizontal scrolling.
         objGrid.Columns(eCOL.COL_撮影日).Frozen = True
+        g.Dispose()
 
         Application.DoEvents()
 
         mbolGridEventsOn = False
         mChangeData = False
+    End Sub
+    Private Sub DisposeGridImages()
+        Dim objRow As DataGridViewRow
+        Dim objImg As Image
+        If objGrid.Columns.Count <= eCOL.COL_画像 Then Exit Sub
+        objPic.Image = Nothing
+        For Each objRow In objGrid.Rows
+            objImg = TryCast(objRow.Cells(eCOL.COL_画像).Value, Image)
+            If objImg IsNot Nothing Then
+                objRow.Cells(eCOL.COL_画像).Value = Nothing
+                objImg.Dispose()
+            End If
+        Next
     End Sub
 #End Region
 #Region "Grid"
@@ -662,6 +677,7 @@ Public Class frmEditDustBox
         ' Cleared before GridIni because GridIni does nothing while this flag is set, and
         ' CmdDelete_Click leaves it set when it calls here.
         mbolGridEventsOn = False
+        mbolStop = False
         Call GridIni()
         pControlRedrawOff(Me.objGrid)
         objGrid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
@@ -673,9 +689,9 @@ Public Class frmEditDustBox
         Try
             cmdTar.Connection = pOLEDB
             strSQL = "Select "
-            ' COUNT on a column counts only rows where that column is not null. The result plus
+            ' COUNT(*) counts every matching row. The result plus
             ' one becomes the progress bar maximum.
-            strSQL = strSQL & " COUNT(t.経度数値) as CNT"
+            strSQL = strSQL & " COUNT(*) as CNT"
             strSQL = strSQL & " From T_JPGINFO as t"
             strSQL = strSQL & " Where t.ごみ箱フラグ = 1 "
             strSQL = strSQL & " AND   t.ファイル削除フラグ = 0 "
