@@ -552,7 +552,10 @@ Public Class frmEditPhotoInfo
 
         ' Returns before touching the grid when another grid update is already running. A caller
         ' must clear the flag before calling.
-        If mbolGridEventsOn Then Exit Sub
+        If mbolGridEventsOn Then
+            objG.Dispose()
+            Exit Sub
+        End If
         mbolGridEventsOn = True
         Application.DoEvents()
         objGrid.EnableHeadersVisualStyles = False
@@ -666,6 +669,7 @@ Public Class frmEditPhotoInfo
         Next
         ' Freezing the date column keeps it and every column to its left in view when scrolling
         ' sideways.
+        objG.Dispose()
         objGrid.Columns.Item(eCOL.COL_撮影日).Frozen = True
         Application.DoEvents()
 
@@ -706,6 +710,7 @@ Public Class frmEditPhotoInfo
 
         frmPhotoMDI.objProgressBar.Visible = True
         frmPhotoMDI.objProgressBar.Maximum = plstFileList.Count + 1
+        mbolStop = False
         frmPhotoMDI.objProgressBar.Minimum = 0
         frmPhotoMDI.objProgressBar.Value = 0
         For intRowCnt As Integer = 0 To plstFileList.Count - 1
