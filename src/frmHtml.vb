@@ -336,7 +336,7 @@ Public Class frmHtml
             '   年月一覧、 施設店舗一覧　のときは月別の右下のindex_" & strSelect & "がない.
             If pRetVal <> eRetCode.failed AndAlso Not (strSelect = "年月一覧" Or strSelect = "施設店舗一覧") Then
                 pRetVal = CreateHtml05ToMonth(strOutPath, strSelect, infPage, rinfPage)
-                If pRetVal = eRetCode.failed Then
+                If pRetVal <> eRetCode.failed Then
                     pRetVal = CreateHtml06ToRightMonth(strOutPath, strSelect, rinfPage)
                 End If
             ElseIf pRetVal <> eRetCode.failed Then
@@ -475,6 +475,7 @@ Public Class frmHtml
             objWriter.WriteLine("color : #009933;")
             objWriter.WriteLine("}")
             objWriter.WriteLine("-->")
+            objWriter.WriteLine("</style>")
             objWriter.WriteLine("<body>")
             objWriter.WriteLine("クリックして写真一覧を表示")
             objWriter.WriteLine("")
@@ -731,10 +732,10 @@ Public Class frmHtml
                     ''''''   印刷
                     '---------------------------------------
                     If strTITLEBACK <> rinfPage(ii).strTitle Then
-                        ' The href is the title plus .html. This matches the file
+                        ' The href is the title, as pReplaceInvalidChar leaves it, plus .html. This matches the file
                         ' CreateHtml04ToLeftDown writes via pAdd_PathFileNet, and the page opens
                         ' in the lower-left frame named mNAME_LEFT_DOWN.
-                        objWriter.WriteLine("<a href=" & mCHR34 & rinfPage(ii).strTitle & ".html" & mCHR34 & " target=" & mCHR34 & mNAME_LEFT_DOWN & mCHR34 & ">&nbsp;" & rinfPage(ii).strTitle & "&nbsp;</a><br>")
+                        objWriter.WriteLine("<a href=" & mCHR34 & pReplaceInvalidChar(rinfPage(ii).strTitle) & ".html" & mCHR34 & " target=" & mCHR34 & mNAME_LEFT_DOWN & mCHR34 & ">&nbsp;" & rinfPage(ii).strTitle & "&nbsp;</a><br>")
                     End If
 
 
@@ -796,7 +797,7 @@ Public Class frmHtml
 
                     ' The file is reopened only when the title changes. Consecutive entries with
                     ' one title therefore write into the same file.
-                    strFileName = pAdd_PathFileNet(strPath, infPage(ii).strTitle) & ".html"
+                    strFileName = pAdd_PathFileNet(strPath, pReplaceInvalidChar(infPage(ii).strTitle)) & ".html"
                     objWriter = New System.IO.StreamWriter(strFileName, False, System.Text.Encoding.GetEncoding("Shift-JIS"))
                     bolOpen = True
                 End If
@@ -1020,7 +1021,7 @@ Public Class frmHtml
                         ' This is the target of the CreateHtml04ToLeftDown links. Its name must
                         ' equal the strFileHtml built there, or the month frame shows a missing
                         ' page.
-                        strFileNameWork = pAdd_PathFileNet(strPathPut, strKEY1 & "-" & strKeyYear & ".html")
+                        strFileNameWork = pAdd_PathFileNet(strPathPut, pReplaceInvalidChar(strKEY1 & "-" & strKeyYear) & ".html")
                         objWriter = New System.IO.StreamWriter(strFileNameWork, False, System.Text.Encoding.GetEncoding("Shift-JIS"))
 
 
@@ -1052,7 +1053,7 @@ Public Class frmHtml
                             ' Month page name: title, year and month joined by hyphens, e.g.
                             ' 北海道-2019-03.html. rPage keeps the three parts so that each month's
                             ' page can be built from the list.
-                            infImageHtmlMonth.strFileHtml = strKEY1 & "-" & strKeyYear & "-" & arrayMonth(kk) & ".html"
+                            infImageHtmlMonth.strFileHtml = pReplaceInvalidChar(strKEY1 & "-" & strKeyYear & "-" & arrayMonth(kk)) & ".html"
 
                             infImageHtmlMonth.strKey1 = strKEY1
                             infImageHtmlMonth.strKeyYear = strKeyYear
@@ -1080,7 +1081,12 @@ Public Class frmHtml
                     End If
                 Next
             Next
+            CreateHtml05ToMonth = eRetCode.ok
         Catch ex As Exception
+            pError = "CreateHtml05ToMonthでエラーがありました."
+            pError += vbCrLf & " " & ex.Message
+            pError += vbCrLf & "のエラーがありました."
+            MessageBox.Show(Me, pError, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
         ' Only a connection opened by this method is closed.
         If bolOpen Then

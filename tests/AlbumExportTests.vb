@@ -95,12 +95,13 @@ Public Class AlbumExportTests
     ''' index, the year list, the year's page with its one month and the month's page with both
     ''' photos and their shooting dates; a shortcut to the album is left on the desktop. Then the
     ''' 施設店舗一覧 album, both photos at the shop 旅行の店: its 東京都 page leads to the shop's page
-    ''' with the photo taken there. Every page, frame and photo either album links to exists.
+    ''' with the photo taken there. Then the 分類一覧 album of the 分類 国内/旅行, whose "/" no file
+    ''' name holds. Every page, frame and photo each album links to exists.
     ''' </summary>
     <Fact>
     Public Sub HtmlAlbumsOfTheYearMonthAndShopLists()
         Dim m As frmPhotoMDI = ImportTwoPhotosAndStart()
-        Query("UPDATE T_JPGINFO SET 施設店舗名 = ?", "旅行の店")
+        Query("UPDATE T_JPGINFO SET 施設店舗名 = ?, 分類名 = ?", "旅行の店", "国内/旅行")
         File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), "写真一覧html.lnk"))
         Dim strOut As String = Path.Combine(pGetPath2AppDataRoamingGalratecAppExeRoute(), "html")
         Dim sjis As Text.Encoding = Text.Encoding.GetEncoding("Shift-JIS")
@@ -112,6 +113,7 @@ Public Class AlbumExportTests
                                       Assert.True(File.Exists(If(strLink.StartsWith("file:"), New Uri(strLink).LocalPath, Path.Combine(strOut, strLink))), strPage & " → " & strLink)
                                   Next
                               Next
+                              If strSelect = "分類一覧" Then Exit Sub
                               If strSelect = "施設店舗一覧" Then
                                   Assert.Contains("<a href=""東京都-旅行の店.html"" target=""frameLefDownMonth"">", File.ReadAllText(Path.Combine(strOut, "東京都.html"), sjis))
                                   Dim strShop As String = File.ReadAllText(Path.Combine(strOut, "東京都-旅行の店.html"), sjis)
@@ -122,6 +124,8 @@ Public Class AlbumExportTests
                               Assert.Equal(eRetCode.ok, pChk_ShortcutMyApp("写真一覧html"))
                               Dim strIndex As String = File.ReadAllText(Path.Combine(strOut, "index_年月一覧.html"), sjis)
                               Assert.Contains("<frame src=""pageleftTop_年月一覧.html"" name=""frameLefTop""", strIndex)
+                              ' The photo frame's first page closes its style before the body that shows the hint.
+                              Assert.Contains("</style>" & Environment.NewLine & "<body>", File.ReadAllText(Path.Combine(strOut, "pagerightDown_年月一覧.html"), sjis))
                               ' The year list links to the year's page, the year's page to its month.
                               Assert.Contains("<a href=""2020.html"" target=""frameLefDown"">&nbsp;2020&nbsp;</a>",
                                               File.ReadAllText(Path.Combine(strOut, "pageleftTop_年月一覧.html"), sjis))
@@ -131,7 +135,7 @@ Public Class AlbumExportTests
                               Dim strMonth As String = File.ReadAllText(Path.Combine(strOut, "2020-05.html"), sjis)
                               Assert.Contains("<img src=""" & strPhoto("IMG_0001.JPG") & """ width=""80""></a><br>" & Environment.NewLine & "2020/05/02 10:20<br>", strMonth)
                               Assert.Contains("<img src=""" & strPhoto("IMG_0002.JPG") & """ width=""80""></a><br>" & Environment.NewLine & "2020/05/20 08:00<br>", strMonth)
-                          End Sub, "年月一覧", "施設店舗一覧")
+                          End Sub, "年月一覧", "施設店舗一覧", "分類一覧")
     End Sub
 
     ''' <summary>
