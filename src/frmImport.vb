@@ -292,6 +292,7 @@ Public Class frmImport
             Exit Sub
         End If
         pAddListBoxItem(strFolder, LstFolder, True, False, True, False, False, False, True)
+        lblFolderCount.Text = LstFolder.Items.Count
         LstFolder.Focus()
     End Sub
 
@@ -863,7 +864,7 @@ skip:
                 Exit For
             End If
             objToolPBar.Value = i
-            objStatusMessage.Text = " ( " & i.ToString("#,##0") & " / " & objLstFile.Count.ToString("#,##0") & " ) " & infJPG.infF.FullName
+            objStatusMessage.Text = " ( " & i.ToString("#,##0") & " / " & objLstFile.Count.ToString("#,##0") & " ) " & objLstFile.Item(i).infF.FullName
 
             bolExist = False
 
