@@ -680,12 +680,13 @@ Public Class frmMap
 
                 pFileChkDelete(pstrFileName, pstrErr)
 
-                ' Captures the web control as shown on screen. Save errors are ignored, and the
+                ' Captures the web control as shown on screen. Save errors are reported, and the
                 ' bitmap is always disposed.
                 Dim bitmp As System.Drawing.Bitmap = pCaptureControlAPI(objWeb)
                 Try
                     bitmp.Save(strBitMapName)
                 Catch ex As Exception
+                    MsgBox("地図画像の保存でエラーがありました." & vbCrLf & ex.Message, MsgBoxStyle.Critical, "確認")
                 Finally
                     bitmp.Dispose()
                 End Try
@@ -745,8 +746,9 @@ Public Class frmMap
 
         Try
             Dim featureControlRegKey As String = "Software\Microsoft\Internet Explorer\Main\FeatureControl\"
-            Registry.CurrentUser.CreateSubKey(featureControlRegKey & feature).SetValue(appName, value, RegistryValueKind.DWord)
-            Registry.CurrentUser.CreateSubKey(featureControlRegKey & feature).SetValue(appName, value, RegistryValueKind.DWord)
+            Using regKey As RegistryKey = Registry.CurrentUser.CreateSubKey(featureControlRegKey & feature)
+                regKey.SetValue(appName, value, RegistryValueKind.DWord)
+            End Using
 
         Catch ex As Exception
         End Try
@@ -850,8 +852,8 @@ Public Class frmMap
                 End Select
 
                 lblClick.Visible = False
-                ' Set before navigation starts and cleared in objWeb_DocumentCompleted. Until then
-                ' every further pLoadMap call is ignored.
+                ' Set before navigation starts and cleared in objWeb_DocumentCompleted, or when an
+                ' error is caught below. Until then every further pLoadMap call is ignored.
                 mRoadingMap = True
                 ' MAPサーバーへの接続タイプは地図データ選択時に判断する.
                 Dim strURL As String = ""
@@ -915,6 +917,7 @@ goExit:
                 MsgErr = "地図検索でエラーがありました." & vbCrLf & _
                     "一覧表示で、連続クリックを行うとエラー発生することがあります." & vbCrLf & ex.Message
             End If
+            mRoadingMap = False
             MsgBox(MsgErr, MsgBoxStyle.Critical, "確認")
         End Try
         basCommForm.pShowMessageLabel(frmPhotoMDI, frmPhotoMDI.lblMessage, False, "", 3)
