@@ -178,8 +178,8 @@ Public Class frmOutPut
                 ChkPhotoDate.Checked = False
             End If
 
-            ' When none of these six boxes is checked, all six are turned on as the default.
-            If ChkPhotoDateTime.Checked = False And ChkStar.Checked = False And
+            ' When none of these seven boxes is checked, all but ChkPhotoDate are turned on as the default.
+            If ChkPhotoDateTime.Checked = False And ChkPhotoDate.Checked = False And ChkStar.Checked = False And
                ChkAddress.Checked = False And ChkBunrui.Checked = False And
                 ChkTenpo.Checked = False And ChkComment.Checked = False Then
                 ChkPhotoDateTime.Checked = True
@@ -193,6 +193,7 @@ Public Class frmOutPut
             ' Back colours are set here because the handlers that normally set them are suppressed
             ' while mbolLoadEvents is True.
             pCheckBackColor(ChkPhotoDateTime, Me)
+            pCheckBackColor(ChkPhotoDate, Me)
             pCheckBackColor(ChkStar, Me)
             pCheckBackColor(ChkAddress, Me)
             pCheckBackColor(ChkBunrui, Me)

@@ -47,6 +47,17 @@ Public Class WindowsPiecesTests
             Assert.Equal(Color.FromArgb(255, 255, 0).ToArgb, f.lblFontFolor.ForeColor.ToArgb)
             Assert.Equal(frmOutPut.FONT_SIZE_02, f.CmbFontSize.Text)
             Assert.True(f.ChkPhotoDateTime.Checked And f.ChkComment.Checked)
+            ' The date alone is a choice of its own: the defaults do not come back over it.
+            For Each c As CheckBox In {f.ChkPhotoDateTime, f.ChkStar, f.ChkAddress, f.ChkBunrui, f.ChkTenpo, f.ChkComment}
+                c.Checked = False
+            Next
+            f.ChkPhotoDate.Checked = True
+            f.Close()
+        End Using
+        Using f As New frmOutPut
+            f.Show()
+            Assert.True(f.ChkPhotoDate.Checked)
+            Assert.False(f.ChkPhotoDateTime.Checked Or f.ChkComment.Checked)
         End Using
     End Sub
 
