@@ -26,7 +26,7 @@ Public Class frmPhotoDate
             If TypeOf ActiveControl Is TextBox Then
                 Dim objText As TextBox = CType(ActiveControl, TextBox)
                 objText.SelectionStart = 0
-                objText.SelectionLength = Len(objText.Text.Length)
+                objText.SelectionLength = objText.Text.Length
             End If
 
             e.Handled = True
@@ -96,13 +96,18 @@ Public Class frmPhotoDate
 
                         intIdx = objList.SelectedIndices(intCount)
                         pRetVal = pOLEDBUpdateTJPGINFOPthoDateDb(plstFileList(intIdx).strKey, CDate(strDate))
+                        If pRetVal = eRetCode.failed Then
+                            mbolFlgNG = True
+                        End If
 
                     Next
                     Call pOLEDBDisConnectDB(pOLEDB)
                     ' The viewer shows the text as typed, for example "2020/1/5 7:03:09", not
                     ' reformatted to yyyy/MM/dd.
-                    frmPhotoView.lblDatePhoto.Text = strDate
-                    Call Close()
+                    If (mbolFlgNG = False) Then
+                        frmPhotoView.lblDatePhoto.Text = strDate
+                        Call Close()
+                    End If
                 End If
             End With
 
@@ -197,7 +202,7 @@ Public Class frmPhotoDate
         If strErrMessage.Length <> 0 Then
             objForm.Focus()
             objForm.SelectionStart = 0
-            objForm.SelectionLength = Len(objForm.Text.Length)
+            objForm.SelectionLength = objForm.Text.Length
 
             strErrMessage = strErrMessageMei & ControlChars.NewLine & strErrMessage
 
