@@ -307,7 +307,7 @@ Private Sub TextBoxModeOn_LostFocus(ByVal sender As Object, ByVal e As EventArgs
 txtBunrui.LostFocus, TxtComment.LostFocus, TxtTenpo.LostFocus, TxtAlbum.LostFocus, TxtTopping.LostFocus
 
     'LostFocus
-    Me.ActiveControl.ImeMode = Windows.Forms.ImeMode.Off
+    CType(sender, Control).ImeMode = Windows.Forms.ImeMode.Off
 
 End Sub
 
@@ -720,6 +720,35 @@ Public Sub pDrawPhotoView(Optional ByVal bolLoadMap As Boolean = True, Optional 
 
                     PanDetail.Enabled = ChkEditDetail.Checked
 
+                Else
+                    '保存データなし
+                    CmbRotation.Text = mRotation_0
+                    CmbColor.Text = ""
+
+                    TxtAlbum.Text = ""
+                    txtBunrui.Text = ""
+                    TxtTenpo.Text = ""
+                    TxtComment.Text = ""
+                    TxtURL.Text = ""
+
+                    CmbStar.Text = ""
+                    CmbOsusume.Text = ""
+                    CmbAji.Text = ""
+                    CmbDashi.Text = ""
+                    CmbAsari.Text = ""
+                    CmbMen.Text = ""
+                    CmbKarai.Text = ""
+                    CmbKomiguai.Text = ""
+                    CmbMachiTime.Text = ""
+
+                    TxtTabeta.Text = ""
+                    TxtPrice.Text = ""
+                    TxtTopping.Text = ""
+                    TxtTEL.Text = ""
+                    ChkGood.Checked = False
+
+                    ChkEditDetail.Checked = False
+                    PanDetail.Enabled = ChkEditDetail.Checked
                 End If
             End If
 
@@ -812,7 +841,15 @@ Public Sub pDrawPhotoViewChnage(ByVal objPicPut As PictureBox, Optional ByVal bo
 
     ' Each call reads a fresh bitmap from the file. Rotation, brightness and caption are
     ' therefore applied to a clean copy, never to an image that was already changed.
-    Dim bmpDraw As New Bitmap(lblFileJPG.Text)
+    Dim bmpDraw As Bitmap
+    Try
+        bmpDraw = New Bitmap(lblFileJPG.Text)
+    Catch ex As Exception
+        pPhotoView = False
+        MsgBox("画像表示でエラーがありました." & vbCrLf & ex.Message() & vbCrLf & _
+               "のエラーがありました.", MsgBoxStyle.Critical, "確認")
+        Exit Sub
+    End Try
     Dim img As System.Drawing.Image = Nothing
 
     ' The size comes from the already-fitted main objPic, not from objPicPut. A 450x600 view
@@ -979,12 +1016,15 @@ Public Sub pDrawPhotoViewChnage(ByVal objPicPut As PictureBox, Optional ByVal bo
 
         ' The colour filter runs after brightness and rotation. Any text other than these two
         ' leaves the colours unchanged.
+        Dim imgOld As System.Drawing.Image = objPicPut.Image
         Select Case CmbColor.Text
             Case "白黒"
-                objPicPut.Image = pCreateGrayscaleImage(objPicPut.Image)
+                objPicPut.Image = pCreateGrayscaleImage(imgOld)
+                imgOld.Dispose()
 
             Case "セピア"
-                objPicPut.Image = pCreateSepiatoneImage(objPicPut.Image)
+                objPicPut.Image = pCreateSepiatoneImage(imgOld)
+                imgOld.Dispose()
         End Select
 
 
