@@ -53,7 +53,10 @@ Partial Public Class frmPhotoView
 
         ' DoEvents below can re-enter this method; the flag makes a nested call return without
         ' touching the half-built grid.
-        If mbolGridEventsOn Then Exit Sub
+        If mbolGridEventsOn Then
+            g.Dispose()
+            Exit Sub
+        End If
         mbolGridEventsOn = True
         System.Windows.Forms.Application.DoEvents()
         objGrid.Height = 178
@@ -100,12 +103,7 @@ Partial Public Class frmPhotoView
         For Each wobjColumn As DataGridViewColumn In objGrid.Columns
             'すべての項目を変更できないよう設定
             objGrid.Columns(wobjColumn.Index).ReadOnly = True
-            i = wobjColumn.Index
-            If i = 0 Then
-                wobjColumn.SortMode = DataGridViewColumnSortMode.Automatic
-            Else
-                wobjColumn.SortMode = DataGridViewColumnSortMode.NotSortable
-            End If
+            wobjColumn.SortMode = DataGridViewColumnSortMode.NotSortable
             ' Two extra full-width characters pad the measured header text so each column is wider
             ' than its caption.
             w_str = objGrid.Columns(wobjColumn.Index).HeaderCell.Value & "ああ"
@@ -145,6 +143,7 @@ Partial Public Class frmPhotoView
         objGrid.Item(0, 7).Value = "経度数値DB"
 
         System.Windows.Forms.Application.DoEvents()
+        g.Dispose()
         mbolGridEventsOn = False
     End Sub
 
@@ -311,9 +310,9 @@ FormIni2ComboBox_EXIT:
     End Sub
 
     ''' <summary>
-    ''' Returns how many characters of size pintFontSize fit along the width when lblTate reads "横",
-    ''' otherwise along the height. A width of 1000 with pintFontSize 30 gives 33.33, stored as 33.
-    ''' pintFontSize must not be zero.
+    ''' Returns how many characters of size intFontSize fit along the width when lblTate reads "横",
+    ''' otherwise along the height. A width of 1000 with intFontSize 30 gives 33.33, stored as 33.
+    ''' An intFontSize of zero is treated as 30.
     ''' </summary>
     Public Function SetFontSize(ByVal intFontSize As Integer) As Integer
         Dim intRet As Integer = 0
@@ -322,9 +321,9 @@ FormIni2ComboBox_EXIT:
             intFontSize = 30
         End If
         If lblTate.Text = "横" Then
-            intRet = pIn2Number(lblW.Text) / pintFontSize
+            intRet = pIn2Number(lblW.Text) / intFontSize
         Else
-            intRet = pIn2Number(lblH.Text) / pintFontSize
+            intRet = pIn2Number(lblH.Text) / intFontSize
         End If
 
         SetFontSize = intRet
@@ -332,7 +331,7 @@ FormIni2ComboBox_EXIT:
 
     ''' <summary>
     ''' Writes back each review drop-down whose item count changed since the last sync and returns
-    ''' 0, or -1 when any write failed. Only a count change is detected; replacing an item without
+    ''' 0, or -1 when the connection or any write failed. Only a count change is detected; replacing an item without
     ''' changing the count is not written.
     ''' </summary>
     Public Function SetDb2ComboBox() As Integer
@@ -343,6 +342,7 @@ FormIni2ComboBox_EXIT:
         '　定数・マスタ案件表を取得（コメント用）
         pRetVal = pConnectPhotoInfoMDB(pOLEDB)
         If (pRetVal = eRetCode.failed) Then
+            bolUp = True
             GoTo SetDb2ComboBox_EXIT
         End If
         If Me.mintCountCmbOsusume <> CmbOsusume.Items.Count Then
