@@ -153,6 +153,8 @@ Partial Public Class frmPhotoView
 
             If strKey.Length = 0 Then
                 MsgBox("画像が選択されていません.", MsgBoxStyle.Critical, "確認")
+                pShowMessageLabel(frmPhotoMDI, frmPhotoMDI.lblMessage, False, "保存中...", 3)
+                Exit Sub
             ElseIf objInfo1.dblIdo = 0 And objInfo1.dblKeido = 0 Then
                 MsgBox("緯度DB・経度DBが、0(ゼロ)です.", MsgBoxStyle.Critical, "確認")
 
