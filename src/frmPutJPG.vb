@@ -178,7 +178,7 @@ END_PROC:
         End If
 
         strMeg = "ファイルを出力します."
-        If basFile.pGetPath2AppData() = TxtPath.Text Then
+        If basFile.pGetPath2DeskTop() = TxtPath.Text Then
             strMeg = strMeg & vbCrLf & "出力先がデスクトップになっています."
         End If
 
@@ -207,7 +207,11 @@ END_PROC:
         ' left open.
         If pbolOLEDBConnect = False Then
             pRetVal = pConnectPhotoInfoMDB(pOLEDB)
-            If pRetVal = eRetCode.failed Then Exit Sub
+            If pRetVal = eRetCode.failed Then
+                basCommForm.pEnabledCommandBoutton(Me, True, False, True)
+                basCommForm.pShowMessageLabel(frmPhotoMDI, frmPhotoMDI.lblMessage, False, "出力準備中です...", 3)
+                GoTo END_PROC
+            End If
             bolConDBOpen = True
         End If
 
@@ -1000,6 +1004,7 @@ END_PROC:
                     If dblIdoPrev <> dblIdoNow Or dblKeidoPrev <> dblKeidoNow Then bolNeedLastSet = True
 
                     If Not objJPGInfo.objBmp Is Nothing Then
+                        frmPhotoView.objPic.Image = Nothing
                         objJPGInfo.objBmp.Dispose()
                         objJPGInfo.objBmp = Nothing
                     End If
@@ -1091,6 +1096,13 @@ END_PROC:
                                 strFileMap = strFileJPG2
                             Catch objException As Exception
                                 strMsgError = "処理エラーがありました."
+                                bolErrExist = True
+                                intErrCnt = intErrCnt + 1
+                                If intErrCnt = 1 Then
+                                    frmLog.LstLog.Items.Add("--------------------------------")
+                                    frmLog.LstLog.Items.Add(Format(Now, "yyyy/MM/dd HH:mm:ss") & " 画像出力でエラーあり.")
+                                End If
+                                basCommForm.pAddListBoxItem("×" & ":" & strFileJPG2 & " " & objException.Message, frmLog.LstLog, True, False, True, False, False, False, True)
                             End Try
                         End With
                     End If
