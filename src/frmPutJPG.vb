@@ -951,12 +951,7 @@ END_PROC:
                     ' failing file gets a × line.
                     If pRetVal = eRetCode.failed Then
                         bolErrExist = True
-                        intErrCnt = intErrCnt + 1
-                        If intErrCnt = 1 Then
-                            frmLog.LstLog.Items.Add("--------------------------------")
-                            frmLog.LstLog.Items.Add(Format(Now, "yyyy/MM/dd HH:mm:ss") & " 画像出力でエラーあり.")
-                        End If
-                        basCommForm.pAddListBoxItem("×" & ":" & strFile, frmLog.LstLog, True, False, True, False, False, False, True)
+                        AddErrorToLog(intErrCnt, strFile)
                         pRetVal = basFile.pChk_File(strFileJPG)
                         If pRetVal = eRetCode.ok Then basFile.pFileDelete(strFileJPG, "")
                         basFile.pFileCopy(strFileJPG2, strFileJPG)
@@ -1097,12 +1092,7 @@ END_PROC:
                             Catch objException As Exception
                                 strMsgError = "処理エラーがありました."
                                 bolErrExist = True
-                                intErrCnt = intErrCnt + 1
-                                If intErrCnt = 1 Then
-                                    frmLog.LstLog.Items.Add("--------------------------------")
-                                    frmLog.LstLog.Items.Add(Format(Now, "yyyy/MM/dd HH:mm:ss") & " 画像出力でエラーあり.")
-                                End If
-                                basCommForm.pAddListBoxItem("×" & ":" & strFileJPG2 & " " & objException.Message, frmLog.LstLog, True, False, True, False, False, False, True)
+                                AddErrorToLog(intErrCnt, strFileJPG2 & " " & objException.Message)
                             End Try
                         End With
                     End If
@@ -1167,6 +1157,19 @@ NEXT_PROC:
 
 END_PROC:
 
+    End Sub
+
+    ''' <summary>
+    ''' Adds a × line for a failed file to the log, after the run's header the first time
+    ''' (intErrCnt 0).
+    ''' </summary>
+    Private Sub AddErrorToLog(ByRef intErrCnt As Integer, strLine As String)
+        intErrCnt = intErrCnt + 1
+        If intErrCnt = 1 Then
+            frmLog.LstLog.Items.Add("--------------------------------")
+            frmLog.LstLog.Items.Add(Format(Now, "yyyy/MM/dd HH:mm:ss") & " 画像出力でエラーあり.")
+        End If
+        basCommForm.pAddListBoxItem("×" & ":" & strLine, frmLog.LstLog, True, False, True, False, False, False, True)
     End Sub
 
     ''' <summary>
