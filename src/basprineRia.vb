@@ -382,6 +382,7 @@ Partial Module basprineRia
                 frmLog.pAddLog("   Checked:" & strDebug, frmLog.eLogMode.LOG_ERR)
 
             Else
+                pChkMDBFiles = eRetCode.ok
                 frmLog.pAddLog("pChkMDBFiles", frmLog.eLogMode.LOG_INFO)
                 frmLog.pAddLog("   CopyFile:" & strMDBPathAppFile, frmLog.eLogMode.LOG_INFO)
             End If

@@ -23,7 +23,7 @@ Public Module TestEnv
         End If
         Dim strFile As String = pGetMDBFile()
         If System.IO.File.Exists(strFile) Then System.IO.File.Delete(strFile)
-        pChkMDBFiles()
+        Assert.Equal(eRetCode.ok, pChkMDBFiles())
         Assert.True(System.IO.File.Exists(strFile), "the shipped PRINERIA.mdb was not copied")
         pChkTable()
     End Sub
