@@ -1132,7 +1132,7 @@ Module basFile
       Else
         strFiles = System.IO.Directory.GetFiles(strPath, "*." & strExtend, System.IO.SearchOption.TopDirectoryOnly)
       End If
-      lngCnt = UBound(strFiles)
+      lngCnt = strFiles.Length
     Catch ex As Exception
     End Try
     pGetPath2FileCount = lngCnt
@@ -1256,13 +1256,15 @@ Module basFile
       Next ii
     End If
 
+    ' The files of every pattern are gathered in turn.
+    ReDim rfileFull(-1)
     For ii = 0 To UBound(extends)
       If extends(ii) <> "*." Then
         Try
           If bolSubFolder Then
-            rfileFull = System.IO.Directory.GetFiles(strPath, extends(ii), System.IO.SearchOption.AllDirectories)
+            rfileFull = rfileFull.Concat(System.IO.Directory.GetFiles(strPath, extends(ii), System.IO.SearchOption.AllDirectories)).ToArray()
           Else
-            rfileFull = System.IO.Directory.GetFiles(strPath, extends(ii), System.IO.SearchOption.TopDirectoryOnly)
+            rfileFull = rfileFull.Concat(System.IO.Directory.GetFiles(strPath, extends(ii), System.IO.SearchOption.TopDirectoryOnly)).ToArray()
           End If
 
           If rfileFull.Length <> 0 Then
@@ -1467,7 +1469,7 @@ Module basFile
     If bolSubFolder Then
       Try
         For ii = 0 To Extends.Length - 1
-          direcs = System.IO.Directory.EnumerateDirectories(strPath, Extends(ii), System.IO.SearchOption.TopDirectoryOnly)
+          direcs = System.IO.Directory.EnumerateDirectories(strPath, "*", System.IO.SearchOption.TopDirectoryOnly)
           For Each direc As String In direcs
             ' An error in one sub-folder is ignored, so the others are still searched.
             Try
@@ -1544,9 +1546,9 @@ Module basFile
     Dim compDate As Date = "00:00:00"
     Dim messageText As Boolean = False
 
-    ' This check runs before the reset further down. A True left over from an earlier cancel
-    ' therefore makes every later call return failed at once, until something clears the flag.
-    If pStopFileSerch Then
+    ' A recursive call stops here once the scan is cancelled. A top-level call goes on to the
+    ' reset further down, so a cancel left over from an earlier scan does not stop a new one.
+    If bolSaiki AndAlso pStopFileSerch Then
       pGetPath2FileList = eRetCode.failed
       Exit Function
     End If
@@ -1770,7 +1772,7 @@ Module basFile
     Dim datNow As Date = Now
     Dim compDate As Date = "00:00:00"
 
-    If pStopFileSerch Then
+    If bolSaiki AndAlso pStopFileSerch Then
       pGetPath2MatchFileList = eRetCode.failed
       Exit Function
     End If
@@ -2399,6 +2401,7 @@ Module basFile
     If Not strM = "" Then
       strM = "保存に失敗しました." & vbNewLine & strM
       MsgBox(strM, MsgBoxStyle.Critical, "確認")
+      Return eRetCode.failed
     End If
     Return eRetCode.ok
   End Function
