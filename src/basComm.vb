@@ -2656,6 +2656,8 @@ Module basComm
             '送信
             udpc.Send(sendBuf, sendBuf.GetLength(0), "time.windows.com", 123) 'Port番号123
             '受信結果を取得する
+            ' Without an answer within 5 seconds Receive throws, and the starting value is returned.
+            udpc.Client.ReceiveTimeout = 5000
             Dim receiverBuf() As Byte = udpc.Receive(sender)
             ' Bytes 40 to 43 hold the big-endian whole seconds of the reply's transmit timestamp,
             ' counted from the starting value set in time above as NTP defines it. The fraction
